@@ -1,0 +1,25 @@
+#Region "Imports"
+Imports System.IO.IsolatedStorage
+Imports System.IO.Path
+Imports System.Media
+Imports System.util
+Imports System.Drawing.Drawing2D
+Imports System.Drawing.Imaging
+Imports System.Drawing.Text
+Imports System.ComponentModel
+Imports LVEd1
+Imports LVEd3
+Imports System.Runtime.InteropServices.Marshal
+Imports flagsns
+Imports RTBExVB
+
+#End Region
+
+Partial Public Class Form1
+    Inherits System.Windows.Forms.Form
+
+#Region "Windows Form Designer generated code"
+
+#End Region
+
+End Class

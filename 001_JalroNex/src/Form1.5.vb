@@ -1,0 +1,11 @@
+Imports System.text
+Imports System.Environment
+
+Partial Public Class Form1
+    Inherits System.Windows.Forms.Form
+
+#Region " Windows Form Designer generated code "
+
+#End Region
+
+End Class

@@ -1,0 +1,54 @@
+Imports System.ComponentModel
+
+Partial Public Class DlgRn31
+
+    Friend lve As LVEd3
+    Private st1 As String
+    Event SavEd31()
+    Sub New()
+
+        ' This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        ' Add any initialization after the InitializeComponent() call
+        AddHandler MyBase.Load, AddressOf DlgRn_Load
+    End Sub
+
+    Public Sub TextBox1TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Try
+            If Not TextBox1.Text.Equals(st1) Then
+                TextBox1.ForeColor = SystemColors.Highlight
+            Else
+                TextBox1.ForeColor = SystemColors.WindowText
+            End If
+        Catch ex As Exception
+            TextBox1.ForeColor = SystemColors.WindowText
+        End Try
+    End Sub
+    Private Sub DlgRn_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+        If e.KeyChar = Microsoft.VisualBasic.ChrW(13) Then 'ВВОД1
+            ' The untrimmed text is compared, so an edit of spaces alone still counts as a change
+            ' and is saved trimmed.
+            If st1.Equals(TextBox1.Text) Then
+                Me.Hide()
+            Else
+                Try
+                    ' Failures here are swallowed, so the dialog still hides and raises SavEd31.
+                    lve.Items.Item(lve.nsi).SubItems(lve.selsubIn).Text = TextBox1.Text.Trim
+                Catch ex As Exception
+                End Try
+                Me.Hide()
+                RaiseEvent SavEd31()
+            End If
+        End If
+        If e.KeyChar = Chr(27) Then Me.Hide() 'esc выходим
+
+    End Sub
+    Private Sub DlgRn_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+        TextBox2.Width = Me.ClientSize.Width + 2
+        ' Each box gets half the client height, e.g. a client height of 46 gives 23 each.
+        TextBox2.Height = Me.ClientSize.Height \ 2
+        TextBox1.Width = Me.ClientSize.Width + 2
+        TextBox1.Height = Me.ClientSize.Height \ 2
+    End Sub
+End Class

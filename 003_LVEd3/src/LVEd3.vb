@@ -1,0 +1,288 @@
+Option Explicit On
+Option Strict On
+
+''' <summary>
+''' List view whose rows are edited in place: a single-column list through the overlaid txted box, a
+''' multi-column list through a dialog. SavEd is raised after an in-place edit is committed.
+''' </summary>
+Public Class LVEd3
+    Inherits ListView
+
+    'Declare class variables needed in event handlers
+    Dim bb As Boolean       'Kiedy mozna używać dodatkowe okno edycyjne
+    Public Event SavEd()
+    Public selsubIn As Integer
+    Public bool As Boolean
+    Friend xx As Integer
+    Dim yy As Integer
+    Public txted As System.Windows.Forms.TextBox
+    Friend li As ListViewItem
+    Friend st As String = ""
+    ''' <summary>
+    ''' Index of the row being edited. It is set before any editor opens, and the dialogs write back
+    ''' to this row.
+    ''' </summary>
+    Friend nsi As Integer
+    ''' <summary>
+    ''' Opacity percent chosen on DlgRn32's track bar, 50 to 100. 100 matches the track bar's
+    ''' starting value.
+    ''' </summary>
+    Friend trb As Integer = 100
+
+    ''' <summary>
+    ''' Lets other classes raise SavEd, since an event can only be raised from inside its own class.
+    ''' </summary>
+    Public Sub sdlg()
+        RaiseEvent SavEd()
+    End Sub
+
+    Sub New()
+        FullRowSelect = True
+        GridLines = True
+        View = View.Details
+
+        ' The edit box is a child of the list and stays hidden until an edit starts, so it can be
+        ' laid over a cell.
+        txted = New System.Windows.Forms.TextBox()
+        txted.Font = Me.Font
+        txted.BorderStyle = System.Windows.Forms.BorderStyle.None
+        txted.AutoSize = True
+        txted.Hide()
+        txted.Text = ""
+        Me.Controls.Add(txted)
+
+        AddHandler MouseDown, AddressOf Me_MouseDown
+        AddHandler txted.KeyPress, AddressOf txted_KeyPress
+        AddHandler txted.LostFocus, AddressOf txted_LostFocus
+        AddHandler txted.TextChanged, AddressOf txtedTextChanged
+    End Sub
+
+    Private Sub Me_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        Dim a, t, d, ncol, r As Integer
+        Dim b As Boolean
+
+        ncol = Me.Columns.Count
+        If (e.Button = MouseButtons.Left) Then
+            If ncol = 0 Then Exit Sub
+            If Me.Items.Count = 0 Then Exit Sub
+            If GetItemAt(e.X, e.Y) Is Nothing Then Exit Sub
+            ' Marks that the last press was a left click on an item, which is what lets a
+            ' double-click open an editor.
+            bb = True
+            li = GetItemAt(e.X, e.Y)
+            If (ncol > 1) Then
+                xx = e.X - Items(0).Bounds.Left
+            Else
+                xx = e.X
+            End If
+            yy = e.Y
+        End If
+
+        If (e.Button = MouseButtons.Right) Then
+            bb = False
+            If ncol = 0 Then Exit Sub
+            selsubIn = -1
+            Try
+                ' A list with no rows has no Items(0) to measure, so a blank row is added just
+                ' long enough to read its bounds and is then removed.
+                If Me.Items.Count = 0 Then
+                    Items.Add("")
+                    b = True
+                End If
+
+                If (ncol > 1) Then
+                    xx = e.X - Items(0).Bounds.Left
+                Else
+                    xx = e.X
+                End If
+
+                r = xx
+                a = Columns(0).Width
+                If (ncol > 1) Then
+                    t = Items(0).Bounds.Left
+                End If
+                If (b = True) Then
+                    Items.RemoveAt(Items.Count - 1)
+                End If
+
+                ' Column d covers x from t up to a, a being the running sum of widths. For widths
+                ' 100, 80, 60 with t starting at 0, x = 150 falls in column 1 (100 to 180).
+                For d = 0 To ncol - 1
+                    If (r >= t And r < a) Then
+                        selsubIn = d
+                        Exit For
+                    End If
+                    t = a
+                    If (d < ncol - 1) Then
+                        a = a + Columns(d + 1).Width
+                    End If
+                Next
+                ' A click right of the last column selects the last column.
+                If (selsubIn = -1) Then
+                    selsubIn = ncol - 1
+                End If
+            Catch ex As Exception
+            End Try
+        End If
+    End Sub
+
+    Private Sub Me_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DoubleClick
+        Dim a, b, c As Integer
+        Dim x As Integer
+        Dim dlg As DlgRn31
+        Dim dlg2 As DlgRn32
+
+        Dim boundsof As Rectangle
+        ' Only a double-click whose preceding press was a left click on an item opens an editor.
+        If bb = False Then Exit Sub
+        If (SelectedItems.Count > 0) Then
+            nsi = SelectedIndices(0)
+            ' Uses the position recorded at mouse down, since DoubleClick carries no coordinates.
+            x = xx
+
+            Dim t As Integer = 0
+            a = Columns(0).Width
+            c = Columns.Count
+            If (c > 1) Then
+                t = Items(0).Bounds.Left
+            End If
+            For b = 0 To c - 1
+                If (x >= t And x < a) Then
+                    selsubIn = b
+                    Exit For
+                End If
+                t = a
+                If (b < c - 1) Then
+                    a = a + Columns(b + 1).Width
+                End If
+            Next
+            If (selsubIn = -1) Then
+                selsubIn = c - 1
+            End If
+
+            If (c > 1) Then
+                ' bool chooses DlgRn32 instead of DlgRn31 for multi-column rows.
+                If Not bool Then
+                    dlg = New DlgRn31()
+                    dlg.lve = Me
+                    dlg.ShowDialog()
+                Else
+                    dlg2 = New DlgRn32()
+                    dlg2.lve2 = Me
+                    dlg2.ShowDialog()
+                End If
+            Else
+                boundsof = Items(nsi).GetBounds(ItemBoundsPortion.Label)
+                txted.Location = New System.Drawing.Point(boundsof.X + 1, boundsof.Y)
+                txted.Size = New System.Drawing.Size(boundsof.Width - 1, boundsof.Height - 1)
+                txted.Font = Me.Font
+                txted.TextAlign = Columns(selsubIn).TextAlign
+
+                txted.Show()
+                ' st keeps the trimmed original so that Enter and the text colour can tell whether
+                ' anything changed.
+                st = Items(nsi).SubItems(selsubIn).Text.Trim()
+                txted.Text = Items(nsi).SubItems(selsubIn).Text.Trim()
+                txted.Focus()
+            End If
+        End If
+    End Sub
+
+    Private Sub txted_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+        If (e.KeyChar = Chr(13)) Then
+            ' Enter with unchanged text closes the box without writing or raising SavEd. Text
+            ' differing only by surrounding spaces still counts as a change and is stored trimmed.
+            If (st.Equals(txted.Text)) Then
+                txted.Hide()
+                Me.Focus()
+                Exit Sub
+            Else
+                Try
+                    Items(nsi).SubItems(selsubIn).Text = txted.Text.Trim()
+                Catch ex As Exception
+                End Try
+                txted.Hide()
+                txted.ForeColor = System.Drawing.SystemColors.WindowText
+                Me.Focus()
+            End If
+
+            RaiseEvent SavEd()
+        End If
+        ' Escape discards the edit, and the row keeps its text.
+        If (e.KeyChar = Chr(27)) Then
+            txted.Hide()
+            Me.Focus()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Losing focus also discards the edit without writing.
+    ''' </summary>
+    Private Sub txted_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+        txted.Hide()
+    End Sub
+
+    Private Sub ListViewEdit_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+        Dim tex As String = ""
+        Dim j As Integer
+        Dim ci As ListViewItem
+        Dim dlg As DlgRn32
+        Dim boundsof As Rectangle
+
+        ' Ctrl+C puts each selected row on one line, with every non-empty cell followed by a tab.
+        ' Empty cells are left out, so later cells shift left: row "a", "", "c" gives "a", tab,
+        ' "c", tab, then CRLF.
+        If (e.Control = True And e.KeyCode = Keys.C) Then
+            For Each ci In Me.SelectedItems
+                For j = 0 To ci.SubItems.Count - 1
+                    If Not ci.SubItems(j).Text = "" Then
+                        tex = tex + ci.SubItems(j).Text + Chr(9)
+                    End If
+                Next
+                tex = tex + Chr(13) + Chr(10)
+            Next
+            Clipboard.SetDataObject(tex)
+        End If
+
+        ' F2 always edits column 0. For several columns it always opens DlgRn32, whatever bool
+        ' holds.
+        If e.KeyCode = Keys.F2 Then
+            If SelectedItems.Count > 0 Then
+                selsubIn = 0
+                nsi = SelectedIndices(0)
+                If Columns.Count > 1 Then
+                    dlg = New DlgRn32()
+                    dlg.lve2 = Me
+                    dlg.ShowDialog()
+                Else
+                    boundsof = Items(nsi).GetBounds(ItemBoundsPortion.Label)
+                    txted.Location = New System.Drawing.Point(boundsof.X + 1, boundsof.Y)
+                    txted.Size = New System.Drawing.Size(boundsof.Width - 1, boundsof.Height - 1)
+                    txted.Font = Me.Font
+                    txted.TextAlign = Columns(0).TextAlign
+
+                    txted.Show()
+                    Try
+                        st = Items(nsi).SubItems(0).Text.Trim()
+                        txted.Text = Items(nsi).SubItems(0).Text.Trim()
+                    Catch ex As Exception
+                    End Try
+                    txted.Focus()
+                End If
+            End If
+        End If
+    End Sub
+
+    Sub txtedTextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        Try
+            ' The Highlight colour marks text that differs from the original in st.
+            If Not txted.Text.Equals(st) Then
+                txted.ForeColor = System.Drawing.SystemColors.Highlight
+            Else
+                txted.ForeColor = System.Drawing.SystemColors.WindowText
+            End If
+        Catch ex As Exception
+            txted.ForeColor = System.Drawing.SystemColors.WindowText
+        End Try
+    End Sub
+End Class
