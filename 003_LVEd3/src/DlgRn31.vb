@@ -44,6 +44,28 @@ Partial Public Class DlgRn31
         If e.KeyChar = Chr(27) Then Me.Hide() 'esc выходим
 
     End Sub
+    ''' <summary>
+    ''' Opens on the edited cell: TextBox2 keeps the original text for comparison and TextBox1
+    ''' takes the edit. The dialog lies over the row, from the left edge of the edited column.
+    ''' </summary>
+    Private Sub DlgRn_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim x, i As Integer
+        st1 = lve.Items(lve.nsi).SubItems(lve.selsubIn).Text
+        TextBox2.Text = st1
+        TextBox1.Text = st1
+        AddHandler TextBox1.TextChanged, AddressOf TextBox1TextChanged
+        Me.KeyPreview = True
+        AddHandler Me.KeyPress, AddressOf DlgRn_KeyPress
+        AddHandler SavEd31, AddressOf lve.sdlg
+        For i = 0 To lve.selsubIn - 1
+            x += lve.Columns(i).Width
+        Next
+        Dim r As Rectangle = lve.Items(lve.nsi).Bounds
+        Me.Location = lve.PointToScreen(New Point(r.Left + x, r.Top))
+        Me.Width = Math.Max(Me.Width, lve.Columns(lve.selsubIn).Width)
+        TextBox1.SelectAll()
+        Me.ActiveControl = TextBox1
+    End Sub
     Private Sub DlgRn_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         TextBox2.Width = Me.ClientSize.Width + 2
         ' Each box gets half the client height, e.g. a client height of 46 gives 23 each.

@@ -46,6 +46,40 @@ Partial Public Class DlgRn32
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Builds one pair of boxes per column of the row: ttm1(i) shows the cell read-only, ttm2(i)
+    ''' takes its edit. The dialog lies over the row and starts at the opacity kept in lve2.trb.
+    ''' </summary>
+    Private Sub DlgRn_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim i As Integer
+        lcc = lve2.Columns.Count
+        ReDim ttm1(lcc - 1), ttm2(lcc - 1), ss(lcc - 1)
+        For i = 0 To lcc - 1
+            ss(i) = lve2.Items(lve2.nsi).SubItems(i).Text
+            ttm1(i) = New System.Windows.Forms.TextBox()
+            ttm1(i).ReadOnly = True
+            ttm1(i).TabStop = False
+            ttm1(i).Text = ss(i)
+            ttm1(i).SetBounds(0, i * 44, ClientSize.Width, 20)
+            ttm2(i) = New System.Windows.Forms.TextBox()
+            ttm2(i).Name = "ttm2" & i.ToString()
+            ttm2(i).Text = ss(i)
+            ttm2(i).SetBounds(0, i * 44 + 20, ClientSize.Width, 20)
+            ttm1(i).Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
+            ttm2(i).Anchor = ttm1(i).Anchor
+            AddHandler ttm2(i).TextChanged, AddressOf ttm2TextChanged
+            Controls.Add(ttm1(i))
+            Controls.Add(ttm2(i))
+        Next
+        AddHandler SavEd32, AddressOf lve2.sdlg
+        ClientSize = New System.Drawing.Size(ClientSize.Width, lcc * 44 + 30)
+        TrackBar1.Value = lve2.trb
+        Opacity = lve2.trb / 100.0R
+        Location = lve2.PointToScreen(New System.Drawing.Point(0, lve2.Items(lve2.nsi).Bounds.Top))
+        iii = Math.Max(0, Math.Min(lve2.selsubIn, lcc - 1))
+        If lcc > 0 Then ActiveControl = ttm2(iii)
+    End Sub
+
     Private Sub OK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim i, k As Integer
         k = 0
