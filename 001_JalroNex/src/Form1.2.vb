@@ -29,15 +29,15 @@ Partial Public Class Form1
     ''' These start as empty strings, not Nothing, so string members can be called on them
     ''' before they are set.
     ''' </summary>
-    Dim sDlg1 As String = ""
-    Dim sD1 As String = ""
+    Friend sDlg1 As String = ""
+    Friend sD1 As String = ""
     Dim sD2 As String = ""
 
     ''' <summary>
     ''' These start as zero-length arrays, not Nothing, so Length and For Each give zero items
     ''' before anything fills them, instead of throwing.
     ''' </summary>
-    Dim ch() As ColumnHeader = {}
+    Friend ch() As ColumnHeader = {}
     Dim ch2() As Single = {}
     Dim mas() As String = {}
 

@@ -10,6 +10,7 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     Private d As Boolean
+    Private c As Boolean
 
 
 #Region " Ïðîâåðêà ðåãèñòðàöèè ïðîãðàììû "

@@ -499,8 +499,10 @@ Partial Public Class Form1 : Inherits System.Windows.Forms.Form
     Private nkf As Integer
     Private bsf, bnssf2, bnssf3, brsf As Boolean
     Friend bnsf, bnssf As Boolean
-    Friend sch3 As String
-    Friend sch4 As String
+    ''' <summary>
+    ''' The Open dialog's last filter index, kept between calls; 0 until the first open.
+    ''' </summary>
+    Private l As Integer
     Dim baed As Boolean
     Dim bq55, bsel As Boolean
     Private bfv As Boolean
