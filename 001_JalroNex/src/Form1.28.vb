@@ -718,7 +718,11 @@ Partial Public Class Form1
             End If
         ElseIf Cmb4.Items.IndexOf(sfnd) <> 0 Then
             ' Если слово уже набрано, то ставим его на первую позицию:
+            ' Removing the selected item can clear Cmb4.Text and, through Cmb4_TextChanged, sfnd,
+            ' so the term is kept in sf and put back.
+            Dim sf As String = sfnd
             Cmb4.Items.Remove(sfnd)
+            sfnd = sf
             Cmb4.Items.Insert(0, sfnd)
             ' bnsf stays True while the text of both boxes is set, so handlers that test it ignore
             ' these changes.

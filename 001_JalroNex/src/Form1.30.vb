@@ -167,6 +167,9 @@ Partial Public Class Form1
                 End If
             End If
         End If
+        ' Find selects the match on Windows but only returns it on Mono. The callers go on from
+        ' the selection, so the match is selected here.
+        If msk >= 0 Then RTB1.Select(msk, sText.Length)
         Return msk
     End Function
     ''' <summary>
@@ -182,7 +185,7 @@ Partial Public Class Form1
                     If sEnd > sStart Or sEnd = -1 Then
                         Dim fsdb As Int32 = RTB1.Find(sText, sStart, sEnd, RichTextBoxFinds.Reverse + _
                                                           RichTextBoxFinds.None)
-                        If fsdb >= 0 Then Return fsdb
+                        If fsdb >= 0 Then msk = fsdb
                     End If
                 End If
             End If
@@ -192,7 +195,7 @@ Partial Public Class Form1
                     If sEnd > sStart Or sEnd = -1 Then
                         Dim fsdbw As Int32 = RTB1.Find(sText, sStart, sEnd, _
                                                       RichTextBoxFinds.Reverse + RichTextBoxFinds.MatchCase)
-                        If fsdbw >= 0 Then Return fsdbw
+                        If fsdbw >= 0 Then msk = fsdbw
                     End If
                 End If
             End If
@@ -202,7 +205,7 @@ Partial Public Class Form1
                     If sEnd > sStart Or sEnd = -1 Then
                         Dim fsdbc As Int32 = RTB1.Find(sText, sStart, sEnd, _
                                                       RichTextBoxFinds.Reverse + RichTextBoxFinds.WholeWord)
-                        If fsdbc >= 0 Then Return fsdbc
+                        If fsdbc >= 0 Then msk = fsdbc
                     End If
                 End If
             End If
@@ -213,11 +216,12 @@ Partial Public Class Form1
                         Dim fsdbcw As Int32 = RTB1.Find(sText, sStart, sEnd, _
                                                         RichTextBoxFinds.Reverse + RichTextBoxFinds.WholeWord + _
                                                         RichTextBoxFinds.MatchCase)
-                        If fsdbcw >= 0 Then Return fsdbcw
+                        If fsdbcw >= 0 Then msk = fsdbcw
                     End If
                 End If
             End If
         End If
+        If msk >= 0 Then RTB1.Select(msk, sText.Length)
         Return msk
     End Function
     ''' <summary>
@@ -265,6 +269,9 @@ Partial Public Class Form1
                 End If
             End If
         End If
+        ' Find selects the match on Windows but only returns it on Mono. The callers go on from
+        ' the selection, so the match is selected here.
+        If msk >= 0 Then RTB2.Select(msk, sText.Length)
         Return msk
     End Function
     ''' <summary>
@@ -278,7 +285,7 @@ Partial Public Class Form1
                     If sEnd > sStart Or sEnd = -1 Then
                         Dim fsdb As Int32 = RTB2.Find(sText, sStart, sEnd, RichTextBoxFinds.Reverse + _
                                                           RichTextBoxFinds.None)
-                        If fsdb >= 0 Then Return fsdb
+                        If fsdb >= 0 Then msk = fsdb
                     End If
                 End If
             End If
@@ -288,7 +295,7 @@ Partial Public Class Form1
                     If sEnd > sStart Or sEnd = -1 Then
                         Dim fsdbw As Int32 = RTB2.Find(sText, sStart, sEnd, _
                                                       RichTextBoxFinds.Reverse + RichTextBoxFinds.MatchCase)
-                        If fsdbw >= 0 Then Return fsdbw
+                        If fsdbw >= 0 Then msk = fsdbw
                     End If
                 End If
             End If
@@ -298,7 +305,7 @@ Partial Public Class Form1
                     If sEnd > sStart Or sEnd = -1 Then
                         Dim fsdbc As Int32 = RTB2.Find(sText, sStart, sEnd, _
                                                       RichTextBoxFinds.Reverse + RichTextBoxFinds.WholeWord)
-                        If fsdbc >= 0 Then Return fsdbc
+                        If fsdbc >= 0 Then msk = fsdbc
                     End If
                 End If
             End If
@@ -309,11 +316,12 @@ Partial Public Class Form1
                         Dim fsdbcw As Int32 = RTB2.Find(sText, sStart, sEnd, _
                                                         RichTextBoxFinds.Reverse + RichTextBoxFinds.WholeWord + _
                                                         RichTextBoxFinds.MatchCase)
-                        If fsdbcw >= 0 Then Return fsdbcw
+                        If fsdbcw >= 0 Then msk = fsdbcw
                     End If
                 End If
             End If
         End If
+        If msk >= 0 Then RTB2.Select(msk, sText.Length)
         Return msk
     End Function
 #End Region 'Subs Fuctions
@@ -642,9 +650,9 @@ Partial Public Class Form1
     ''' <summary>
     ''' Shared by all three lists. The first leave after a hint is shown only clears bbtt and keeps
     ''' the hint. A later leave hides it, disposes both Graphics objects and resets i2tt so the item
-    ''' is measured again.
+    ''' is measured again. The hint panel pntt's own leave comes here too.
     ''' </summary>
-    Private Sub LVE1_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles LVE31.MouseLeave, LVE2.MouseLeave, LVE1.MouseLeave
+    Private Sub LVE1_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles LVE31.MouseLeave, LVE2.MouseLeave, LVE1.MouseLeave, pntt.MouseLeave
         If bbtt = False Then
             If pntt IsNot Nothing Then
                 If gtt IsNot Nothing Then gtt.Dispose()

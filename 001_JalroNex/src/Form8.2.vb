@@ -121,6 +121,7 @@ Partial Public Class Form8 : Inherits System.Windows.Forms.Form
                             ct1 = ct1 + (lR - lF)
                         End If
                         nF += 1
+                        x += lF - 1
 
                     End If
 
@@ -144,7 +145,8 @@ Partial Public Class Form8 : Inherits System.Windows.Forms.Form
                     StatusBarPanel1.Text = " It Replaced - " & nF & "   " & Mid(Date.Now.Subtract(t1).ToString(), 1, 12)
                     Exit Sub
                 End If
-                ' The next search starts one character after the start of this hit.
+                ' The next search starts after a replaced hit, or one character after the start
+                ' of a rejected one.
                 x += 1
             Loop
 
@@ -200,6 +202,7 @@ Partial Public Class Form8 : Inherits System.Windows.Forms.Form
                             ct1 = ct1 + (lR - lF)
                         End If
                         nF += 1
+                        x += lF - 1
 
                     End If
 
@@ -303,7 +306,7 @@ Partial Public Class Form8 : Inherits System.Windows.Forms.Form
                     StatusBarPanel1.Text = " It Replaced - " & nF & "   " & Mid(Date.Now.Subtract(t1).ToString(), 1, 12)
                     Exit Sub
                 End If
-                x += 1
+                x += lF
             Loop
 
         ElseIf b81 Then
@@ -359,7 +362,7 @@ Partial Public Class Form8 : Inherits System.Windows.Forms.Form
                     StatusBarPanel1.Text = " It Replaced - " & nF & "   " & Mid(Date.Now.Subtract(t1).ToString(), 1, 12)
                     Exit Sub
                 End If
-                x += 1
+                x += lF
             Loop
 
         End If
@@ -456,6 +459,7 @@ Partial Public Class Form8 : Inherits System.Windows.Forms.Form
                         ct1 = ct1 + (lR - lF)
                     End If
                     nF += 1
+                    u += lF - 1
                 End If
 
                 sBefore = ""
@@ -585,7 +589,7 @@ Partial Public Class Form8 : Inherits System.Windows.Forms.Form
                 StatusBarPanel1.Text = " It Replaced - " & nF & "   " & Mid(Date.Now.Subtract(t1).ToString(), 1, 12)
                 Exit Sub
             End If
-            x += 1
+            x += ctK
         Loop
     End Sub
 
@@ -666,6 +670,9 @@ Partial Public Class Form8 : Inherits System.Windows.Forms.Form
                     ' ctK must follow the edited length, or the test for a character after the hit
                     ' would use the old length.
                     ctK = s.Length
+                    ' The search goes on after the inserted text, so a replacement that holds the
+                    ' search word is not replaced again.
+                    x += nDif - 1
                 End If
 
                 sBefore = ""
@@ -787,7 +794,7 @@ Partial Public Class Form8 : Inherits System.Windows.Forms.Form
                 StatusBarPanel1.Text = " It Replaced - " & nF & "   " & Mid(Date.Now.Subtract(t1).ToString(), 1, 12)
                 Exit Sub
             End If
-            x += 1
+            x += lF
         Loop
 
     End Sub

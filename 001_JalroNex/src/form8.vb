@@ -14,7 +14,7 @@ Partial Public Class Form8
     ''' CheckBox9 Indeterminate leaves CheckBox10 unchanged. That is the state CheckBox10's handler
     ''' sets, so the two handlers do not push back on each other.
     ''' </summary>
-    Private Sub CheckBox9_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub CheckBox9_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox9.CheckedChanged
 
         If CheckBox9.CheckState = CheckState.Checked Then
             CheckBox10.CheckState = CheckState.Checked
@@ -24,7 +24,7 @@ Partial Public Class Form8
 
     End Sub
 
-    Private Sub CheckBox10_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub CheckBox10_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox10.CheckedChanged
 
         If CheckBox10.CheckState = CheckState.Checked Then
             If CheckBox9.CheckState = CheckState.Unchecked Then
@@ -44,7 +44,7 @@ Partial Public Class Form8
     ''' RadioButton4–6 are kept mutually exclusive here. RadioButton1–3 are enabled only while one
     ''' of them is checked.
     ''' </summary>
-    Private Sub RadioButton4_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub RadioButton4_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButton4.CheckedChanged
 
         If RadioButton4.Checked = True Then
             ' Checked is also True for Indeterminate, so a CheckBox5 already set by RadioButton5
@@ -77,7 +77,7 @@ Partial Public Class Form8
 
     End Sub
 
-    Private Sub RadioButton5_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub RadioButton5_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButton5.CheckedChanged
 
         If RadioButton5.Checked = True Then
             If CheckBox5.Checked = False Then
@@ -122,7 +122,7 @@ Partial Public Class Form8
 
     End Sub
 
-    Private Sub RadioButton6_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub RadioButton6_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButton6.CheckedChanged
 
         If RadioButton6.Checked = True Then
             If CheckBox5.Checked = False Then
@@ -161,7 +161,7 @@ Partial Public Class Form8
     ''' <summary>
     ''' GroupBox3 is disabled while RadioButton7 is checked.
     ''' </summary>
-    Private Sub RadioButton7_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub RadioButton7_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButton7.CheckedChanged
 
         If RadioButton7.Checked = True Then
             GroupBox3.Enabled = False
@@ -175,7 +175,8 @@ Partial Public Class Form8
     ''' Shared handler for CheckBox2–4, told apart by sender. It keeps the bb flags and the ",
     ''' Case", ", Whole", ", Back" suffixes in frm8 in step with the boxes.
     ''' </summary>
-    Private Sub CheckBox2_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub CheckBox2_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) _
+        Handles CheckBox2.CheckedChanged, CheckBox3.CheckedChanged, CheckBox4.CheckedChanged
 
         Dim i As CheckBox = CType(sender, CheckBox)
 
@@ -215,7 +216,7 @@ Partial Public Class Form8
     ''' Replace All. The same guards apply as in Button2: a search text that is non-empty and
     ''' differs from the replacement, an active editor, and non-empty text in that editor.
     ''' </summary>
-    Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
 
         If ComboBox1.Text = "" Then
             Return
@@ -317,7 +318,7 @@ Partial Public Class Form8
 
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button2.Click
 
         If ComboBox1.Text = "" Then
             Return
@@ -385,7 +386,7 @@ Partial Public Class Form8
     ''' Find All. Any of CheckBox5 or RadioButton4–6 selects the FnA variants with five visible
     ''' columns; otherwise the Fn variants run with only columns 4 and 5 shown.
     ''' </summary>
-    Private Sub Button3_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button3.Click
 
         '____________________________________________________________________________
 
@@ -599,7 +600,7 @@ Partial Public Class Form8
     ''' Find Next. CheckBox4 ("Back") picks the backward or forward search, and brtbx2 picks RTB2 or
     ''' RTB1. An empty document does nothing.
     ''' </summary>
-    Private Sub Button4_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button4_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button4.Click
 
         ' While any Find All option is set, a click only clears those options and returns without
         ' searching.
@@ -795,6 +796,7 @@ Partial Public Class Form8
                             DocLen = DocLen + (l5 - l6)
                         End If
                         nF = nF + 1
+                        star += l6 - 1
 
                     End If
                     ' Cleared after every hit so that a neighbour read for one match is not tested
@@ -827,7 +829,8 @@ Partial Public Class Form8
                     Return
                 End If
 
-                ' The next search starts one past the start of this match, not past its end.
+                ' The next search starts past the end of a replaced match, or one past the start
+                ' of a rejected one, so an overlapping hit is not edited a second time.
                 star += 1
 
             Loop
@@ -915,6 +918,7 @@ Partial Public Class Form8
                             DocLen = DocLen + (l5 - l6)
                         End If
                         nF = nF + 1
+                        star += l6 - 1
 
                     End If
                     er = ""
@@ -1067,7 +1071,7 @@ Partial Public Class Form8
                     Return
                 End If
                 '_______________________
-                star += 1
+                star += l5
 
             Loop
             '════════════════════════════════════════════════════════════
@@ -1164,7 +1168,7 @@ Partial Public Class Form8
                     Return
                 End If
 
-                star += 1
+                star += l5
 
             Loop
 
