@@ -13,7 +13,7 @@ Partial Public Class Form1
 
     Inherits System.Windows.Forms.Form
 
-    Private Sub zgrpar()
+    Friend Sub zgrpar()
 
         Dim iii As Integer
 
@@ -860,7 +860,8 @@ Partial Public Class Form1
         MItc7 = MIt133.CloneMenu
 
 
-        ' All seven clones share MItc1_Click, so that handler has to tell them apart by sender.
+        ' A clone also runs its original's Click handlers, so MItc1_Click, which all seven share,
+        ' is empty.
         AddHandler MItc1.Click, AddressOf MItc1_Click
 
         AddHandler MItc2.Click, AddressOf MItc1_Click

@@ -370,7 +370,7 @@ Partial Public Class Form1 : Inherits System.Windows.Forms.Form
     ''' declared below.
     ''' </summary>
     Private fm3 As Form3
-    Private fm6 As Form6
+    Friend fm6 As Form6
     Private fm14 As Form14
     ''' <summary>
     ''' Keeping a handler in a field lets the same delegate be attached with AddHandler and later

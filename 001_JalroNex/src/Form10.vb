@@ -1,0 +1,14 @@
+Public Class Form10
+    Inherits System.Windows.Forms.Form
+
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        'Add any initialization after the InitializeComponent() call
+
+    End Sub
+
+End Class
