@@ -38,7 +38,7 @@ Partial Public Class Form1
 				If zapnew <> "" Then
 					kl = zapnew
 				Else
-					kl = zapNewDefault
+					kl = zapNw
 				End If
 				' Pads the new name with lc-1 separators so every extra column starts empty, e.g.
 				' lc=3 gives "name" plus two Chr(127), three fields.
@@ -76,7 +76,7 @@ Partial Public Class Form1
 				If zapnew <> "" Then
 					kl = zapnew
 				Else
-					kl = zapNewDefault
+					kl = zapNw
 				End If
 				For w = 0 To lc - 2
 					kl &= Chr(127)
@@ -96,7 +96,7 @@ Partial Public Class Form1
 				If zapnew <> "" Then
 					n(Vhod.Module1.il3.Count) = zapnew
 				Else
-					n(Vhod.Module1.il3.Count) = zapNewDefault
+					n(Vhod.Module1.il3.Count) = zapNw
 				End If
 				s(Vhod.Module1.il3.Count) = o22.ToString & Chr(127) & o44.ToString & Chr(127) & o55.ToString & Chr(127) & dan & Chr(127) & dan
 				' With no extra columns the whole name is the key, so names and packed data can be
@@ -119,11 +119,11 @@ Partial Public Class Form1
 				If zapnew <> "" Then
 					Vhod.Module1.il3.Add(New imin(zapnew, o22, o44, o55, dan, dan))
 				Else
-					Vhod.Module1.il3.Add(New imin(zapNewDefault, o22, o44, o55, dan, dan))
+					Vhod.Module1.il3.Add(New imin(zapNw, o22, o44, o55, dan, dan))
 				End If
 			End If
 		End If
-		' Cleared so the next insert uses zapNewDefault unless zapnew is set again.
+		' Cleared so the next insert uses zapNw unless zapnew is set again.
 		zapnew = ""
 	End Sub
 	Private Sub SavEd1() Handles LVE1.SavEd
