@@ -517,7 +517,7 @@ Partial Public Class Form1
                         Else
                             Me.MIt94.Enabled = False
                         End If
-                        If Me.RTB1.TextLength > 0 Then
+                        If Me.RTB2.TextLength > 0 Then
                             Me.MIt95.Enabled = True
                         Else
                             Me.MIt95.Enabled = False
@@ -581,7 +581,7 @@ Partial Public Class Form1
                         Else
                             Me.MIt94.Enabled = False
                         End If
-                        If Me.RTB1.TextLength > 0 Then
+                        If Me.RTB2.TextLength > 0 Then
                             Me.MIt95.Enabled = True
                         Else
                             Me.MIt95.Enabled = False
@@ -601,7 +601,7 @@ Partial Public Class Form1
                         Else
                             Me.MIt94.Enabled = False
                         End If
-                        If Me.RTB1.TextLength > 0 Then
+                        If Me.RTB2.TextLength > 0 Then
                             Me.MIt95.Enabled = True
                         Else
                             Me.MIt95.Enabled = False
@@ -717,7 +717,7 @@ Partial Public Class Form1
 #Region " Î ïðîãðàììå "
 
 
-    Private Sub MIt142_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MIt142_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MIt142.Click
 
 
         Me.MIt142.Checked = Not Me.MIt142.Checked
