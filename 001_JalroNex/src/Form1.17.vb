@@ -34,7 +34,7 @@ Partial Public Class Form1
         End If
     End Function
 
-    Private Sub MIt8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MIt8.Click
+    Private Sub MIt8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MIt8.Click, MIt76.Click
         Application.DoEvents()
         SaveFile1()
     End Sub
