@@ -19,21 +19,25 @@ Friend Module UI
         Raise(target, "KeyPress", New KeyPressEventArgs(c))
     End Sub
 
-    ''' <summary>Runs answer on the first open form of type T once it has been shown.</summary>
-    Friend Sub Answer(Of T As Form)(ByVal answer As Action(Of T))
+    ''' <summary>
+    ''' Runs reply on the first shown form of type T (and of the type name given, if one is).
+    ''' The timer is returned so that a caller whose dialog may not come can stop it.
+    ''' </summary>
+    Friend Function Answer(Of T As Form)(ByVal reply As Action(Of T), Optional ByVal typeName As String = Nothing) As Timer
         Dim tm As New Timer With {.Interval = 50}
         AddHandler tm.Tick, Sub()
                                 For Each f As Form In Application.OpenForms
-                                    If TypeOf f Is T AndAlso f.Visible Then
+                                    If TypeOf f Is T AndAlso f.Visible AndAlso (typeName Is Nothing OrElse f.GetType().Name = typeName) Then
                                         tm.Stop()
                                         tm.Dispose()
-                                        answer(DirectCast(f, T))
+                                        reply(DirectCast(f, T))
                                         Exit Sub
                                     End If
                                 Next
                             End Sub
         tm.Start()
-    End Sub
+        Return tm
+    End Function
 
     ''' <summary>A shown form holding the control, so that items have bounds and handles.</summary>
     Friend Function Host(ByVal c As Control) As Form
