@@ -30,7 +30,7 @@ Partial Public Class Form1
                 ' the current match, and the search goes on after it. Case is ignored when
                 ' CheckBox2 is unchecked.
                 If RTB1.SelectionLength >= Len(sfnd) Then
-                    If String.Compare(fm8.ComboBox1.Text, RTB1.SelectedText, Not fm8.CheckBox2.Checked) <> 0 Then
+                    If String.Compare(sfnd, RTB1.SelectedText, Not fm8.CheckBox2.Checked) <> 0 Then
                         nsf = RTB1.SelectionStart
                         ' In range mode nssf holds the end of the selection, not a start point.
                         nssf = nsf + RTB1.SelectionLength
@@ -134,7 +134,7 @@ restart_pofw21:
                 bnssf = True
                 If RTB2.SelectionLength > 0 Then
                     If RTB2.SelectionLength >= Len(sfnd) Then
-                        If String.Compare(fm8.ComboBox1.Text, RTB2.SelectedText, Not fm8.CheckBox2.Checked) <> 0 Then
+                        If String.Compare(sfnd, RTB2.SelectedText, Not fm8.CheckBox2.Checked) <> 0 Then
                             nsf = RTB2.SelectionStart
                             nssf = nsf + RTB2.SelectionLength
                             bsf = True
