@@ -1,0 +1,358 @@
+Imports JalroNex
+
+''' <summary>
+''' Editing in the editors: the Edit, Insert, Format and View items, the toolbars TBr1, TBr2 and
+''' TBr6, the font and zoom boxes and the dialogs Go to line (Form5) and Strings operations (Form6).
+''' </summary>
+Public Class EditingTests
+    ''' <summary>A new main window with text in editor 1, which has the focus.</summary>
+    Private Shared Function With1(ByVal text As String) As Form1
+        Dim f = Main1()
+        FocusOn(f.RTB1)
+        f.RTB1.Text = text
+        Return f
+    End Function
+
+    ''' <summary>A toolbar click: the toolbar flips a toggle button before it raises ButtonClick.</summary>
+    Private Shared Sub Click(ByVal tb As ToolBar, ByVal b As ToolBarButton)
+        If b.Style = ToolBarButtonStyle.ToggleButton Then b.Pushed = Not b.Pushed
+        Raise(tb, "ButtonClick", New ToolBarButtonClickEventArgs(b))
+    End Sub
+
+    ''' <summary>
+    ''' Go to line with n typed. Windows gives the focus back to editor 1 when the dialog closes,
+    ''' Mono does not, so the reply does.
+    ''' </summary>
+    Private Shared Function GoTo1(ByVal f As Form1, ByVal n As String) As String
+        Dim shown As String = Nothing
+        Answer(Of Form5)(Sub(d)
+                             shown = d.Label1.Text & " " & d.TextBox1.Text
+                             d.TextBox1.Text = n
+                             d.Button1.PerformClick()
+                             f.RTB1.Focus()
+                         End Sub)
+        f.MItr48ToLine.PerformClick()
+        Return shown
+    End Function
+
+    Private Shared Function F1Says(ByVal f As Form1) As String
+        Dim seen As New List(Of String)
+        Said("OK", seen)
+        Raise(f.RTB1, "KeyDown", New KeyEventArgs(Keys.F1))
+        Return seen.Single()
+    End Function
+
+    <Fact>
+    Public Sub UndoAndRedoFromTheToolbar()
+        Dim f = With1("")
+        f.RTB1.SelectedText = "one"
+        Assert.True(f.TBB13.Enabled)
+        Click(f.TBr1, f.TBB13)
+        Assert.Equal("", f.RTB1.Text)
+        Assert.False(f.TBB13.Enabled)
+        Click(f.TBr1, f.TBB14)
+        Assert.Equal("one", f.RTB1.Text)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub CutCopyAndPasteFromTheToolbar()
+        Dim f = With1("hello world")
+        f.RTB1.Select(6, 5)
+        Click(f.TBr1, f.TBB10)
+        Assert.Equal("world", Clipboard.GetText())
+        Assert.True(f.TBB11.Enabled)
+        f.RTB1.Select(0, 6)
+        Click(f.TBr1, f.TBB9)
+        Assert.Equal("world", f.RTB1.Text)
+        Assert.Equal("hello ", Clipboard.GetText())
+        f.RTB1.Select(5, 0)
+        Click(f.TBr1, f.TBB11)
+        ' Mono pastes the RTF that Cut put on the clipboard, with its closing paragraph mark.
+        Assert.Equal("worldhello ", f.RTB1.Text.TrimEnd(ChrW(10)))
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub GoToLinePutsTheCaretAtTheLinesStart()
+        Dim f = With1("l1" & vbLf & "l2" & vbLf & "l3" & vbLf & "l4")
+        f.RTB1.Select(0, 0)
+        Assert.Equal("Line number (1 - 4) 1", GoTo1(f, "3"))
+        Assert.Equal(6, f.RTB1.SelectionStart)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub F1ShowsTheCharacterAtTheCaret()
+        Dim f = With1("AB")
+        f.RTB1.Select(1, 0)
+        Dim s As String = F1Says(f)
+        Assert.StartsWith("JalroNex: Symbol - B" & vbCrLf & vbCrLf & "Code - 66" & vbCrLf & vbCrLf & "Position - 1" & vbCrLf & vbCrLf & "Line - 0" & vbCrLf & vbCrLf & "Coordinates - {", s)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub DateAndTimeIsInsertedInBoldAtTheCaret()
+        Dim f = With1("x")
+        f.RTB1.Select(1, 0)
+        Dim before As Date = Now.AddSeconds(-1)
+        f.MIt32.PerformClick()
+        Dim t As String = f.RTB1.Text.Substring(1)
+        Assert.InRange(Date.Parse(t), before.AddSeconds(-1), Now)
+        Assert.Equal(f.RTB1.TextLength, f.RTB1.SelectionStart)
+        f.RTB1.Select(1, t.Length)
+        Assert.True(f.RTB1.SelectionFont.Bold)
+        f.RTB1.Select(0, 1)
+        Assert.False(f.RTB1.SelectionFont.Bold)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub FontDialogAndSizeBoxSetTheSelectionsFont()
+        Dim f = With1("abc def")
+        f.RTB1.Select(0, 3)
+        Answer(Of Form)(Sub(d)
+                            Dim dlg As Object = MonoField(d, "owner")
+                            DirectCast(MonoField(dlg, "underlinedCheckBox"), CheckBox).Checked = True
+                            DirectCast(MonoField(dlg, "okButton"), Button).PerformClick()
+                        End Sub, "DialogForm")
+        f.MIt35.PerformClick()
+        Assert.True(f.RTB1.SelectionFont.Underline)
+        f.RTB1.Select(4, 3)
+        Assert.False(f.RTB1.SelectionFont.Underline)
+        f.Cmb3.Text = "20"
+        Raise(f.Cmb3, "KeyDown", New KeyEventArgs(Keys.Return))
+        Assert.Equal(20.0F, f.RTB1.SelectionFont.Size)
+        Assert.True(f.RTB1.ContainsFocus)
+        f.RTB1.Select(0, 3)
+        Assert.NotEqual(20.0F, f.RTB1.SelectionFont.Size)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub RegisterChangesTheCaseOfTheSelection()
+        Dim f = With1("abc DEF gHi")
+        f.RTB1.Select(4, 7)
+        f.MenuItem1.PerformClick()
+        Assert.Equal("abc def ghi", f.RTB1.Text)
+        Assert.Equal("def ghi", f.RTB1.SelectedText)
+        f.MenuItem2.PerformClick()
+        Assert.Equal("abc DEF GHI", f.RTB1.Text)
+        f.MenuItem3.PerformClick()
+        Assert.Equal("abc Def Ghi", f.RTB1.Text)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub AlignmentFromTheMenuAndTheToolbar()
+        Dim f = With1("abc")
+        f.MIt54.PerformClick()
+        Assert.Equal(HorizontalAlignment.Center, f.RTB1.SelectionAlignment)
+        Assert.True(f.TBB27.Pushed)
+        Click(f.TBr2, f.TBB28)
+        Assert.Equal(HorizontalAlignment.Right, f.RTB1.SelectionAlignment)
+        Assert.Equal({False, False, True}, {f.TBB26.Pushed, f.TBB27.Pushed, f.TBB28.Pushed})
+        Click(f.TBr2, f.TBB26)
+        Assert.Equal(HorizontalAlignment.Left, f.RTB1.SelectionAlignment)
+        Assert.Equal({True, False, False}, {f.TBB26.Pushed, f.TBB27.Pushed, f.TBB28.Pushed})
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub MarkersAreToggledByMenuAndToolbarAlike()
+        ' Mono keeps no SelectionBullet: only the menu's check and the button are asserted.
+        Dim f = With1("abc")
+        f.MIt37.PerformClick()
+        Assert.True(f.MIt37.Checked)
+        Assert.True(f.TBB33.Pushed)
+        Click(f.TBr2, f.TBB33)
+        Assert.False(f.MIt37.Checked)
+        Assert.False(f.TBB33.Pushed)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub ColourFromTheDropDownIsKeptForTheButton()
+        Dim f = With1("abc def")
+        f.RTB1.Select(0, 3)
+        Dim red = f.TBB24.DropDownMenu.MenuItems.OfType(Of MenuItemColor).First(Function(m) m.Color.ToArgb() = Color.FromArgb(255, 0, 0).ToArgb())
+        red.PerformClick()
+        Assert.Equal(Color.FromArgb(255, 0, 0).ToArgb(), f.RTB1.SelectionColor.ToArgb())
+        f.RTB1.Select(4, 3)
+        Assert.NotEqual(Color.FromArgb(255, 0, 0).ToArgb(), f.RTB1.SelectionColor.ToArgb())
+        Click(f.TBr2, f.TBB24)
+        Assert.Equal(Color.FromArgb(255, 0, 0).ToArgb(), f.RTB1.SelectionColor.ToArgb())
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub ZoomTypedInTheScaleBox()
+        Dim f = With1("abc")
+        f.Cmb5.Text = "200"
+        Key(f.Cmb5, ChrW(13))
+        Assert.Equal(2.0F, f.RTB1.ZoomFactor)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub WrapWordsSwitchesBothEditorsAndKeepsTheText()
+        Dim f = With1("a long line")
+        Dim w As Boolean = f.RTB1.WordWrap
+        f.MIt44.PerformClick()
+        Assert.Equal(Not w, f.MIt44.Checked)
+        Assert.Equal(Not w, f.RTB1.WordWrap)
+        Assert.Equal(Not w, f.RTB2.WordWrap)
+        ' Mono adds a paragraph mark when the RTF is put back.
+        Assert.Equal("a long line", f.RTB1.Text.TrimEnd(ChrW(10)))
+        f.MIt44.PerformClick()
+        Assert.Equal(w, f.RTB1.WordWrap)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub StringsOperationsCopyTheMatchesOfAPattern()
+        Dim f = With1("a cat" & vbLf & "a cut and a dog")
+        f.RTB1.SelectAll()
+        f.MIt70.PerformClick()
+        Assert.NotNull(f.fm6)
+        ' Windows deactivates the main window, editor 1 focused, as Form6 takes the focus; Mono
+        ' without a window manager does not, so the test does.
+        FocusOn(f.RTB1)
+        Raise(f, "Deactivate", EventArgs.Empty)
+        f.fm6.TextBox1.Text = "C?T"
+        f.fm6.Button1.PerformClick()
+        Assert.Equal("cat" & vbCrLf & "cut" & vbCrLf, Clipboard.GetText())
+        f.fm6.Button2.PerformClick()
+        Assert.Null(f.fm6)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub FormattingToolbarSetsTheFontStyles()
+        Dim f = With1("abc def")
+        f.RTB1.Select(0, 3)
+        For Each b As ToolBarButton In {f.TBB19, f.TBB20, f.TBB21, f.TBB22}
+            Click(f.TBr2, b)
+        Next
+        Assert.Equal(FontStyle.Bold Or FontStyle.Italic Or FontStyle.Underline Or FontStyle.Strikeout, f.RTB1.SelectionFont.Style)
+        Click(f.TBr2, f.TBB19)
+        Assert.Equal(FontStyle.Italic Or FontStyle.Underline Or FontStyle.Strikeout, f.RTB1.SelectionFont.Style)
+        f.RTB1.Select(4, 3)
+        Assert.Equal(FontStyle.Regular, f.RTB1.SelectionFont.Style)
+        Assert.False(f.TBB20.Pushed)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub DocumentInClipboardCopiesAllOfEditor1()
+        Dim f = With1("whole doc")
+        f.RTB1.Select(0, 1)
+        Click(f.TBr6, f.TBB80)
+        Assert.Equal("whole doc", Clipboard.GetText())
+        Assert.False(Clipboard.ContainsData(DataFormats.Rtf))
+        ' An RTF document (Format > Choice Rtf / Txt) goes as RTF too.
+        f.MIt51.PerformClick()
+        Click(f.TBr6, f.TBB80)
+        Assert.True(Clipboard.ContainsData(DataFormats.Rtf))
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub Clean1EditorEmptiesEditor1()
+        Dim f = With1("text")
+        f.RTB2.Text = "kept"
+        Click(f.TBr6, f.TBB59)
+        Assert.Equal("", f.RTB1.Text)
+        Assert.Equal("kept", f.RTB2.Text)
+        Quit(f)
+    End Sub
+
+    ' Rules the editing jobs rest on.
+
+    <Fact>
+    Public Sub PasteWithNoEditorFocusedGoesToEditor1()
+        Dim f = With1("")
+        Clipboard.SetText("X")
+        f.LVE1.Focus()
+        Application.DoEvents()
+        ' Into an empty editor 1 without a question.
+        f.MItr39Paste.PerformClick()
+        Assert.Equal("X", f.RTB1.Text)
+        f.RTB1.Text = "abc"
+        f.RTB1.Select(0, 0)
+        Dim seen As New List(Of String)
+        Said("Cancel", seen)
+        f.MItr39Paste.PerformClick()
+        Assert.Equal("abc", f.RTB1.Text)
+        Said("No", seen)
+        f.MItr39Paste.PerformClick()
+        Assert.Equal("abcX", f.RTB1.Text)
+        Said("Yes", seen)
+        f.RTB1.Select(0, 1)
+        f.MItr39Paste.PerformClick()
+        Assert.Equal("XbcX", f.RTB1.Text)
+        Assert.Equal(3, seen.Count)
+        Assert.All(seen, Sub(s) Assert.StartsWith("Paste in 1: Document not empty:", s))
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub GoToLineClampsAndIgnoresWhatIsNoNumber()
+        Dim f = With1("l1" & vbLf & "l2" & vbLf & "l3")
+        f.RTB1.Select(4, 0)
+        Assert.Equal("Line number (1 - 3) 2", GoTo1(f, "9"))
+        Assert.Equal(6, f.RTB1.SelectionStart)
+        GoTo1(f, "x")
+        Assert.Equal(6, f.RTB1.SelectionStart)
+        GoTo1(f, "1")
+        Assert.Equal(0, f.RTB1.SelectionStart)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub ZoomRefusesWhatIsNoNumberAndClampsTo400()
+        Dim f = With1("abc")
+        f.Cmb5.Text = "1000"
+        Key(f.Cmb5, ChrW(13))
+        Assert.Equal(4.0F, f.RTB1.ZoomFactor)
+        Assert.Equal("400", f.Cmb5.Text)
+        Dim seen As New List(Of String)
+        Said("OK", seen)
+        f.Cmb5.Text = "big"
+        Key(f.Cmb5, ChrW(13))
+        Assert.Equal({"JalroNex: Must be a number"}, seen)
+        Assert.Equal(4.0F, f.RTB1.ZoomFactor)
+        Assert.Equal("400", f.Cmb5.Text)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub F1CountsTheSelectedCharacters()
+        Dim f = With1("abcd")
+        f.RTB1.Select(0, 3)
+        Assert.Matches("^JalroNex: Symbols - +3$", F1Says(f))
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub OnlyEditsTypedIntoEditor1MarkTheArchivesDocumentEdited()
+        Dim f = Main1()
+        AddRec(f, f.MIt9, "Vol")
+        AddRec(f, f.MIt26, "Ch")
+        AddRec(f, f.MIt27, "Letter")
+        Assert.False(f.TBB81.Enabled)
+        ' Editor 2 is not kept in the archive.
+        FocusOn(f.RTB2)
+        f.RTB2.SelectedText = "two"
+        Assert.False(f.TBB81.Enabled)
+        FocusOn(f.RTB1)
+        f.RTB1.SelectedText = "typed"
+        Assert.True(f.TBB81.Enabled)
+        Assert.True(f.TBB78.Enabled)
+        ' Load again puts the stored text back, and that is no edit.
+        Click(f.TBr6, f.TBB78)
+        Assert.Equal("", f.RTB1.Text)
+        Assert.False(f.TBB81.Enabled)
+        Quit(f)
+    End Sub
+End Class
