@@ -1,0 +1,251 @@
+Imports System.Reflection
+Imports JalroNex
+
+''' <summary>The view: the panes of the archive, the two editors, the toolbars, full screen and the block.</summary>
+Public Class ViewTests
+    Implements IDisposable
+
+    ''' <summary>What the message boxes answered by Box said, in turn.</summary>
+    Private ReadOnly said As New List(Of String)
+    Private ReadOnly waiting As New List(Of Timer)
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each t As Timer In waiting
+            t.Dispose()
+        Next
+    End Sub
+
+    ''' <summary>Answers the next message box with the button of this text, noting what it said.</summary>
+    Private Sub Box(ByVal button As String)
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                For Each m As Form In Application.OpenForms
+                                    If Not m.Visible OrElse m.GetType().Name <> "MessageBoxForm" Then Continue For
+                                    For Each c As Control In m.Controls
+                                        If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = button Then
+                                            tm.Stop()
+                                            said.Add(CStr(m.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(m)))
+                                            DirectCast(c, Button).PerformClick()
+                                            Exit Sub
+                                        End If
+                                    Next
+                                Next
+                            End Sub
+        waiting.Add(tm)
+        tm.Start()
+    End Sub
+
+    ''' <summary>A click on a toolbar button: a toggle button changes its state first, as the toolbar does.</summary>
+    Private Shared Sub Press(ByVal tb As ToolBar, ByVal b As ToolBarButton)
+        If b.Style = ToolBarButtonStyle.ToggleButton Then b.Pushed = Not b.Pushed
+        Raise(tb, "ButtonClick", New ToolBarButtonClickEventArgs(b))
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
+    ''' A right-click over c opens the context menu: Mono's Show keeps its own loop, which stops the
+    ''' test, so the source control is set as Show sets it and Popup is raised.
+    ''' </summary>
+    Private Shared Sub Popup(ByVal cm As ContextMenu, ByVal c As Control)
+        GetType(ContextMenu).GetField("src_control", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(cm, c)
+        Raise(cm, "Popup", EventArgs.Empty)
+    End Sub
+
+    <Fact>
+    Public Sub ListThreeGoesOverTheEditorsAndBackToTheLeft()
+        Dim f = Main1()
+        Assert.Same(f.Pn25, f.LVE31.Parent)
+        f.MIt56.PerformClick()
+        Assert.Same(f.Pn22, f.LVE31.Parent)
+        Assert.Same(f.Pn23, f.Pn27.Parent)
+        Assert.False(f.MIt56.Checked)
+        Press(f.TBr3, f.TBB37)
+        Assert.Same(f.Pn25, f.LVE31.Parent)
+        Assert.Same(f.Pn26, f.Pn27.Parent)
+        Assert.True(f.MIt56.Checked)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub ArchiveItemsAndTBr3HideAndShowTheLists()
+        Dim f = Main1()
+        Dim quarter As Integer = f.Pn16.Width \ 4
+        Press(f.TBr3, f.TBB39)
+        Assert.Equal(0, f.Pn17.Width)
+        f.MIt84.PerformClick()
+        Assert.Equal(quarter, f.Pn17.Width)
+        Assert.Equal(quarter \ 2, f.Pn19.Width)
+        Press(f.TBr3, f.TBB40)
+        Assert.Equal(0, f.Pn19.Width)
+        f.MIt85.PerformClick()
+        Assert.Equal(quarter \ 2, f.Pn19.Width)
+        f.MIt86.PerformClick()
+        Assert.Equal(quarter - 3, f.Pn19.Width)
+        Press(f.TBr3, f.TBB41)
+        Assert.Equal(quarter \ 2, f.Pn19.Width)
+        f.MIt89.PerformClick()
+        Assert.Equal(0, f.Pn25.Width)
+        Press(f.TBr3, f.TBB44)
+        Assert.Equal(f.Pn18.Width \ 4, f.Pn25.Width)
+        f.MIt90.PerformClick()
+        Assert.Equal(f.Pn18.Width - 3, f.Pn25.Width)
+        Press(f.TBr3, f.TBB45)
+        Assert.Equal(f.Pn18.Width \ 4, f.Pn25.Width)
+        f.MIt88.PerformClick()
+        Assert.Equal(f.Pn16.Width - 3, f.Pn17.Width)
+        Press(f.TBr3, f.TBB43)
+        Assert.Equal(quarter, f.Pn17.Width)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub SeparateOnGorizAndVertPlaceEditorTwo()
+        Dim f = Main1()
+        f.MIt92.PerformClick()
+        Assert.Same(f.Pn29, f.RTB2.Parent)
+        Assert.True(f.Pn29.Height > 0)
+        Assert.True(f.TBB64.Pushed)
+        Press(f.TBr7, f.TBB63)
+        Assert.Same(f.Pn32, f.RTB2.Parent)
+        Assert.True(f.Pn32.Width > 0)
+        Assert.Equal(0, f.Pn29.Height)
+        Assert.False(f.MIt92.Checked)
+        Assert.True(f.MIt93.Checked)
+        f.MIt93.PerformClick()
+        Assert.Equal(0, f.Pn32.Width)
+        Assert.False(f.TBB63.Pushed)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub EditorTwoTakesTheSelectionGivesItBackAndIsCleaned()
+        Dim f = Main1()
+        f.MIt93.PerformClick()
+        f.RTB1.Text = "alpha beta"
+        f.RTB1.Focus()
+        f.RTB1.Select(6, 4)
+        Raise(f.MIt6, "Popup", EventArgs.Empty)
+        Assert.True(f.MIt94.Enabled)
+        f.MIt94.PerformClick()
+        f.RTB1.Select(0, 5)
+        Press(f.TBr7, f.TBB66)
+        ' Mono's RichTextBox ends pasted RTF with a paragraph mark.
+        Assert.Equal("beta" & vbLf & "alpha", f.RTB2.Text.TrimEnd(ChrW(10)))
+        f.MIt121.PerformClick()
+        Assert.Equal(f.RTB2.Text, f.RTB1.Text)
+        Press(f.TBr7, f.TBB67)
+        Assert.Equal("", f.RTB2.Text)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub PanelsOfInstrumentsAndTheirClonesToggleAToolbarOnce()
+        Dim f = Main1()
+        Dim h As Integer = f.Pn2.Height
+        f.MIt115.PerformClick()
+        Assert.False(f.Pn35.Visible)
+        Assert.False(f.MIt115.Checked)
+        Assert.Equal(h - 26, f.Pn2.Height)
+        Assert.Equal(0, f.Pn37.Top)
+        Popup(f.CntMn3, f.Pn2)
+        Assert.Equal(7, f.CntMn3.MenuItems.Count)
+        Assert.False(f.CntMn3.MenuItems(0).Checked)
+        f.CntMn3.MenuItems(0).PerformClick()
+        Assert.True(f.Pn35.Visible)
+        Assert.True(f.MIt115.Checked)
+        Assert.Equal(h, f.Pn2.Height)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub FullScreenDropsTheBorderAndComesBack()
+        Dim f = Main1()
+        f.MIt118.PerformClick()
+        ' Without a window manager the X server keeps the window's size, so only the border is seen.
+        Assert.Equal(FormBorderStyle.None, f.FormBorderStyle)
+        Assert.True(f.Visible)
+        f.MIt118.PerformClick()
+        Assert.Equal(FormBorderStyle.Sizable, f.FormBorderStyle)
+        Assert.True(f.Visible)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub BlockWithoutPasswordGreysTheMenusUntilClickedAgain()
+        Dim f = Main1()
+        Box("Cancel")
+        f.MIt119.PerformClick()
+        Assert.True(f.MIt2.Enabled)
+        Box("No")
+        f.MIt119.PerformClick()
+        Assert.True(f.MIt119.Checked)
+        Assert.False(f.MIt2.Enabled)
+        Assert.False(f.MIt113.Enabled)
+        Assert.True(f.RTB1.ReadOnly)
+        Assert.False(f.Pn2.Enabled)
+        f.MIt119.PerformClick()
+        Assert.False(f.MIt119.Checked)
+        Assert.True(f.MIt2.Enabled)
+        Assert.False(f.RTB1.ReadOnly)
+        Assert.Equal({"Protection with password or no ?", "Protection with password or no ?"}, said)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub BlockWithPasswordLiftsOnlyForTheRightOne()
+        Dim f = Main1()
+        Box("Yes")
+        waiting.Add(Answer(Of Form2)(Sub(d)
+                                         Box("OK")
+                                         d.Button1.PerformClick()
+                                         d.TextBox1.Text = "pw"
+                                         d.Button1.PerformClick()
+                                     End Sub))
+        f.MIt119.PerformClick()
+        Assert.False(f.MIt2.Enabled)
+        waiting.Add(Answer(Of Form2)(Sub(d)
+                                         Box("OK")
+                                         d.TextBox1.Text = "wrong"
+                                         d.Button1.PerformClick()
+                                         d.Button2.PerformClick()
+                                     End Sub))
+        f.MIt119.PerformClick()
+        Assert.False(f.MIt2.Enabled)
+        Assert.True(f.RTB1.ReadOnly)
+        waiting.Add(Answer(Of Form2)(Sub(d)
+                                         d.TextBox1.Text = "pw"
+                                         d.Button1.PerformClick()
+                                     End Sub))
+        f.MIt119.PerformClick()
+        Assert.True(f.MIt2.Enabled)
+        Assert.False(f.RTB1.ReadOnly)
+        Assert.Equal({"Protection with password or no ?", "Enter the password", "Wrong password"}, said)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub HiddenPanesAndEditorTwoKeepTheirSharesOnResize()
+        Dim f = Main1()
+        f.MIt85.PerformClick()
+        f.MIt89.PerformClick()
+        f.MIt92.PerformClick()
+        f.Size = New Size(f.Width + 200, f.Height + 120)
+        Application.DoEvents()
+        Assert.Equal(0, f.Pn19.Width)
+        Assert.Equal(0, f.Pn25.Width)
+        Assert.Equal(CInt(f.Pn28.Height / 2), f.Pn29.Height)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub HidingAToolbarThatSharesItsRowKeepsTheStrip()
+        Dim f = Main1()
+        Dim h As Integer = f.Pn2.Height
+        Dim top As Integer = f.Pn47.Top
+        f.MIt130.PerformClick()
+        Assert.False(f.Pn41.Visible)
+        Assert.Equal(h, f.Pn2.Height)
+        Assert.Equal(top, f.Pn47.Top)
+        Quit(f)
+    End Sub
+End Class
