@@ -5,51 +5,20 @@ Imports JalroNex.Vhod
 
 ''' <summary>The archive: records at levels 1 to 3, their texts, and the .dnc file.</summary>
 Public Class ArchiveTests
-    Implements IDisposable
+    Inherits TestBase
 
-    ''' <summary>What the message boxes answered by Box said, in turn.</summary>
-    Private ReadOnly said As New List(Of String)
-    ''' <summary>Timers of answers still waiting: stopped at the end, so none answers a later test.</summary>
-    Private ReadOnly waiting As New List(Of Timer)
     Private ReadOnly tmp As String = Path.Combine(Path.GetTempPath(), "ArchiveTests" & Guid.NewGuid().ToString("N"))
 
     Public Sub New()
         Directory.CreateDirectory(tmp)
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each t As Timer In waiting
-            t.Dispose()
-        Next
+    Public Overrides Sub Dispose()
+        MyBase.Dispose()
         Directory.Delete(tmp, True)
     End Sub
 
 #Region " Helpers "
-
-    ''' <summary>Answers the next message box that has a button with this text, noting its text.</summary>
-    Private Sub Box(ByVal button As String)
-        Dim tm As New Timer With {.Interval = 50}
-        AddHandler tm.Tick, Sub()
-                                For Each m As Form In Application.OpenForms
-                                    If Not m.Visible OrElse m.GetType().Name <> "MessageBoxForm" Then Continue For
-                                    For Each c As Control In m.Controls
-                                        If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = button Then
-                                            tm.Stop()
-                                            said.Add(CStr(m.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(m)))
-                                            DirectCast(c, Button).PerformClick()
-                                            Exit Sub
-                                        End If
-                                    Next
-                                Next
-                            End Sub
-        waiting.Add(tm)
-        tm.Start()
-    End Sub
-
-    ''' <summary>Answer of UI, kept so that a dialog that never came leaves no timer behind.</summary>
-    Private Sub Dlg(Of T As Form)(ByVal reply As Action(Of T), Optional ByVal typeName As String = Nothing)
-        waiting.Add(Answer(Of T)(reply, typeName))
-    End Sub
 
     ''' <summary>Answers Mono's file dialog: the path as the file name, then Save.</summary>
     Private Sub SaveAs(ByVal pth As String)
@@ -58,15 +27,6 @@ Public Class ArchiveTests
                          cs.OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = pth
                          cs.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick()
                      End Sub, "DialogForm")
-    End Sub
-
-    Private Sub AddRecord(ByVal f As Form1, ByVal item As MenuItem, ByVal name As String)
-        Dlg(Of Form3)(Sub(d)
-                          d.ComboBox1.Text = name
-                          d.Button1.PerformClick()
-                      End Sub)
-        item.PerformClick()
-        Application.DoEvents()
     End Sub
 
     ''' <summary>Form3 with "S" and its numbers ticked: names stem + first .. last.</summary>
@@ -121,18 +81,6 @@ Public Class ArchiveTests
         Next
         Application.DoEvents()
     End Sub
-
-    ''' <summary>
-    ''' A main window on the settings left by the last one: started on an archive as Main does for
-    ''' a file argument ending in DNC (Api1 sets sDlg1 before the window loads).
-    ''' </summary>
-    Private Shared Function Start(Optional ByVal dnc As String = "") As Form1
-        Dim f As New Form1
-        f.sDlg1 = dnc
-        f.Show()
-        Application.DoEvents()
-        Return f
-    End Function
 
     ''' <summary>A document of list 3 edited in DlgRn32 (F2): its cells in column order.</summary>
     Private Sub EditRow(ByVal f As Form1, ByVal doc As String, ParamArray cells As String())
@@ -441,7 +389,7 @@ Public Class ArchiveTests
         f.MIt12.PerformClick()
         Assert.False(f.MIt12.Enabled)
         Quit(f)
-        Dim g = Start(dnc)
+        Dim g = Restart(dnc)
         Assert.Equal("Archive - " & dnc, g.Text)
         Assert.Equal("Shelves", g.ClHd1.Text)
         Assert.Equal({"Dokuments", "Note1", "Note2"}, g.LVE31.Columns.Cast(Of ColumnHeader).Select(Function(c) c.Text).ToArray())
@@ -505,8 +453,7 @@ Public Class ArchiveTests
         AddRecord(f, f.MIt27, "Letter")
         EditRow(f, "Letter", "Letter", "to Ann")
         ' A right click on list 3: the menu knows the list it was opened on, then pops up.
-        GetType(ContextMenu).GetField("src_control", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f.CntMn3, f.LVE31)
-        Raise(f.CntMn3, "Popup", EventArgs.Empty)
+        Popup(f.CntMn3, f.LVE31)
         Assert.Equal({"List in buffer", "Properties", "Name of headline"}, f.CntMn3.MenuItems.Cast(Of MenuItem).Select(Function(m) m.Text).ToArray())
         f.CntMn3.MenuItems(0).PerformClick()
         Assert.Equal("Letter" & vbTab & "to Ann" & vbTab & vbCrLf & "Vol" & vbTab & vbCrLf, Clipboard.GetText())
@@ -637,7 +584,7 @@ Public Class ArchiveTests
         Dim cut As String = Path.Combine(tmp, "cut.dnc")
         Dim other As String = Path.Combine(tmp, "other.dnc")
         Box("OK")
-        Dim f = Start(Path.Combine(tmp, "none.dnc"))
+        Dim f = Restart(Path.Combine(tmp, "none.dnc"))
         Assert.Equal("Such File is Not found!", said(0))
         Assert.Empty(Rows(f.LVE1))
         AddRecord(f, f.MIt9, "Vol")
@@ -648,7 +595,7 @@ Public Class ArchiveTests
         File.WriteAllBytes(cut, b.Take(b.Length - 8).ToArray())
         File.WriteAllText(other, ChrW(5) & "Notes")
         File.WriteAllLines(Path.Combine(Application.StartupPath, "dat0", "hist.txt"), {cut, other})
-        f = Start(good)
+        f = Restart(good)
         AddRecord(f, f.MIt9, "New")
         For Each item As MenuItem In f.MIt22.MenuItems.Cast(Of MenuItem).Where(Function(m) Not m.Text.EndsWith(good)).ToArray()
             Box("No")

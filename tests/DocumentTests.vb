@@ -1,33 +1,11 @@
 Imports System.IO
-Imports System.Reflection
 Imports JalroNex
 
 ''' <summary>
-''' What the document and editing tests share: Mono's own dialogs answered from a timer (its
-''' message box's text and its file dialog's boxes are private fields of Mono's classes), a fresh
-''' folder of files, and the focus of an editor.
+''' What the document and editing tests share: Mono's file dialog answered from a timer (its boxes
+''' are private fields of Mono's classes), a fresh folder of files, and the focus of an editor.
 ''' </summary>
 Friend Module DocUI
-    Friend Function MonoField(ByVal o As Object, ByVal name As String) As Object
-        Dim t As Type = o.GetType()
-        While t IsNot Nothing
-            Dim fi As FieldInfo = t.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
-            If fi IsNot Nothing Then Return fi.GetValue(o)
-            t = t.BaseType
-        End While
-        Return Nothing
-    End Function
-
-    ''' <summary>Answers the next message box with a button, adding "title: text" to seen.</summary>
-    Friend Function Said(ByVal button As String, ByVal seen As List(Of String)) As Timer
-        Return Answer(Of Form)(Sub(m)
-                                   seen.Add(m.Text & ": " & CStr(MonoField(m, "msgbox_text")))
-                                   For Each c As Control In m.Controls
-                                       If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = button Then DirectCast(c, Button).PerformClick() : Exit Sub
-                                   Next
-                               End Sub, "MessageBoxForm")
-    End Function
-
     ''' <summary>Answers the next file dialog with a path and, if given, the filter at index type.</summary>
     Friend Sub FileTo(ByVal path As String, Optional ByVal type As Integer = -1)
         Answer(Of Form)(Sub(d)
@@ -57,16 +35,6 @@ Friend Module DocUI
         Application.DoEvents()
     End Sub
 
-    ''' <summary>Archive > Add 1, 2 or 3 with a name typed in its dialog.</summary>
-    Friend Sub AddRec(ByVal f As Form1, ByVal item As MenuItem, ByVal name As String)
-        Answer(Of Form3)(Sub(d)
-                             d.ComboBox1.Text = name
-                             d.Button1.PerformClick()
-                         End Sub)
-        item.PerformClick()
-        Application.DoEvents()
-    End Sub
-
     Friend Function HistTxt() As String()
         Return File.ReadAllLines(Path.Combine(Application.StartupPath, "dat0", "hist.txt"))
     End Function
@@ -80,10 +48,7 @@ Public Class DocumentTests
     Private Shared Function StartOn(ByVal doc As String, ParamArray history As String()) As Form1
         Quit(Main1())
         If history.Length > 0 Then File.WriteAllLines(Path.Combine(Application.StartupPath, "dat0", "hist.txt"), history)
-        Dim f As New Form1 With {.sD1 = doc}
-        f.Show()
-        Application.DoEvents()
-        Return f
+        Return Restart(doc:=doc)
     End Function
 
     Private Shared Function Dragged(ByVal file As String) As DragEventArgs
@@ -167,9 +132,7 @@ Public Class DocumentTests
         Assert.Equal({p(4), p(3), p(2), p(1)}, HistTxt())
         Quit(f)
         ' The next start lists them under File > Last files.
-        f = New Form1
-        f.Show()
-        Application.DoEvents()
+        f = Restart()
         Assert.Equal({"&1 " & p(4), "&2 " & p(3), "&3 " & p(2), "&4 " & p(1)}, f.MIt22.MenuItems.Cast(Of MenuItem).Select(Function(m) m.Text).ToArray())
         f.MIt22.MenuItems(2).PerformClick()
         Assert.Equal("c", f.RTB1.Text)
@@ -222,12 +185,12 @@ Public Class DocumentTests
         Dim f = Main1()
         f.RTB1.Text = "mine"
         Dim seen As New List(Of String)
-        Said("No", seen)
+        AnswerBox("No", seen, titled:=True)
         f.LdF(a)
         Assert.Equal({" Loading the document: Change document ?"}, seen)
         Assert.Equal("mine", f.RTB1.Text)
         Assert.False(File.Exists(Path.Combine(Application.StartupPath, "dat0", "hist.txt")))
-        Said("Yes", seen)
+        AnswerBox("Yes", seen, titled:=True)
         f.LdF(a)
         Assert.Equal("new", f.RTB1.Text)
         Assert.Equal({a}, HistTxt())
@@ -238,10 +201,10 @@ Public Class DocumentTests
     Public Sub MissingFilesAreReported()
         Dim gone As String = Path.Combine(DocFolder(), "gone.txt")
         Dim seen As New List(Of String)
-        Said("OK", seen)
+        AnswerBox("OK", seen, titled:=True)
         Dim f = StartOn(gone, gone)
         Assert.Equal("", f.RTB1.Text)
-        Said("OK", seen)
+        AnswerBox("OK", seen, titled:=True)
         f.MIt22.MenuItems(0).PerformClick()
         Assert.Equal({": Such File is Not found!", ": File is not found " & gone}, seen)
         Quit(f)
@@ -260,7 +223,7 @@ Public Class DocumentTests
         Raise(f.RTB1, "DragEnter", e)
         Assert.Equal(DragDropEffects.Copy, e.Effect)
         ' With an archive open the dropped file is an edit of it: the title stays the archive's.
-        AddRec(f, f.MIt9, "Vol")
+        AddRecord(f, f.MIt9, "Vol")
         Dim title As String = f.Text
         Raise(f.RTB1, "DragDrop", Dragged(a))
         Assert.Equal("dropped", f.RTB1.Text)

@@ -13,12 +13,6 @@ Public Class EditingTests
         Return f
     End Function
 
-    ''' <summary>A toolbar click: the toolbar flips a toggle button before it raises ButtonClick.</summary>
-    Private Shared Sub Click(ByVal tb As ToolBar, ByVal b As ToolBarButton)
-        If b.Style = ToolBarButtonStyle.ToggleButton Then b.Pushed = Not b.Pushed
-        Raise(tb, "ButtonClick", New ToolBarButtonClickEventArgs(b))
-    End Sub
-
     ''' <summary>
     ''' Go to line with n typed. Windows gives the focus back to editor 1 when the dialog closes,
     ''' Mono does not, so the reply does.
@@ -37,7 +31,7 @@ Public Class EditingTests
 
     Private Shared Function F1Says(ByVal f As Form1) As String
         Dim seen As New List(Of String)
-        Said("OK", seen)
+        AnswerBox("OK", seen, titled:=True)
         Raise(f.RTB1, "KeyDown", New KeyEventArgs(Keys.F1))
         Return seen.Single()
     End Function
@@ -281,13 +275,13 @@ Public Class EditingTests
         f.RTB1.Text = "abc"
         f.RTB1.Select(0, 0)
         Dim seen As New List(Of String)
-        Said("Cancel", seen)
+        AnswerBox("Cancel", seen, titled:=True)
         f.MItr39Paste.PerformClick()
         Assert.Equal("abc", f.RTB1.Text)
-        Said("No", seen)
+        AnswerBox("No", seen, titled:=True)
         f.MItr39Paste.PerformClick()
         Assert.Equal("abcX", f.RTB1.Text)
-        Said("Yes", seen)
+        AnswerBox("Yes", seen, titled:=True)
         f.RTB1.Select(0, 1)
         f.MItr39Paste.PerformClick()
         Assert.Equal("XbcX", f.RTB1.Text)
@@ -317,7 +311,7 @@ Public Class EditingTests
         Assert.Equal(4.0F, f.RTB1.ZoomFactor)
         Assert.Equal("400", f.Cmb5.Text)
         Dim seen As New List(Of String)
-        Said("OK", seen)
+        AnswerBox("OK", seen, titled:=True)
         f.Cmb5.Text = "big"
         Key(f.Cmb5, ChrW(13))
         Assert.Equal({"JalroNex: Must be a number"}, seen)
@@ -337,9 +331,9 @@ Public Class EditingTests
     <Fact>
     Public Sub OnlyEditsTypedIntoEditor1MarkTheArchivesDocumentEdited()
         Dim f = Main1()
-        AddRec(f, f.MIt9, "Vol")
-        AddRec(f, f.MIt26, "Ch")
-        AddRec(f, f.MIt27, "Letter")
+        AddRecord(f, f.MIt9, "Vol")
+        AddRecord(f, f.MIt26, "Ch")
+        AddRecord(f, f.MIt27, "Letter")
         Assert.False(f.TBB81.Enabled)
         ' Editor 2 is not kept in the archive.
         FocusOn(f.RTB2)

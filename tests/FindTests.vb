@@ -6,7 +6,7 @@ Imports JalroNex
 ''' none, 1 Match case, 2 Whole word, 3 both.
 ''' </summary>
 Public Class FindTests
-    Implements IDisposable
+    Inherits TestBase
 
     ''' <summary>
     ''' Puts text into the editor, gives it focus and opens the dialog with Edit > Find/ change.
@@ -51,15 +51,6 @@ Public Class FindTests
     Private Shared Function Positions(ByVal d As Form8) As String()
         Return d.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(3).Text).ToArray()
     End Function
-
-    Private Shared Sub AddRecord(ByVal f As Form1, ByVal item As MenuItem, ByVal name As String)
-        Answer(Of Form3)(Sub(d)
-                             d.ComboBox1.Text = name
-                             d.Button1.PerformClick()
-                         End Sub)
-        item.PerformClick()
-        Application.DoEvents()
-    End Sub
 
     ''' <summary>Pushes or releases TBr6's TBB57 "Format of document" (RTF when pushed).</summary>
     Private Shared Sub RtfMode(ByVal f As Form1, ByVal rtf As Boolean)
@@ -276,24 +267,6 @@ Public Class FindTests
             Next
         Next
         Done(f, d)
-    End Sub
-
-    Private placed As String
-
-    ''' <summary>
-    ''' The program loads znf.ico from its start folder, beside JalroNex.exe. Under the test host the
-    ''' start folder is the host's, so the copy that the build puts beside the program is placed
-    ''' there for the test (and removed after it); it must be found beside the program.
-    ''' </summary>
-    Private Sub IconBesideStart()
-        Dim ico As String = IO.Path.Combine(Application.StartupPath, "znf.ico")
-        If IO.File.Exists(ico) Then Return
-        IO.File.Copy(IO.Path.Combine(IO.Path.GetDirectoryName(New Uri(GetType(Form1).Assembly.CodeBase).LocalPath), "znf.ico"), ico)
-        placed = ico
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If placed IsNot Nothing Then IO.File.Delete(placed)
     End Sub
 
     <Fact>

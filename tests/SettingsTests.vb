@@ -6,37 +6,9 @@ Imports JalroNex
 ''' fndprm.txt, and the next start reads them.
 ''' </summary>
 Public Class SettingsTests
-    Implements IDisposable
+    Inherits TestBase
 
-    Private ReadOnly waiting As New List(Of Timer)
     Private ReadOnly dat0 As String = Path.Combine(Application.StartupPath, "dat0")
-    Private placed As String
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each t As Timer In waiting
-            t.Dispose()
-        Next
-        If placed IsNot Nothing Then File.Delete(placed)
-    End Sub
-
-    ''' <summary>The next start: a new main window on the dat0 folder the last one left.</summary>
-    Private Shared Function Restart() As Form1
-        Dim f As New Form1
-        f.Show()
-        Application.DoEvents()
-        Return f
-    End Function
-
-    ''' <summary>
-    ''' The find bar shows znf.ico from the start folder, which under the test host is the host's:
-    ''' the copy built beside the program is put there for the test.
-    ''' </summary>
-    Private Sub IconBesideStart()
-        Dim ico As String = Path.Combine(Application.StartupPath, "znf.ico")
-        If File.Exists(ico) Then Return
-        File.Copy(Path.Combine(Path.GetDirectoryName(New Uri(GetType(Form1).Assembly.CodeBase).LocalPath), "znf.ico"), ico)
-        placed = ico
-    End Sub
 
     ''' <summary>Edit > Find/ change on a document: the Form8 it shows.</summary>
     Private Shared Function Find(ByVal f As Form1) As Form8
@@ -48,10 +20,10 @@ Public Class SettingsTests
 
     ''' <summary>Answers Mono's font dialog: the size chosen in its list of sizes, then OK.</summary>
     Private Sub FontSize(ByVal size As String)
-        waiting.Add(Answer(Of Form)(Sub(d)
-                                        d.Controls.OfType(Of ListBox)().First(Function(b) b.Items.Contains(size)).SelectedItem = size
-                                        d.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
-                                    End Sub, "DialogForm"))
+        Dlg(Of Form)(Sub(d)
+                         d.Controls.OfType(Of ListBox)().First(Function(b) b.Items.Contains(size)).SelectedItem = size
+                         d.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+                     End Sub, "DialogForm")
     End Sub
 
     <Fact>
@@ -59,16 +31,16 @@ Public Class SettingsTests
         Dim f = Main1()
         ' PrDoc1's page cannot be read without a printer: the width Page setup finds is given instead.
         f.nfr9 = 625
-        waiting.Add(Answer(Of Form9)(Sub(d)
-                                         FontSize("14")
-                                         d.Button3.PerformClick()
-                                         FontSize("12")
-                                         d.Button4.PerformClick()
-                                         d.CheckBox1.Checked = True
-                                         d.NumericUpDown1.Value = 500
-                                         d.CheckBox6.Checked = True
-                                         d.Button1.PerformClick()
-                                     End Sub))
+        Dlg(Of Form9)(Sub(d)
+                          FontSize("14")
+                          d.Button3.PerformClick()
+                          FontSize("12")
+                          d.Button4.PerformClick()
+                          d.CheckBox1.Checked = True
+                          d.NumericUpDown1.Value = 500
+                          d.CheckBox6.Checked = True
+                          d.Button1.PerformClick()
+                      End Sub)
         f.MIt60.PerformClick()
         Assert.Equal(17, File.ReadAllLines(Path.Combine(dat0, "prm.txt")).Length)
         Assert.Equal(14.0F, f.RTB1.Font.Size)

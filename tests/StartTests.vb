@@ -1,5 +1,4 @@
 Imports System.Globalization
-Imports System.Reflection
 Imports JalroNex
 Imports JalroNex.Vhod
 Imports Microsoft.Win32
@@ -10,13 +9,11 @@ Imports Microsoft.Win32
 ''' as they were when it ends, and keys made for them are removed.
 ''' </summary>
 Public Class StartTests
-    Implements IDisposable
+    Inherits TestBase
 
     Private Const Za As String = "Software\ZA\1.2.1.1\"
     Private Const Jx As String = "Software\JalroNex\"
     Private ReadOnly pid As String = Process.GetCurrentProcess().Id.ToString()
-    Private ReadOnly said As New List(Of String)
-    Private ReadOnly waiting As New List(Of Timer)
     Private ReadOnly kept As New List(Of Tuple(Of String, String, Object, RegistryValueKind))
     Private ReadOnly made As New List(Of String)
 
@@ -33,10 +30,8 @@ Public Class StartTests
         Next
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each t As Timer In waiting
-            t.Dispose()
-        Next
+    Public Overrides Sub Dispose()
+        MyBase.Dispose()
         For Each v In kept
             Dim k As RegistryKey = Registry.LocalMachine.CreateSubKey(v.Item1)
             k.DeleteValue(v.Item2, False)
@@ -58,28 +53,12 @@ Public Class StartTests
         End Using
     End Function
 
-    ''' <summary>Answers the next message box with OK, noting what it said.</summary>
-    Private Sub Box()
-        Dim tm As New Timer With {.Interval = 50}
-        AddHandler tm.Tick, Sub()
-                                For Each m As Form In Application.OpenForms
-                                    If Not m.Visible OrElse m.GetType().Name <> "MessageBoxForm" Then Continue For
-                                    tm.Stop()
-                                    said.Add(CStr(m.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(m)))
-                                    m.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
-                                    Exit Sub
-                                Next
-                            End Sub
-        waiting.Add(tm)
-        tm.Start()
-    End Sub
-
     ''' <summary>Runs reply on Form4 when Main shows it: whether Try, Registration and Exit are offered.</summary>
     Private Sub OnForm4(ByVal offered As List(Of Boolean), ByVal reply As Action(Of Form4))
-        waiting.Add(Answer(Of Form4)(Sub(d)
-                                         offered.AddRange({d.Button1.Visible, d.Button2.Visible, d.Button3.Visible})
-                                         reply(d)
-                                     End Sub))
+        Dlg(Of Form4)(Sub(d)
+                          offered.AddRange({d.Button1.Visible, d.Button2.Visible, d.Button3.Visible})
+                          reply(d)
+                      End Sub)
     End Sub
 
     ''' <summary>Module1.Main, in the culture with a region that Main1 gives the main window too.</summary>
@@ -117,7 +96,7 @@ Public Class StartTests
         Dim shown As Boolean
         OnForm4(offered, Sub(d) d.Button1.PerformClick())
         ' Api1 takes the test host's first argument for a document: its "not found" is answered.
-        Box()
+        Box("OK")
         Dim tm As New Timer With {.Interval = 50}
         AddHandler tm.Tick, Sub()
                                 Dim f As Form1 = Application.OpenForms.OfType(Of Form1)().FirstOrDefault(Function(x) x.Visible AndAlso x.Modal)
@@ -144,10 +123,10 @@ Public Class StartTests
         Dim offered As New List(Of Boolean)
         Dim registration As Boolean
         OnForm4(offered, Sub(d)
-                             waiting.Add(Answer(Of Form11)(Sub(r)
-                                                               registration = True
-                                                               r.Button1.PerformClick()
-                                                           End Sub))
+                             Dlg(Of Form11)(Sub(r)
+                                                registration = True
+                                                r.Button1.PerformClick()
+                                            End Sub)
                              d.Button2.PerformClick()
                              d.Button3.PerformClick()
                          End Sub)
@@ -161,19 +140,19 @@ Public Class StartTests
     Public Sub RegistrationRefusesAnEmptyOrWrongNameAndWritesNothing()
         Dim f = Main1()
         Dim enabled As Boolean
-        waiting.Add(Answer(Of Form11)(Sub(d)
-                                          Box()
-                                          d.Button3.PerformClick()
-                                          d.TextBox1.Text = "x"
-                                          Box()
-                                          d.Button3.PerformClick()
-                                          d.TextBox1.Text = "not " & SystemInformation.ComputerName
-                                          d.TextBox2.Text = "123451234"
-                                          Box()
-                                          d.Button3.PerformClick()
-                                          enabled = d.Button3.Enabled
-                                          d.Button1.PerformClick()
-                                      End Sub))
+        Dlg(Of Form11)(Sub(d)
+                           Box("OK")
+                           d.Button3.PerformClick()
+                           d.TextBox1.Text = "x"
+                           Box("OK")
+                           d.Button3.PerformClick()
+                           d.TextBox1.Text = "not " & SystemInformation.ComputerName
+                           d.TextBox2.Text = "123451234"
+                           Box("OK")
+                           d.Button3.PerformClick()
+                           enabled = d.Button3.Enabled
+                           d.Button1.PerformClick()
+                       End Sub)
         f.MIt19.PerformClick()
         Assert.Equal({"Enter the Name PC", "Enter the N registrations", "Wrong Name PC"}, said)
         Assert.True(enabled)
@@ -191,7 +170,7 @@ Public Class StartTests
         Using k As RegistryKey = Registry.LocalMachine.CreateSubKey(Za)
             k.SetValue("Nmr", "0")
         End Using
-        Box()
+        Box("OK")
         OnForm4(offered, Sub(d) d.Button3.PerformClick())
         Start()
         Assert.Equal({False, True, True, False, True, True}, offered)

@@ -20,14 +20,15 @@ Friend Module UI
     End Sub
 
     ''' <summary>
-    ''' Runs reply on the first shown form of type T (and of the type name given, if one is).
+    ''' Runs reply on the first shown form of type T (and of the type name given, if one is, and
+    ''' for which ready holds, if it is given).
     ''' The timer is returned so that a caller whose dialog may not come can stop it.
     ''' </summary>
-    Friend Function Answer(Of T As Form)(ByVal reply As Action(Of T), Optional ByVal typeName As String = Nothing) As Timer
+    Friend Function Answer(Of T As Form)(ByVal reply As Action(Of T), Optional ByVal typeName As String = Nothing, Optional ByVal ready As Func(Of T, Boolean) = Nothing) As Timer
         Dim tm As New Timer With {.Interval = 50}
         AddHandler tm.Tick, Sub()
                                 For Each f As Form In Application.OpenForms
-                                    If TypeOf f Is T AndAlso f.Visible AndAlso (typeName Is Nothing OrElse f.GetType().Name = typeName) Then
+                                    If TypeOf f Is T AndAlso f.Visible AndAlso (typeName Is Nothing OrElse f.GetType().Name = typeName) AndAlso (ready Is Nothing OrElse ready(DirectCast(f, T))) Then
                                         tm.Stop()
                                         tm.Dispose()
                                         reply(DirectCast(f, T))
@@ -37,6 +38,33 @@ Friend Module UI
                             End Sub
         tm.Start()
         Return tm
+    End Function
+
+    ''' <summary>A click on a toolbar button: a toggle button changes its state first, as the toolbar does.</summary>
+    Friend Sub Click(ByVal tb As ToolBar, ByVal b As ToolBarButton)
+        If b.Style = ToolBarButtonStyle.ToggleButton Then b.Pushed = Not b.Pushed
+        Raise(tb, "ButtonClick", New ToolBarButtonClickEventArgs(b))
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
+    ''' A right-click over c opens the context menu: Mono's Show keeps its own loop, which stops the
+    ''' test, so the source control is set as Show sets it and Popup is raised.
+    ''' </summary>
+    Friend Sub Popup(ByVal cm As ContextMenu, ByVal c As Control)
+        GetType(ContextMenu).GetField("src_control", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(cm, c)
+        Raise(cm, "Popup", EventArgs.Empty)
+    End Sub
+
+    ''' <summary>A field of an object of Mono's own classes, whose dialogs keep their boxes and texts private.</summary>
+    Friend Function MonoField(ByVal o As Object, ByVal name As String) As Object
+        Dim t As Type = o.GetType()
+        While t IsNot Nothing
+            Dim fi As FieldInfo = t.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
+            If fi IsNot Nothing Then Return fi.GetValue(o)
+            t = t.BaseType
+        End While
+        Return Nothing
     End Function
 
     ''' <summary>A shown form holding the control, so that items have bounds and handles.</summary>

@@ -1,55 +1,8 @@
-Imports System.Reflection
 Imports JalroNex
 
 ''' <summary>The view: the panes of the archive, the two editors, the toolbars, full screen and the block.</summary>
 Public Class ViewTests
-    Implements IDisposable
-
-    ''' <summary>What the message boxes answered by Box said, in turn.</summary>
-    Private ReadOnly said As New List(Of String)
-    Private ReadOnly waiting As New List(Of Timer)
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each t As Timer In waiting
-            t.Dispose()
-        Next
-    End Sub
-
-    ''' <summary>Answers the next message box with the button of this text, noting what it said.</summary>
-    Private Sub Box(ByVal button As String)
-        Dim tm As New Timer With {.Interval = 50}
-        AddHandler tm.Tick, Sub()
-                                For Each m As Form In Application.OpenForms
-                                    If Not m.Visible OrElse m.GetType().Name <> "MessageBoxForm" Then Continue For
-                                    For Each c As Control In m.Controls
-                                        If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = button Then
-                                            tm.Stop()
-                                            said.Add(CStr(m.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(m)))
-                                            DirectCast(c, Button).PerformClick()
-                                            Exit Sub
-                                        End If
-                                    Next
-                                Next
-                            End Sub
-        waiting.Add(tm)
-        tm.Start()
-    End Sub
-
-    ''' <summary>A click on a toolbar button: a toggle button changes its state first, as the toolbar does.</summary>
-    Private Shared Sub Press(ByVal tb As ToolBar, ByVal b As ToolBarButton)
-        If b.Style = ToolBarButtonStyle.ToggleButton Then b.Pushed = Not b.Pushed
-        Raise(tb, "ButtonClick", New ToolBarButtonClickEventArgs(b))
-        Application.DoEvents()
-    End Sub
-
-    ''' <summary>
-    ''' A right-click over c opens the context menu: Mono's Show keeps its own loop, which stops the
-    ''' test, so the source control is set as Show sets it and Popup is raised.
-    ''' </summary>
-    Private Shared Sub Popup(ByVal cm As ContextMenu, ByVal c As Control)
-        GetType(ContextMenu).GetField("src_control", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(cm, c)
-        Raise(cm, "Popup", EventArgs.Empty)
-    End Sub
+    Inherits TestBase
 
     <Fact>
     Public Sub ListThreeGoesOverTheEditorsAndBackToTheLeft()
@@ -59,7 +12,7 @@ Public Class ViewTests
         Assert.Same(f.Pn22, f.LVE31.Parent)
         Assert.Same(f.Pn23, f.Pn27.Parent)
         Assert.False(f.MIt56.Checked)
-        Press(f.TBr3, f.TBB37)
+        Click(f.TBr3, f.TBB37)
         Assert.Same(f.Pn25, f.LVE31.Parent)
         Assert.Same(f.Pn26, f.Pn27.Parent)
         Assert.True(f.MIt56.Checked)
@@ -70,30 +23,30 @@ Public Class ViewTests
     Public Sub ArchiveItemsAndTBr3HideAndShowTheLists()
         Dim f = Main1()
         Dim quarter As Integer = f.Pn16.Width \ 4
-        Press(f.TBr3, f.TBB39)
+        Click(f.TBr3, f.TBB39)
         Assert.Equal(0, f.Pn17.Width)
         f.MIt84.PerformClick()
         Assert.Equal(quarter, f.Pn17.Width)
         Assert.Equal(quarter \ 2, f.Pn19.Width)
-        Press(f.TBr3, f.TBB40)
+        Click(f.TBr3, f.TBB40)
         Assert.Equal(0, f.Pn19.Width)
         f.MIt85.PerformClick()
         Assert.Equal(quarter \ 2, f.Pn19.Width)
         f.MIt86.PerformClick()
         Assert.Equal(quarter - 3, f.Pn19.Width)
-        Press(f.TBr3, f.TBB41)
+        Click(f.TBr3, f.TBB41)
         Assert.Equal(quarter \ 2, f.Pn19.Width)
         f.MIt89.PerformClick()
         Assert.Equal(0, f.Pn25.Width)
-        Press(f.TBr3, f.TBB44)
+        Click(f.TBr3, f.TBB44)
         Assert.Equal(f.Pn18.Width \ 4, f.Pn25.Width)
         f.MIt90.PerformClick()
         Assert.Equal(f.Pn18.Width - 3, f.Pn25.Width)
-        Press(f.TBr3, f.TBB45)
+        Click(f.TBr3, f.TBB45)
         Assert.Equal(f.Pn18.Width \ 4, f.Pn25.Width)
         f.MIt88.PerformClick()
         Assert.Equal(f.Pn16.Width - 3, f.Pn17.Width)
-        Press(f.TBr3, f.TBB43)
+        Click(f.TBr3, f.TBB43)
         Assert.Equal(quarter, f.Pn17.Width)
         Quit(f)
     End Sub
@@ -105,7 +58,7 @@ Public Class ViewTests
         Assert.Same(f.Pn29, f.RTB2.Parent)
         Assert.True(f.Pn29.Height > 0)
         Assert.True(f.TBB64.Pushed)
-        Press(f.TBr7, f.TBB63)
+        Click(f.TBr7, f.TBB63)
         Assert.Same(f.Pn32, f.RTB2.Parent)
         Assert.True(f.Pn32.Width > 0)
         Assert.Equal(0, f.Pn29.Height)
@@ -128,12 +81,12 @@ Public Class ViewTests
         Assert.True(f.MIt94.Enabled)
         f.MIt94.PerformClick()
         f.RTB1.Select(0, 5)
-        Press(f.TBr7, f.TBB66)
+        Click(f.TBr7, f.TBB66)
         ' Mono's RichTextBox ends pasted RTF with a paragraph mark.
         Assert.Equal("beta" & vbLf & "alpha", f.RTB2.Text.TrimEnd(ChrW(10)))
         f.MIt121.PerformClick()
         Assert.Equal(f.RTB2.Text, f.RTB1.Text)
-        Press(f.TBr7, f.TBB67)
+        Click(f.TBr7, f.TBB67)
         Assert.Equal("", f.RTB2.Text)
         Quit(f)
     End Sub
@@ -195,27 +148,27 @@ Public Class ViewTests
     Public Sub BlockWithPasswordLiftsOnlyForTheRightOne()
         Dim f = Main1()
         Box("Yes")
-        waiting.Add(Answer(Of Form2)(Sub(d)
-                                         Box("OK")
-                                         d.Button1.PerformClick()
-                                         d.TextBox1.Text = "pw"
-                                         d.Button1.PerformClick()
-                                     End Sub))
+        Dlg(Of Form2)(Sub(d)
+                          Box("OK")
+                          d.Button1.PerformClick()
+                          d.TextBox1.Text = "pw"
+                          d.Button1.PerformClick()
+                      End Sub)
         f.MIt119.PerformClick()
         Assert.False(f.MIt2.Enabled)
-        waiting.Add(Answer(Of Form2)(Sub(d)
-                                         Box("OK")
-                                         d.TextBox1.Text = "wrong"
-                                         d.Button1.PerformClick()
-                                         d.Button2.PerformClick()
-                                     End Sub))
+        Dlg(Of Form2)(Sub(d)
+                          Box("OK")
+                          d.TextBox1.Text = "wrong"
+                          d.Button1.PerformClick()
+                          d.Button2.PerformClick()
+                      End Sub)
         f.MIt119.PerformClick()
         Assert.False(f.MIt2.Enabled)
         Assert.True(f.RTB1.ReadOnly)
-        waiting.Add(Answer(Of Form2)(Sub(d)
-                                         d.TextBox1.Text = "pw"
-                                         d.Button1.PerformClick()
-                                     End Sub))
+        Dlg(Of Form2)(Sub(d)
+                          d.TextBox1.Text = "pw"
+                          d.Button1.PerformClick()
+                      End Sub)
         f.MIt119.PerformClick()
         Assert.True(f.MIt2.Enabled)
         Assert.False(f.RTB1.ReadOnly)
