@@ -291,6 +291,18 @@ Public Class EditingTests
     End Sub
 
     <Fact>
+    Public Sub AnEmptyClipboardLeavesNothingToPaste()
+        ' A fresh desktop: no program owns the clipboard, and Mono's GetDataObject gives Nothing.
+        Clipboard.Clear()
+        Dim f = With1("abc")
+        Raise(f, "Activated", EventArgs.Empty)
+        Assert.False(f.TBB11.Enabled)
+        Raise(f.MIt2, "Popup", EventArgs.Empty)
+        Assert.False(f.MItr39Paste.Enabled)
+        Quit(f)
+    End Sub
+
+    <Fact>
     Public Sub GoToLineClampsAndIgnoresWhatIsNoNumber()
         Dim f = With1("l1" & vbLf & "l2" & vbLf & "l3")
         f.RTB1.Select(4, 0)

@@ -510,7 +510,7 @@ Partial Public Class Form1
                             MItr48ToLine.Enabled = False
                         End If
                         ' Paste is enabled for plain text or a metafile picture on the clipboard.
-                        MItr39Paste.Enabled = Clipboard.GetDataObject().GetDataPresent(GetType(System.String)) OrElse Clipboard.GetDataObject.GetDataPresent(DataFormats.MetafilePict)
+                        MItr39Paste.Enabled = Not Clipboard.GetDataObject() Is Nothing AndAlso (Clipboard.GetDataObject().GetDataPresent(GetType(System.String)) OrElse Clipboard.GetDataObject.GetDataPresent(DataFormats.MetafilePict))
                     ElseIf RTB2.Focused = True Then
                         If RTB2.CanUndo = True Then
                             MItr26Undo.Enabled = True
@@ -540,7 +540,7 @@ Partial Public Class Form1
                             MItr41Find.Enabled = False
                             MItr48ToLine.Enabled = False
                         End If
-                        MItr39Paste.Enabled = Clipboard.GetDataObject().GetDataPresent(GetType(System.String)) OrElse Clipboard.GetDataObject.GetDataPresent(DataFormats.MetafilePict)
+                        MItr39Paste.Enabled = Not Clipboard.GetDataObject() Is Nothing AndAlso (Clipboard.GetDataObject().GetDataPresent(GetType(System.String)) OrElse Clipboard.GetDataObject.GetDataPresent(DataFormats.MetafilePict))
                     End If
                 ElseIf Pn26.Width = 0 Then
                     MItr26Undo.Enabled = False
@@ -583,7 +583,7 @@ Partial Public Class Form1
                         MItr41Find.Enabled = False
                         MItr48ToLine.Enabled = False
                     End If
-                    MItr39Paste.Enabled = Clipboard.GetDataObject().GetDataPresent(GetType(System.String)) OrElse Clipboard.GetDataObject.GetDataPresent(DataFormats.MetafilePict)
+                    MItr39Paste.Enabled = Not Clipboard.GetDataObject() Is Nothing AndAlso (Clipboard.GetDataObject().GetDataPresent(GetType(System.String)) OrElse Clipboard.GetDataObject.GetDataPresent(DataFormats.MetafilePict))
                 ElseIf RTB2.Focused = True Then
                     If RTB2.CanUndo = True Then
                         MItr26Undo.Enabled = True
@@ -613,7 +613,7 @@ Partial Public Class Form1
                         MItr41Find.Enabled = False
                         MItr48ToLine.Enabled = False
                     End If
-                    MItr39Paste.Enabled = Clipboard.GetDataObject().GetDataPresent(GetType(System.String)) OrElse Clipboard.GetDataObject.GetDataPresent(DataFormats.MetafilePict)
+                    MItr39Paste.Enabled = Not Clipboard.GetDataObject() Is Nothing AndAlso (Clipboard.GetDataObject().GetDataPresent(GetType(System.String)) OrElse Clipboard.GetDataObject.GetDataPresent(DataFormats.MetafilePict))
                 End If
             ElseIf Pn23.Height = 0 Then
                 MItr26Undo.Enabled = False

@@ -129,7 +129,7 @@ Partial Public Class Form1
             ' Any exception from reading the clipboard or from pasting is shown as a message and
             ' the paste is dropped.
             iData = Clipboard.GetDataObject()
-            If iData.GetDataPresent(DataFormats.Text) OrElse iData.GetDataPresent(DataFormats.MetafilePict) Then
+            If Not iData Is Nothing AndAlso (iData.GetDataPresent(DataFormats.Text) OrElse iData.GetDataPresent(DataFormats.MetafilePict)) Then
                 If RTB2.Focused = True Then
                     RTB2.Paste()
                     bpst = False

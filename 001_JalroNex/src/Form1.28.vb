@@ -132,8 +132,8 @@ Partial Public Class Form1
     Private Sub Form1_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         Application.DoEvents()
         ' 2 Активация-деактивация кнопки Paste. { начало }
-        TBB11.Enabled = If(Clipboard.GetDataObject().GetDataPresent(GetType(String)) = True _
-        OrElse Clipboard.GetDataObject().GetDataPresent(DataFormats.MetafilePict) = True, True, False)
+        TBB11.Enabled = If(Not Clipboard.GetDataObject() Is Nothing AndAlso (Clipboard.GetDataObject().GetDataPresent(GetType(String)) = True _
+        OrElse Clipboard.GetDataObject().GetDataPresent(DataFormats.MetafilePict) = True), True, False)
         ' 2 Активация-деактивация кнопки Paste. { конец }
     End Sub
 

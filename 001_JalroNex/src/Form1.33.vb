@@ -131,8 +131,8 @@ Partial Public Class Form1
         TBB13.Enabled = rtb.ContainsFocus AndAlso rtb.CanUndo
         TBB14.Enabled = rtb.ContainsFocus AndAlso rtb.CanRedo
         ' The same test as Form1_Activated.
-        TBB11.Enabled = Clipboard.GetDataObject().GetDataPresent(GetType(String)) _
-            OrElse Clipboard.GetDataObject().GetDataPresent(DataFormats.MetafilePict)
+        TBB11.Enabled = Not Clipboard.GetDataObject() Is Nothing AndAlso (Clipboard.GetDataObject().GetDataPresent(GetType(String)) _
+            OrElse Clipboard.GetDataObject().GetDataPresent(DataFormats.MetafilePict))
     End Sub
 
 #End Region

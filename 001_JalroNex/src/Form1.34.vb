@@ -167,7 +167,7 @@ Partial Public Class Form1
         End If
         MItc12.Enabled = rtb.SelectionLength > 0
         MItc13.Enabled = rtb.SelectionLength > 0
-        MItc14.Enabled = Clipboard.GetDataObject().GetDataPresent(GetType(System.String)) OrElse Clipboard.GetDataObject.GetDataPresent(DataFormats.MetafilePict)
+        MItc14.Enabled = Not Clipboard.GetDataObject() Is Nothing AndAlso (Clipboard.GetDataObject().GetDataPresent(GetType(System.String)) OrElse Clipboard.GetDataObject.GetDataPresent(DataFormats.MetafilePict))
         MItc16.Enabled = rtb.TextLength > 0
     End Sub
 
