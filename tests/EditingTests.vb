@@ -303,6 +303,19 @@ Public Class EditingTests
     End Sub
 
     <Fact>
+    Public Sub ASelectionMonoCannotMeasureLeavesTheButtonsAsTheyAre()
+        ' Mono's SelectionAlignment throws inside a line wrapped in a narrow editor.
+        Dim f = Main1()
+        f.MIt93.PerformClick()
+        f.Pn32.Width = 30
+        f.RTB2.Text = "hello world this is a long line that wraps"
+        FocusOn(f.RTB2)
+        f.RTB2.Select(6, 0)
+        Assert.True(f.TBB26.Pushed)
+        Quit(f)
+    End Sub
+
+    <Fact>
     Public Sub GoToLineClampsAndIgnoresWhatIsNoNumber()
         Dim f = With1("l1" & vbLf & "l2" & vbLf & "l3")
         f.RTB1.Select(4, 0)

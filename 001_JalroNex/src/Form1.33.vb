@@ -57,19 +57,24 @@ Partial Public Class Form1
         If rtb IsNot rtbakt() Then Exit Sub
         TBB9.Enabled = rtb.ContainsFocus AndAlso rtb.SelectionLength > 0
         TBB10.Enabled = TBB9.Enabled
-        ' A selection of several fonts has no SelectionFont; the buttons keep their state.
-        If rtb.SelectionFont IsNot Nothing Then
-            TBB19.Pushed = rtb.SelectionFont.Bold
-            TBB20.Pushed = rtb.SelectionFont.Italic
-            TBB21.Pushed = rtb.SelectionFont.Underline
-            TBB22.Pushed = rtb.SelectionFont.Strikeout
-        End If
-        ' MIt37_Click flips its check, so it is kept equal to the selection's bullet.
-        TBB33.Pushed = rtb.SelectionBullet
-        MIt37.Checked = TBB33.Pushed
-        algmnt1(rtb)
-        ' RTB1_KeyUp shows the selection's font and size in Cmb2 and Cmb3.
-        RTB1_KeyUp(rtb, Nothing)
+        ' A selection of several fonts has no SelectionFont; the buttons keep their state. As in
+        ' RTB1_KeyUp, the Try swallows a failure reading the selection (Mono throws inside a
+        ' wrapped line), and the buttons keep their state then too.
+        Try
+            If rtb.SelectionFont IsNot Nothing Then
+                TBB19.Pushed = rtb.SelectionFont.Bold
+                TBB20.Pushed = rtb.SelectionFont.Italic
+                TBB21.Pushed = rtb.SelectionFont.Underline
+                TBB22.Pushed = rtb.SelectionFont.Strikeout
+            End If
+            ' MIt37_Click flips its check, so it is kept equal to the selection's bullet.
+            TBB33.Pushed = rtb.SelectionBullet
+            MIt37.Checked = TBB33.Pushed
+            algmnt1(rtb)
+            ' RTB1_KeyUp shows the selection's font and size in Cmb2 and Cmb3.
+            RTB1_KeyUp(rtb, Nothing)
+        Catch exc As Exception
+        End Try
     End Sub
 
     ''' <summary>
