@@ -20,12 +20,12 @@ Public Class ArchiveTests
 
 #Region " Helpers "
 
-    ''' <summary>Answers Mono's file dialog: the path as the file name, then Save.</summary>
-    Private Sub SaveAs(ByVal pth As String)
+    ''' <summary>Answers Mono's file dialog: the path as the file name, then Save (or the button given).</summary>
+    Private Sub SaveAs(ByVal pth As String, Optional ByVal button As String = "Save")
         Dlg(Of Form)(Sub(d)
                          Dim cs = d.Controls.Cast(Of Control)()
                          cs.OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = pth
-                         cs.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick()
+                         cs.OfType(Of Button).First(Function(b) b.Text = button).PerformClick()
                      End Sub, "DialogForm")
     End Sub
 
@@ -341,6 +341,39 @@ Public Class ArchiveTests
         f.MIt98.PerformClick()
         Assert.Equal(2, f.LVE31.Columns.Count)
         Assert.Equal({"Vol", ""}, Cells(f.LVE31.Items(0)))
+        Quit(f)
+    End Sub
+
+    ''' <summary>
+    ''' Form3 with "S", List names and its contents box ticked, the file chosen in the file dialog
+    ''' and read in code page cp as Form7 sets it (0 the default): one record holding the text.
+    ''' </summary>
+    Private Sub FileList(ByVal item As MenuItem, ByVal file As String, ByVal cp As Integer)
+        Dlg(Of Form3)(Sub(d)
+                          d.CheckBox2.Checked = True
+                          d.CheckBox1.Checked = False
+                          d.ncod = cp
+                          SaveAs(file, "Open")
+                          d.Button3.PerformClick()
+                          d.Button1.PerformClick()
+                      End Sub)
+        item.PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    <Fact>
+    Public Sub AddTwoAndThreeFromAFileListStoreEachFilesTextAsItIs()
+        Dim f = Main1()
+        AddRecord(f, f.MIt9, "Vol")
+        Dim a As String = Path.Combine(tmp, "a.txt"), b As String = Path.Combine(tmp, "b.txt")
+        File.WriteAllText(a, "The quick brown fox jumps ov.")
+        File.WriteAllText(b, "Second file")
+        FileList(f.MIt26, a, 0)
+        FileList(f.MIt27, b, 20866)
+        For Each doc In {"a.txt", "b.txt"}
+            Dim k55 As Integer = Find(il3, doc).znach55
+            Assert.Equal(File.ReadAllText(Path.Combine(tmp, doc)), sl.Cast(Of Clsl).Single(Function(c) c.kl55 = k55).tt55)
+        Next
         Quit(f)
     End Sub
 

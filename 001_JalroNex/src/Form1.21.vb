@@ -253,8 +253,8 @@ Partial Public Class Form1
                                             stmr = New System.IO.StreamReader(ss7, System.Text.Encoding.Default)
 
                                             Do While stmr.Peek >= 0
-                                                stmr.Read(cc7, 0, cc7.Length)
-                                                sb12.Append(cc7)
+                                                Dim br As Integer = stmr.Read(cc7, 0, cc7.Length)
+                                                sb12.Append(cc7, 0, br)
                                                 ' Clearing the buffer keeps characters of the
                                                 ' previous chunk out of a shorter final read.
                                                 Array.Clear(cc7, 0, cc7.Length)
@@ -355,8 +355,8 @@ Partial Public Class Form1
                                             stmr = New System.IO.StreamReader(ss7, encoding2)
 
                                             Do While stmr.Peek >= 0
-                                                stmr.Read(cc7, 0, cc7.Length)
-                                                sb12.Append(cc7)
+                                                Dim br As Integer = stmr.Read(cc7, 0, cc7.Length)
+                                                sb12.Append(cc7, 0, br)
                                                 Array.Clear(cc7, 0, cc7.Length)
                                             Loop
                                             If stmr Is Nothing Then
@@ -751,8 +751,8 @@ Partial Public Class Form1
                                             stmr = New System.IO.StreamReader(ss7, System.Text.Encoding.Default)
 
                                             Do While stmr.Peek >= 0
-                                                stmr.Read(cc7, 0, cc7.Length)
-                                                sb12.Append(cc7)
+                                                Dim br As Integer = stmr.Read(cc7, 0, cc7.Length)
+                                                sb12.Append(cc7, 0, br)
                                                 Array.Clear(cc7, 0, cc7.Length)
                                             Loop
                                             If stmr Is Nothing Then
@@ -848,8 +848,8 @@ Partial Public Class Form1
                                             stmr = New System.IO.StreamReader(ss7, encoding2)
 
                                             Do While stmr.Peek >= 0
-                                                stmr.Read(cc7, 0, cc7.Length)
-                                                sb12.Append(cc7)
+                                                Dim br As Integer = stmr.Read(cc7, 0, cc7.Length)
+                                                sb12.Append(cc7, 0, br)
                                                 Array.Clear(cc7, 0, cc7.Length)
                                             Loop
                                             If stmr Is Nothing Then
