@@ -80,7 +80,7 @@ Public Class ListEditTests
     End Sub
 
     <Fact>
-    Public Sub DlgRn31EditsTheDoubleClickedCellAndRaisesSavEd()
+    Public Sub DlgRn31EditsTheDoubleClickedCellRaisesSavEdAndFreesTheWindowBelow()
         Dim lv = Fill(New LVEd3.LVEd3(), 2, {"Doc 01", "note"})
         Dim n As Integer
         AddHandler lv.SavEd, Sub() n += 1
@@ -97,6 +97,7 @@ Public Class ListEditTests
         Assert.Equal("changed", lv.Items(0).SubItems(1).Text)
         Assert.Equal("Doc 01", lv.Items(0).Text)
         Assert.Equal(1, n)
+        Assert.True(lv.FindForm().Enabled)
     End Sub
 
     <Fact>

@@ -30,18 +30,18 @@ Partial Public Class DlgRn31
             ' The untrimmed text is compared, so an edit of spaces alone still counts as a change
             ' and is saved trimmed.
             If st1.Equals(TextBox1.Text) Then
-                Me.Hide()
+                Me.Close()
             Else
                 Try
-                    ' Failures here are swallowed, so the dialog still hides and raises SavEd31.
+                    ' Failures here are swallowed, so the dialog still closes and raises SavEd31.
                     lve.Items.Item(lve.nsi).SubItems(lve.selsubIn).Text = TextBox1.Text.Trim
                 Catch ex As Exception
                 End Try
-                Me.Hide()
+                Me.Close()
                 RaiseEvent SavEd31()
             End If
         End If
-        If e.KeyChar = Chr(27) Then Me.Hide() 'esc выходим
+        If e.KeyChar = Chr(27) Then Me.Close() 'esc выходим
 
     End Sub
     ''' <summary>
