@@ -269,6 +269,53 @@ Public Class FindTests
         Done(f, d)
     End Sub
 
+    ''' <summary>
+    ''' Chooses the result row whose cells, joined by "|", start so, as a double-click or Enter in
+    ''' the list does.
+    ''' </summary>
+    Private Shared Sub Go(ByVal d As Form8, ByVal row As String)
+        Dim i As Integer = Array.FindIndex(Rows(d), Function(r) r.StartsWith(row))
+        d.ListView1.SelectedItems.Clear()
+        d.ListView1.Items(i).Selected = True
+        Raise(d.ListView1, "ItemActivate", EventArgs.Empty)
+        Application.DoEvents()
+    End Sub
+
+    <Fact>
+    Public Sub ChoosingAHitFoundInTheEditorSelectsItThere()
+        Dim f = Main1()
+        f.RTB1.Text = "dog"
+        f.MIt92.PerformClick()
+        Dim d = Open(f, f.RTB2, "a dog, the dog; dog", "dog")
+        d.Button3.PerformClick()
+        Go(d, "|||11|")
+        Assert.Equal("11,3", Sel(f.RTB2))
+        Assert.Equal("0,0", Sel(f.RTB1))
+        Done(f, d)
+    End Sub
+
+    <Fact>
+    Public Sub ChoosingAHitFoundInTheArchiveSelectsItsRecordsAndTheHitInTheText()
+        Dim f = TextArchive()
+        Dim chosen = Function() New ListView() {f.LVE1, f.LVE2, f.LVE31}.Select(Function(l) If(l.SelectedItems.Count = 0, "", l.SelectedItems(0).Text)).ToArray()
+        Dim d = Open(f, f.RTB1, Nothing, "Shelf")
+        d.CheckBox5.Checked = True : d.CheckBox6.Checked = True : d.CheckBox7.Checked = True
+        d.Button3.PerformClick()
+        Go(d, "Shelf||")
+        Assert.Equal({"Shelf", "", ""}, chosen())
+        Go(d, "|Shelf|")
+        Assert.Equal({"Shelf", "Shelf", ""}, chosen())
+        d.CheckBox6.Checked = False : d.CheckBox7.Checked = False
+        d.ComboBox1.Text = "cat"
+        d.RadioButton4.Checked = True
+        d.Button3.PerformClick()
+        Go(d, "Vol|Vol|Vol|0,0,0,8|")
+        Assert.Equal({"Vol", "Vol", "Vol"}, chosen())
+        Assert.Equal("cat one Cats", f.RTB1.Text)
+        Assert.Equal("8,3", Sel(f.RTB1))
+        Done(f, d)
+    End Sub
+
     <Fact>
     Public Sub QuickFindBarFindsOnEnterF3AndItsButtonsAndMarksThePassedEnd()
         IconBesideStart()

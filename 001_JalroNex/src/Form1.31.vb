@@ -546,7 +546,7 @@ Partial Public Class Form1
     ''' Before a move through the history: a changed document is offered for the archive as a
     ''' click in the lists offers it (LVE1_MouseUp). False when it stays pending.
     ''' </summary>
-    Private Function hstdok() As Boolean
+    Friend Function hstdok() As Boolean
         If bS12 AndAlso TBB81.Enabled Then
             LV_G()
             If TBB81.Enabled Then Return False
@@ -557,9 +557,10 @@ Partial Public Class Form1
     ''' <summary>
     ''' Selects in the three lists the document whose znach55 is k55, with bhst1 set so that the
     ''' move is not recorded and bqadr set so that lists 2 and 3 do not select their first row on
-    ''' the way. A document no longer in il3 is skipped.
+    ''' the way. A document no longer in il3 is skipped. With k55 = -1 the level-1 record k22 is
+    ''' selected, and the level-2 record k44 under it unless k44 is -1, and nothing below.
     ''' </summary>
-    Private Sub adrsel(ByVal k55 As Integer)
+    Friend Sub adrsel(ByVal k55 As Integer, Optional ByVal k22 As Integer = -1, Optional ByVal k44 As Integer = -1)
         Dim e3 As imin = Nothing
         Dim i As Integer
         For Each m As imin In il3
@@ -568,6 +569,7 @@ Partial Public Class Form1
                 Exit For
             End If
         Next
+        If k55 = -1 Then e3 = New imin("", k22, k44, k55, "", "")
         If e3 Is Nothing Then Exit Sub
         bhst1 = True
         bqadr = True

@@ -597,6 +597,48 @@ Partial Public Class Form8
     End Sub
 
     ''' <summary>
+    ''' Goes to the Find All hit chosen in ListView1 (double-click, or Enter in the list). The
+    ''' fourth cell holds the position in the editor searched, or "z22,z44,z55,pos" after a search
+    ''' of the archive, where the records are selected in the three lists as the document history
+    ''' does; a hit in a document's text (a row with an excerpt) is then selected in editor 1.
+    ''' </summary>
+    Private Sub ListView1_ItemActivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListView1.ItemActivate
+
+        If ListView1.SelectedItems.Count = 0 Then Return
+        Dim lvi As ListViewItem = ListView1.SelectedItems(0)
+        Dim rtb As System.Windows.Forms.RichTextBox
+
+        If barh = False Then
+            If bsv2 Then rtb = frm8.RTB2 Else rtb = frm8.RTB1
+            rtb.Select(CInt(lvi.SubItems(3).Text), nsz)
+            rtb.ScrollToCaret()
+            Return
+        End If
+
+        Dim z() As String = lvi.SubItems(3).Text.Split(","c)
+        If Not frm8.hstdok() Then Return
+
+        ' Only the title column of the hit's level is filled in a title hit, and 0 stands for the
+        ' levels below it in the key, so the columns tell the level.
+        If lvi.SubItems(2).Text = "" AndAlso lvi.SubItems(4).Text = "" Then
+            Dim k44 As Integer = -1
+            If lvi.SubItems(1).Text <> "" Then k44 = CInt(z(1))
+            frm8.adrsel(-1, CInt(z(0)), k44)
+            Return
+        End If
+
+        frm8.adrsel(CInt(z(2)))
+        ' sD1 is empty while editor 1 shows the document selected in list 3.
+        If lvi.SubItems(4).Text <> "" AndAlso frm8.sD1 = "" AndAlso frm8.LVE31.SelectedIndices.Count > 0 Then
+            If DirectCast(Vhod.il33.Item(frm8.LVE31.SelectedIndices(0)), imin).znach55 = CInt(z(2)) Then
+                frm8.RTB1.Select(CInt(z(3)), nsz)
+                frm8.RTB1.ScrollToCaret()
+            End If
+        End If
+
+    End Sub
+
+    ''' <summary>
     ''' Find Next. CheckBox4 ("Back") picks the backward or forward search, and brtbx2 picks RTB2 or
     ''' RTB1. An empty document does nothing.
     ''' </summary>
