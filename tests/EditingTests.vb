@@ -76,6 +76,38 @@ Public Class EditingTests
         Quit(f)
     End Sub
 
+    ''' <summary>
+    ''' A key with modifiers as Windows Forms hands it to the focused control, whose ProcessCmdKey
+    ''' passes it up to the form and its menu.
+    ''' </summary>
+    Private Shared Sub Press(ByVal c As Control, ByVal k As Keys)
+        Dim m As Message = Message.Create(c.Handle, &H100, New IntPtr(k And Keys.KeyCode), IntPtr.Zero)
+        GetType(Control).GetMethod("ProcessCmdKey", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, New Object() {m, k})
+    End Sub
+
+    <Fact>
+    Public Sub EditShortcutsWorkBeforeTheEditMenuWasOpened()
+        Dim f = With1("one")
+        f.RTB1.Select(3, 0)
+        f.RTB1.SelectedText = " two"
+        f.RTB1.Undo()
+        Press(f.RTB1, Keys.Control Or Keys.Y)
+        Assert.Equal("one two", f.RTB1.Text)
+        Press(f.RTB1, Keys.Control Or Keys.F)
+        Dim d8 As Form8 = Application.OpenForms.OfType(Of Form8)().Single(Function(x) x.frm8 Is f)
+        Assert.True(d8.Visible)
+        FocusOn(f.RTB1)
+        Dim shown As Boolean
+        Answer(Of Form5)(Sub(d)
+                             shown = True
+                             d.Button2.PerformClick()
+                         End Sub)
+        Press(f.RTB1, Keys.Control Or Keys.G)
+        Assert.True(shown)
+        Quit(f)
+        d8.Dispose()
+    End Sub
+
     <Fact>
     Public Sub F1ShowsTheCharacterAtTheCaret()
         Dim f = With1("AB")

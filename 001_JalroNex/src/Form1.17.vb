@@ -629,4 +629,20 @@ Partial Public Class Form1
         End If
     End Sub
 
+    ''' <summary>
+    ''' A shortcut of an Edit menu item opens the menu first, so that MIt2_Popup sets the items'
+    ''' state, and then runs the item if it is enabled, as Windows does; Mono runs no Popup and only
+    ''' an item already enabled (Ctrl+F, Ctrl+Y and Ctrl+G start disabled).
+    ''' </summary>
+    Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
+        For Each mi As MenuItem In MIt2.MenuItems
+            If MIt2.Enabled AndAlso mi.Shortcut <> Shortcut.None AndAlso CInt(mi.Shortcut) = CInt(keyData) Then
+                MIt2_Popup(MIt2, EventArgs.Empty)
+                If mi.Enabled Then mi.PerformClick()
+                Return mi.Enabled
+            End If
+        Next
+        Return MyBase.ProcessCmdKey(msg, keyData)
+    End Function
+
 End Class
