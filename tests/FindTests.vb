@@ -125,6 +125,25 @@ Public Class FindTests
         Done(f, d)
     End Sub
 
+    <Fact>
+    Public Sub FindChangeOpensWithTheWordThatStartsTheText()
+        Dim f = Main1()
+        f.RTB1.Text = "a cat"
+        f.RTB1.Select(1, 0)
+        FocusOn(f.RTB1)
+        f.MItr41Find.PerformClick()
+        Dim d As Form8 = Application.OpenForms.OfType(Of Form8)().Single(Function(x) x.frm8 Is f)
+        Assert.Equal("a", d.ComboBox1.Text)
+        Assert.Equal("1,0", Sel(f.RTB1))
+        f.MIt92.PerformClick()
+        f.RTB2.Text = "ab cat"
+        f.RTB2.Select(2, 0)
+        FocusOn(f.RTB2)
+        f.MItr41Find.PerformClick()
+        Assert.Equal("ab", d.ComboBox1.Text)
+        Done(f, d)
+    End Sub
+
     ' Replace all "cat" with "dog" in "Cat cat cats, cat" for each option.
     Private Shared ReadOnly Replaced() As String = {"dog dog dogs, dog", "Cat dog dogs, dog", "dog dog cats, dog", "Cat dog cats, dog"}
     Private Shared ReadOnly Counts() As Integer = {4, 3, 3, 2}

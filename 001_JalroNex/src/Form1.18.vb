@@ -575,10 +575,11 @@ Partial Public Class Form1
                     ch = RTB1.GetCharFromPosition(RTB1.GetPositionFromCharIndex(index - 1))
                     If Char.IsLetterOrDigit(ch) Then
                         While Char.IsLetterOrDigit(ch)
-                            ' Stops the scan from running before the start of the text.
+                            ' Stops the scan from running before the start of the text: index -1
+                            ' reads as a space (Windows answers it, Mono throws).
                             If index >= indRight Then
                                 indRight += 1
-                                ch = RTB1.GetCharFromPosition(RTB1.GetPositionFromCharIndex(index - indRight))
+                                ch = If(index < indRight, Chr(32), RTB1.GetCharFromPosition(RTB1.GetPositionFromCharIndex(index - indRight)))
                             Else
                                 ch = Chr(32)
                             End If
@@ -610,7 +611,7 @@ Partial Public Class Form1
                         While Char.IsLetterOrDigit(ch)
                             If index >= indRight Then
                                 indRight += 1
-                                ch = RTB1.GetCharFromPosition(RTB1.GetPositionFromCharIndex(index - indRight))
+                                ch = If(index < indRight, Chr(32), RTB1.GetCharFromPosition(RTB1.GetPositionFromCharIndex(index - indRight)))
                             Else
                                 ch = Chr(32)
                             End If
@@ -628,7 +629,7 @@ Partial Public Class Form1
                         While Char.IsLetterOrDigit(ch)
                             If index >= indRight Then
                                 indRight += 1
-                                ch = RTB1.GetCharFromPosition(RTB1.GetPositionFromCharIndex(index - indRight))
+                                ch = If(index < indRight, Chr(32), RTB1.GetCharFromPosition(RTB1.GetPositionFromCharIndex(index - indRight)))
                             Else
                                 ch = Chr(32)
                             End If
@@ -659,7 +660,7 @@ Partial Public Class Form1
                 While Char.IsLetterOrDigit(ch)
                     If index >= indRight Then
                         indRight += 1
-                        ch = RTB1.GetCharFromPosition(RTB1.GetPositionFromCharIndex(index - indRight))
+                        ch = If(index < indRight, Chr(32), RTB1.GetCharFromPosition(RTB1.GetPositionFromCharIndex(index - indRight)))
                     Else
                         ch = Chr(32)
                     End If

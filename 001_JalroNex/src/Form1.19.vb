@@ -60,7 +60,7 @@ Partial Public Class Form1
                         While Char.IsLetterOrDigit(ch)
                             If n >= Len2 Then
                                 Len2 = Len2 + 1
-                                ch = RTB2.GetCharFromPosition(RTB2.GetPositionFromCharIndex(n - Len2))
+                                ch = If(n < Len2, " "c, RTB2.GetCharFromPosition(RTB2.GetPositionFromCharIndex(n - Len2)))
                             Else
                                 ch = " "c
                             End If
@@ -92,7 +92,7 @@ Partial Public Class Form1
                         While Char.IsLetterOrDigit(ch)
                             If n >= Len2 Then
                                 Len2 = Len2 + 1
-                                ch = RTB2.GetCharFromPosition(RTB2.GetPositionFromCharIndex(n - Len2))
+                                ch = If(n < Len2, " "c, RTB2.GetCharFromPosition(RTB2.GetPositionFromCharIndex(n - Len2)))
                             Else
                                 ch = " "c
                             End If
@@ -109,7 +109,7 @@ Partial Public Class Form1
                         While Char.IsLetterOrDigit(ch)
                             If n >= Len2 Then
                                 Len2 = Len2 + 1
-                                ch = RTB2.GetCharFromPosition(RTB2.GetPositionFromCharIndex(n - Len2))
+                                ch = If(n < Len2, " "c, RTB2.GetCharFromPosition(RTB2.GetPositionFromCharIndex(n - Len2)))
                             Else
                                 ch = " "c
                             End If
@@ -140,7 +140,7 @@ Partial Public Class Form1
             While Char.IsLetterOrDigit(ch)
                 If n >= Len2 Then
                     Len2 = Len2 + 1
-                    ch = RTB2.GetCharFromPosition(RTB2.GetPositionFromCharIndex(n - Len2))
+                    ch = If(n < Len2, " "c, RTB2.GetCharFromPosition(RTB2.GetPositionFromCharIndex(n - Len2)))
                 Else
                     ch = " "c
                 End If
