@@ -241,10 +241,7 @@ Public Class EditingTests
         f.RTB1.SelectAll()
         f.MIt70.PerformClick()
         Assert.NotNull(f.fm6)
-        ' Windows deactivates the main window, editor 1 focused, as Form6 takes the focus; Mono
-        ' without a window manager does not, so the test does.
-        FocusOn(f.RTB1)
-        Raise(f, "Deactivate", EventArgs.Empty)
+        ' No Deactivate of the main window before the click, as on Mono.
         f.fm6.TextBox1.Text = "C?T"
         f.fm6.Button1.PerformClick()
         Assert.Equal("cat" & vbCrLf & "cut" & vbCrLf, Clipboard.GetText())

@@ -144,6 +144,25 @@ Public Class FindTests
         Done(f, d)
     End Sub
 
+    <Fact>
+    Public Sub TheFirstReplaceAfterWorkInEditorOneActsOnIt()
+        Dim f = Main1()
+        f.RTB1.Text = "cat cat"
+        f.LVE1.Focus()
+        Application.DoEvents()
+        f.MItr41Find.PerformClick()
+        Raise(f, "Deactivate", EventArgs.Empty)
+        Dim d As Form8 = Application.OpenForms.OfType(Of Form8)().Single(Function(x) x.frm8 Is f)
+        d.ComboBox1.Text = "cat"
+        d.ComboBox2.Text = "dog"
+        ' Back in editor 1, a click in the dialog: Mono runs it before the main window's Deactivate.
+        FocusOn(f.RTB1)
+        f.RTB1.Select(0, 0)
+        d.Button2.PerformClick()
+        Assert.Equal("0,3", Sel(f.RTB1))
+        Done(f, d)
+    End Sub
+
     ' Replace all "cat" with "dog" in "Cat cat cats, cat" for each option.
     Private Shared ReadOnly Replaced() As String = {"dog dog dogs, dog", "Cat dog dogs, dog", "dog dog cats, dog", "Cat dog cats, dog"}
     Private Shared ReadOnly Counts() As Integer = {4, 3, 3, 2}

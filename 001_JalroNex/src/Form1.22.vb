@@ -466,6 +466,9 @@ Partial Public Class Form1
         If Not fm6 Is Nothing Then Exit Sub
         fm6 = New Form6
         fm6.frm6 = Me
+        ' Records the focused editor now, as Mono may run the first click in Form6 before the
+        ' Deactivate that Show brings.
+        Form1_Deactivate(Me, EventArgs.Empty)
         ' Setting Owner keeps Form6 above the main form and minimizes it along with the main form.
         fm6.Owner = Me
         fm6.Show() : Application.DoEvents()

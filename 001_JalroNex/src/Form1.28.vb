@@ -137,18 +137,20 @@ Partial Public Class Form1
         ' 2 Активация-деактивация кнопки Paste. { конец }
     End Sub
 
-    Private Sub Form1_Deactivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Deactivate
+    Private Sub Form1_Deactivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Deactivate, RTB1.Enter, RTB1.Leave
         ' Records whether RTB1 had focus when the form was left. fm8 and fm6 are updated only if
-        ' they exist.
+        ' they exist. Mono runs a click in those windows before this Deactivate, and a window shown
+        ' from the menu has already taken the focus, so the record is also kept as RTB1 is entered
+        ' and left, from the form's active control, which stays while another window is active.
         If Not fm8 Is Nothing Then
-            If RTB1.ContainsFocus = True Then
+            If ActiveControl Is RTB1 Then
                 fm8.b81 = True
             Else
                 fm8.b81 = False
             End If
         End If
         If Not fm6 Is Nothing Then
-            If RTB1.ContainsFocus = True Then
+            If ActiveControl Is RTB1 Then
                 fm6.bfr6 = True
             Else
                 fm6.bfr6 = False
