@@ -426,6 +426,14 @@ Public Class FindTests
             f.RTB1.Text = text
             d.Button3.PerformClick()
             Assert.Equal({"0", "5", "14"}, Positions(d))
+            f.RTB1.Select(0, 0)
+            d.Button4.PerformClick()
+            Assert.Equal("0,3", Sel(f.RTB1))
+            d.CheckBox4.Checked = True
+            f.RTB1.Select(14, 0)
+            d.Button4.PerformClick()
+            Assert.Equal("5,3", Sel(f.RTB1))
+            d.CheckBox4.Checked = False
             For Each rtf As Boolean In {True, False}
                 RtfMode(f, rtf)
                 f.RTB1.Text = text

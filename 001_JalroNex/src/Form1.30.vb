@@ -118,6 +118,29 @@ Partial Public Class Form1
         End If
     End Sub
     ''' <summary>
+    ''' RichTextBox.Find, where WholeWord takes a hit only between characters that are not letters
+    ''' or digits, as Find all does: Mono's Find counts only white space as a word's edge.
+    ''' </summary>
+    Private Function FndWrd(ByVal rtb As RichTextBox, ByVal sText As String, ByVal sStart As Int32, _
+                            ByVal sEnd As Int32, ByVal opt As RichTextBoxFinds) As Int32
+        Dim t As String = rtb.Text
+        opt = opt And Not RichTextBoxFinds.WholeWord
+        Dim ft As Int32 = rtb.Find(sText, sStart, sEnd, opt)
+        ' A hit inside a word is passed over: forward from the next character, backward to the
+        ' last character of the hit.
+        While ft >= 0 AndAlso ((ft > 0 AndAlso Char.IsLetterOrDigit(t(ft - 1))) OrElse _
+                               (ft + sText.Length < t.Length AndAlso Char.IsLetterOrDigit(t(ft + sText.Length))))
+            If (opt And RichTextBoxFinds.Reverse) = 0 Then
+                ft = rtb.Find(sText, ft + 1, sEnd, opt)
+            ElseIf ft + sText.Length - 1 > sStart Then
+                ft = rtb.Find(sText, sStart, ft + sText.Length - 1, opt)
+            Else
+                ft = -1
+            End If
+        End While
+        Return ft
+    End Function
+    ''' <summary>
     ''' Forward find in RTB1 using fm8's options: bb2 adds MatchCase and bb3 adds WholeWord. Returns
     ''' -1 for empty text, a negative start, an end not after the start (other than -1, meaning the
     ''' text end), no match, or whenever bb4 is set.
@@ -141,7 +164,7 @@ Partial Public Class Form1
             If sText.Length > 0 Then
                 If sStart >= 0 Then
                     If sEnd > sStart Or sEnd = -1 Then
-                        Dim rsm As Int32 = RTB1.Find(sText, sStart, sEnd, RichTextBoxFinds.WholeWord + _
+                        Dim rsm As Int32 = FndWrd(RTB1, sText, sStart, sEnd, RichTextBoxFinds.WholeWord + _
                         RichTextBoxFinds.None)
                         If rsm >= 0 Then msk = rsm
                     End If
@@ -151,7 +174,7 @@ Partial Public Class Form1
             If sText.Length > 0 Then
                 If sStart >= 0 Then
                     If sEnd > sStart Or sEnd = -1 Then
-                        Dim msm As Int32 = RTB1.Find(sText, sStart, sEnd, RichTextBoxFinds.WholeWord + _
+                        Dim msm As Int32 = FndWrd(RTB1, sText, sStart, sEnd, RichTextBoxFinds.WholeWord + _
                         RichTextBoxFinds.MatchCase)
                         If msm >= 0 Then msk = msm
                     End If
@@ -203,7 +226,7 @@ Partial Public Class Form1
             If sText.Length > 0 Then
                 If sStart >= 0 Then
                     If sEnd > sStart Or sEnd = -1 Then
-                        Dim fsdbc As Int32 = RTB1.Find(sText, sStart, sEnd, _
+                        Dim fsdbc As Int32 = FndWrd(RTB1, sText, sStart, sEnd, _
                                                       RichTextBoxFinds.Reverse + RichTextBoxFinds.WholeWord)
                         If fsdbc >= 0 Then msk = fsdbc
                     End If
@@ -213,7 +236,7 @@ Partial Public Class Form1
             If sText.Length > 0 Then
                 If sStart >= 0 Then
                     If sEnd > sStart Or sEnd = -1 Then
-                        Dim fsdbcw As Int32 = RTB1.Find(sText, sStart, sEnd, _
+                        Dim fsdbcw As Int32 = FndWrd(RTB1, sText, sStart, sEnd, _
                                                         RichTextBoxFinds.Reverse + RichTextBoxFinds.WholeWord + _
                                                         RichTextBoxFinds.MatchCase)
                         If fsdbcw >= 0 Then msk = fsdbcw
@@ -243,7 +266,7 @@ Partial Public Class Form1
             If sText.Length > 0 Then
                 If sStart >= 0 Then
                     If sEnd > sStart Or sEnd = -1 Then
-                        Dim rsm As Int32 = RTB2.Find(sText, sStart, sEnd, RichTextBoxFinds.WholeWord + _
+                        Dim rsm As Int32 = FndWrd(RTB2, sText, sStart, sEnd, RichTextBoxFinds.WholeWord + _
                                                                   RichTextBoxFinds.None)
                         If rsm >= 0 Then msk = rsm
                     End If
@@ -253,7 +276,7 @@ Partial Public Class Form1
             If sText.Length > 0 Then
                 If sStart >= 0 Then
                     If sEnd > sStart Or sEnd = -1 Then
-                        Dim msm As Int32 = RTB2.Find(sText, sStart, sEnd, RichTextBoxFinds.WholeWord + _
+                        Dim msm As Int32 = FndWrd(RTB2, sText, sStart, sEnd, RichTextBoxFinds.WholeWord + _
                                                      RichTextBoxFinds.MatchCase)
                         If msm >= 0 Then msk = msm
                     End If
@@ -303,7 +326,7 @@ Partial Public Class Form1
             If sText.Length > 0 Then
                 If sStart >= 0 Then
                     If sEnd > sStart Or sEnd = -1 Then
-                        Dim fsdbc As Int32 = RTB2.Find(sText, sStart, sEnd, _
+                        Dim fsdbc As Int32 = FndWrd(RTB2, sText, sStart, sEnd, _
                                                       RichTextBoxFinds.Reverse + RichTextBoxFinds.WholeWord)
                         If fsdbc >= 0 Then msk = fsdbc
                     End If
@@ -313,7 +336,7 @@ Partial Public Class Form1
             If sText.Length > 0 Then
                 If sStart >= 0 Then
                     If sEnd > sStart Or sEnd = -1 Then
-                        Dim fsdbcw As Int32 = RTB2.Find(sText, sStart, sEnd, _
+                        Dim fsdbcw As Int32 = FndWrd(RTB2, sText, sStart, sEnd, _
                                                         RichTextBoxFinds.Reverse + RichTextBoxFinds.WholeWord + _
                                                         RichTextBoxFinds.MatchCase)
                         If fsdbcw >= 0 Then msk = fsdbcw
