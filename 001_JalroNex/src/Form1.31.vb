@@ -129,7 +129,7 @@ Partial Public Class Form1
             bw.Write(sl.Count)
             For Each d As Clsl In sl
                 bw.Write(d.kl55)
-                bw.Write(If(d.tt55, ""))
+                bw.Write(d.tt55)
             Next
             bw.Flush()
         Catch ex As Exception
@@ -152,12 +152,12 @@ Partial Public Class Form1
     Private Sub zapimin(ByVal bw As BinaryWriter, ByVal il As ArrayList)
         bw.Write(il.Count)
         For Each m As imin In il
-            bw.Write(If(m.name22, ""))
+            bw.Write(m.name22)
             bw.Write(m.znach22)
             bw.Write(m.znach44)
             bw.Write(m.znach55)
-            bw.Write(If(m.dat1, ""))
-            bw.Write(If(m.dat2, ""))
+            bw.Write(m.dat1)
+            bw.Write(m.dat2)
         Next
     End Sub
 

@@ -185,12 +185,12 @@ Partial Public Class Form1
         Dim bmp As New Bitmap(16, 16)
         ' Pure magenta would come out transparent, so it is drawn one step darker.
         If clr.ToArgb = ImL2.TransparentColor.ToArgb Then clr = Color.FromArgb(254, 0, 254)
-        Using g As Graphics = Graphics.FromImage(bmp)
-            Using b As New SolidBrush(clr)
-                g.FillRectangle(b, 0, 0, 16, 16)
-            End Using
-            g.DrawRectangle(Pens.Gray, 0, 0, 15, 15)
-        End Using
+        Dim g As Graphics = Graphics.FromImage(bmp)
+        Dim b As New SolidBrush(clr)
+        g.FillRectangle(b, 0, 0, 16, 16)
+        b.Dispose()
+        g.DrawRectangle(Pens.Gray, 0, 0, 15, 15)
+        g.Dispose()
         Return bmp
     End Function
 
@@ -220,9 +220,9 @@ Partial Public Class Form1
         g.FillRectangle(SystemBrushes.Menu, e.Bounds)
         Dim sd As Integer = e.Bounds.Height - 8
         Dim r As New Rectangle(e.Bounds.X + (e.Bounds.Width - sd) \ 2, e.Bounds.Y + 4, sd, sd)
-        Using b As New SolidBrush(mi.Color)
-            g.FillRectangle(b, r)
-        End Using
+        Dim b As New SolidBrush(mi.Color)
+        g.FillRectangle(b, r)
+        b.Dispose()
         g.DrawRectangle(SystemPens.ControlDark, r)
         r.Inflate(2, 2)
         If (e.State And DrawItemState.Selected) <> 0 Then
@@ -276,13 +276,13 @@ Partial Public Class Form1
         Dim sel As Boolean = (e.State And DrawItemState.Selected) <> 0
         g.FillRectangle(If(sel, SystemBrushes.Highlight, SystemBrushes.Menu), e.Bounds)
         Dim r As New Rectangle(e.Bounds.X - n * e.Bounds.Width, e.Bounds.Y, 4 * e.Bounds.Width, e.Bounds.Height)
-        Using sf As New StringFormat
-            sf.Alignment = StringAlignment.Center
-            sf.LineAlignment = StringAlignment.Center
-            g.SetClip(e.Bounds)
-            g.DrawString("Other colours...", m_Font, If(sel, SystemBrushes.HighlightText, SystemBrushes.MenuText), r, sf)
-            g.ResetClip()
-        End Using
+        Dim sf As New StringFormat
+        sf.Alignment = StringAlignment.Center
+        sf.LineAlignment = StringAlignment.Center
+        g.SetClip(e.Bounds)
+        g.DrawString("Other colours...", m_Font, If(sel, SystemBrushes.HighlightText, SystemBrushes.MenuText), r, sf)
+        g.ResetClip()
+        sf.Dispose()
     End Sub
 
     ''' <summary>
@@ -300,14 +300,14 @@ Partial Public Class Form1
     ''' Other colours: the colour dialog, with the custom colours kept in ncdl between calls.
     ''' </summary>
     Private Sub MnClick3(ByVal sender As Object, ByVal e As System.EventArgs)
-        Using cd As New ColorDialog
-            cd.CustomColors = ncdl
-            cd.Color = clrText
-            If cd.ShowDialog() = DialogResult.OK Then
-                ncdl = cd.CustomColors
-                clrust(cd.Color)
-            End If
-        End Using
+        Dim cd As New ColorDialog
+        cd.CustomColors = ncdl
+        cd.Color = clrText
+        If cd.ShowDialog() = DialogResult.OK Then
+            ncdl = cd.CustomColors
+            clrust(cd.Color)
+        End If
+        cd.Dispose()
     End Sub
 
     ''' <summary>

@@ -187,14 +187,10 @@ Partial Public Class Form1
 #Region " Lists: focus, header buttons, hint panel"
 
     ''' <summary>
-    ''' bLVE1 to bLVE3 mark the list that was focused last. Cut, Copy, Undo and Redo act only on an
-    ''' editor (Form1.18.vb), so their buttons are off while a list has focus. Enter also covers
-    ''' focus going straight to LVE31's edit box.
+    ''' Cut, Copy, Undo and Redo act only on an editor (Form1.18.vb), so their buttons are off
+    ''' while a list has focus. Enter also covers focus going straight to LVE31's edit box.
     ''' </summary>
     Private Sub LVE1_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles LVE1.GotFocus, LVE2.GotFocus, LVE31.GotFocus, LVE31.Enter
-        bLVE1 = sender Is LVE1
-        bLVE2 = sender Is LVE2
-        bLVE3 = sender Is LVE31
         TBB9.Enabled = False : TBB10.Enabled = False
         TBB13.Enabled = False : TBB14.Enabled = False
     End Sub

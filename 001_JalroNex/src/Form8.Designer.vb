@@ -29,7 +29,7 @@ Partial Public Class Form8
     Friend barh As Boolean
     ' Find All scope taken in Button3: names, all texts, texts of the section, texts of the group.
     Private bf5, bf11, bf12, bf13 As Boolean
-    ' Reset (bol0-4) and flipped (btop) by Find All; no code reads them yet.
+    ' Reset (bol0-4) and flipped (btop) by Find All; read nowhere.
     Private bol0, bol1, bol2, bol3, bol4 As Boolean
     Private btop As Boolean
 

@@ -29,9 +29,9 @@ Public Class RichTextBoxEx
         ' A page too small for one line still takes a character, so printing always moves on.
         If fitted < 1 Then fitted = 1
         If Not measureOnly Then
-            Using b As New SolidBrush(Me.ForeColor)
-                e.Graphics.DrawString(part.Substring(0, fitted), Me.Font, b, area, sf)
-            End Using
+            Dim b As New SolidBrush(Me.ForeColor)
+            e.Graphics.DrawString(part.Substring(0, fitted), Me.Font, b, area, sf)
+            b.Dispose()
         End If
         Return charFrom + fitted
     End Function
