@@ -496,6 +496,84 @@ Public Class ArchiveTests
         Quit(f)
     End Sub
 
+    <Fact>
+    Public Sub DocumentHistoryGoesBackAndOnwardForEachEditor()
+        Dim f = Main1()
+        AddRecord(f, f.MIt9, "Vol")
+        AddRecord(f, f.MIt27, "Letter")
+        ' Each document is shown in editor 1 and part of its text is added to editor 2.
+        For Each n As String In {"Vol", "Letter"}
+            Pick(f.LVE31, n)
+            TypeIn(f.RTB1, n)
+            f.MenuItem10.PerformClick()
+            f.RTB1.SelectAll()
+            f.MIt94.PerformClick()
+        Next
+        Click(f.TBr6, f.TBB54)
+        Assert.Equal("Vol", f.LVE31.SelectedItems(0).Text)
+        Assert.Equal("Vol", f.RTB1.Text)
+        Click(f.TBr6, f.TBB55)
+        Assert.Equal("Letter", f.LVE31.SelectedItems(0).Text)
+        Assert.False(f.TBB55.Enabled)
+        Click(f.TBr7, f.TBB60)
+        Click(f.TBr7, f.TBB60)
+        Assert.Equal("Vol", f.LVE31.SelectedItems(0).Text)
+        Assert.False(f.TBB60.Enabled)
+        Click(f.TBr7, f.TBB61)
+        Assert.Equal("Letter", f.LVE31.SelectedItems(0).Text)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub ToolbarsAddAndDeleteRecordsAndTheDeleteDropDownFollowsTheMenu()
+        Dim f = Main1()
+        Dim names() As String = {"Vol", "Ch", "Letter"}
+        Dim buttons() As ToolBarButton = {f.TBB48, f.TBB49, f.TBB50}
+        For i As Integer = 0 To 2
+            Dim n As String = names(i)
+            Dlg(Of Form3)(Sub(d)
+                              d.ComboBox1.Text = n
+                              d.Button1.PerformClick()
+                          End Sub)
+            Click(f.TBr4, buttons(i))
+        Next
+        Assert.Equal({"Vol"}, Rows(f.LVE1))
+        Assert.Equal({"Ch", "Vol"}, Rows(f.LVE2))
+        Assert.Equal({"Ch", "Letter"}, Rows(f.LVE31))
+        ' TBB53 deletes at the level of the selection, here the document "Letter".
+        Box("OK")
+        Click(f.TBr5, f.TBB53)
+        Assert.Equal({"Ch"}, Rows(f.LVE31))
+        ' With list 3 hidden, Delete 3 is off in TBB53's drop-down as in the menu.
+        f.MIt89.PerformClick()
+        Raise(f.CntMn2, "Popup", EventArgs.Empty)
+        Assert.Equal({True, True, False}, f.CntMn2.MenuItems.Cast(Of MenuItem).Select(Function(m) m.Enabled).ToArray())
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub ListMenuShowsPropertiesAndRenamesTheHeadline()
+        Dim f = Main1()
+        AddRecord(f, f.MIt9, "Vol")
+        Pick(f.LVE1, "Vol")
+        ' Opened over the list's header button.
+        Popup(f.CntMn3, f.Btn1)
+        Dim shown As String = Nothing
+        Dlg(Of Form14)(Sub(d)
+                           shown = d.TextBox1.Text
+                           d.Button1.PerformClick()
+                       End Sub)
+        f.CntMn3.MenuItems(1).PerformClick()
+        Assert.Equal("Vol", shown)
+        Dlg(Of Form3)(Sub(d)
+                          d.ComboBox1.Text = "Shelves"
+                          d.Button1.PerformClick()
+                      End Sub)
+        f.CntMn3.MenuItems(2).PerformClick()
+        Assert.Equal("Shelves", f.ClHd1.Text)
+        Quit(f)
+    End Sub
+
 #End Region
 
 #Region " Rules "

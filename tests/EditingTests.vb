@@ -290,6 +290,55 @@ Public Class EditingTests
         Quit(f)
     End Sub
 
+    <Fact>
+    Public Sub NamesOfFilesInBufferListThePickedFilesSorted()
+        Dim d As String = DocFolder()
+        Dim a As String = PutFile(d, "a.txt", "")
+        Dim b As String = PutFile(d, "b.txt", "")
+        IO.Directory.CreateDirectory(IO.Path.Combine(d, "sub"))
+        Dim f = Main1()
+        FileTo("""" & b & """ """ & a & """")
+        f.MenuItem5.PerformClick()
+        Assert.Equal(a & vbCrLf & b & vbCrLf & vbCrLf, Clipboard.GetText())
+        ' Only names, with the folders beside the first file.
+        FileTo("""" & b & """ """ & a & """")
+        f.MenuItem9.PerformClick()
+        Assert.Equal("sub" & vbCrLf & "a.txt" & vbCrLf & "b.txt" & vbCrLf & vbCrLf, Clipboard.GetText())
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub F6AndShiftF6MoveTheFocusBetweenTheEditors()
+        Dim f = With1("")
+        f.MIt92.PerformClick()
+        FocusOn(f.RTB1)
+        Raise(f.RTB1, "KeyDown", New KeyEventArgs(Keys.F6))
+        Assert.True(f.RTB2.Focused)
+        Raise(f.RTB2, "KeyDown", New KeyEventArgs(Keys.F6))
+        Assert.True(f.Cmb5.Focused)
+        FocusOn(f.RTB2)
+        Raise(f.RTB2, "KeyDown", New KeyEventArgs(Keys.F6 Or Keys.Shift))
+        Assert.True(f.RTB1.Focused)
+        Raise(f.RTB1, "KeyDown", New KeyEventArgs(Keys.F6 Or Keys.Shift))
+        Assert.True(f.LVE31.Focused)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub Editor1sMenuOffersSaveForATextAndTheEditItemsForTheSelection()
+        Dim f = With1(" ")
+        Popup(f.CntMn1, f.RTB1)
+        Assert.False(f.MIt76.Enabled)
+        Assert.Equal(7, f.CntMn1.MenuItems.Count)
+        Assert.False(f.CntMn1.MenuItems(2).Enabled)
+        f.RTB1.Text = "abc"
+        f.RTB1.Select(0, 1)
+        Popup(f.CntMn1, f.RTB1)
+        Assert.True(f.MIt76.Enabled)
+        Assert.True(f.CntMn1.MenuItems(2).Enabled)
+        Quit(f)
+    End Sub
+
     ' Rules the editing jobs rest on.
 
     <Fact>

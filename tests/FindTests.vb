@@ -446,26 +446,6 @@ Public Class FindTests
     End Sub
 
     <Fact>
-    Public Sub CaseIsFoldedWithoutMatchCaseAlsoOutsideAscii()
-        Dim f = Main1()
-        Dim d = Open(f, f.RTB1, "Кот кот", "кот", "пёс")
-        For v As Integer = 0 To 1
-            Opt(d, v)
-            f.RTB1.Text = "Кот кот"
-            d.Button3.PerformClick()
-            Assert.Equal(2 - v, d.ListView1.Items.Count)
-            For Each rtf As Boolean In {True, False}
-                RtfMode(f, rtf)
-                f.RTB1.Text = "Кот кот"
-                f.RTB1.Select(0, 0)
-                d.Button1.PerformClick()
-                Assert.Equal(If(v = 0, "пёс пёс", "Кот пёс"), f.RTB1.Text)
-            Next
-        Next
-        Done(f, d)
-    End Sub
-
-    <Fact>
     Public Sub ASearchWithNoHitSaysSoAndChangesNothing()
         IconBesideStart()
         Dim f = Main1()

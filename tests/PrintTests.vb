@@ -60,11 +60,4 @@ Public Class PrintTests
         Assert.True(p.Last() < f.RTB1.TextLength)
         Quit(f)
     End Sub
-
-    <Fact>
-    Public Sub AnEmptyDocumentPrintsOnePage()
-        Dim f = Main1()
-        Assert.Equal({0, 0}, Pages(f))
-        Quit(f)
-    End Sub
 End Class

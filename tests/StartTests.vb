@@ -4,8 +4,8 @@ Imports JalroNex.Vhod
 Imports Microsoft.Win32
 
 ''' <summary>
-''' The start gate: Main, splsh and Form4 on the trial values under HKLM, and the registration
-''' dialog Form11. The values a test sets, and those the program writes while it runs, are put back
+''' The start gate: Main, splsh and Form4 on the trial values under HKLM, the registration dialog
+''' Form11 and the menus' check on Nmr2. The values a test sets, and those the program writes while it runs, are put back
 ''' as they were when it ends, and keys made for them are removed.
 ''' </summary>
 Public Class StartTests
@@ -21,7 +21,7 @@ Public Class StartTests
         For Each k As String In {"Software\ZA\", Za, Jx, Jx & "1.2.1.1\"}
             If Registry.LocalMachine.OpenSubKey(k) Is Nothing Then made.Insert(0, k)
         Next
-        For Each v As String() In New String()() {New String() {Za, "mns"}, New String() {Za, "Nm"}, New String() {Za, "Nmr"}, New String() {Jx, "D"}, New String() {Jx & "1.2.1.1\", pid}}
+        For Each v As String() In New String()() {New String() {Za, "mns"}, New String() {Za, "Nm"}, New String() {Za, "Nmr"}, New String() {Za, "Nmr2"}, New String() {Jx, "D"}, New String() {Jx & "1.2.1.1\", pid}}
             Dim k As RegistryKey = Registry.LocalMachine.CreateSubKey(v(0))
             Dim o As Object = k.GetValue(v(1))
             kept.Add(Tuple.Create(v(0), v(1), o, If(o Is Nothing, RegistryValueKind.Unknown, k.GetValueKind(v(1)))))
@@ -158,6 +158,23 @@ Public Class StartTests
         Assert.True(enabled)
         Assert.Null(Value(Za, "Nmr"))
         Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub WithNmr2AMenuClosesTheWindowThoughCancelIsAnswered()
+        Dim f = Main1()
+        AddRecord(f, f.MIt9, "Vol")
+        ' A close by the user stays cancelled.
+        Box("Cancel")
+        f.Close()
+        Assert.False(f.IsDisposed)
+        Dim k As RegistryKey = Registry.LocalMachine.CreateSubKey(Za)
+        k.SetValue("Nmr2", "")
+        k.Close()
+        Box("Cancel")
+        Raise(f.MIt1, "Popup", EventArgs.Empty)
+        Assert.True(f.IsDisposed)
+        Assert.Equal(2, said.Count)
     End Sub
 
     <Fact>

@@ -1,6 +1,9 @@
 Imports JalroNex
 
-''' <summary>The view: the panes of the archive, the two editors, the toolbars, full screen and the block.</summary>
+''' <summary>
+''' The view: the panes of the archive, the two editors, the toolbars, full screen, the block, the
+''' status-bar clock, the hints of the lists and the Help menu.
+''' </summary>
 Public Class ViewTests
     Inherits TestBase
 
@@ -173,6 +176,57 @@ Public Class ViewTests
         Assert.True(f.MIt2.Enabled)
         Assert.False(f.RTB1.ReadOnly)
         Assert.Equal({"Protection with password or no ?", "Enter the password", "Wrong password"}, said)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub DoubleClickRightOnTheStatusBarShowsAndHidesTheClock()
+        Dim f = Main1()
+        Raise(f.StatusBar1, "PanelClick", New StatusBarPanelClickEventArgs(f.SBPn4, MouseButtons.Left, 2, 400, 5))
+        Assert.Matches("^\d\d:\d\d:\d\d    \d\d-\d\d-\d{4}$", f.SBPn4.Text)
+        Raise(f.StatusBar1, "PanelClick", New StatusBarPanelClickEventArgs(f.SBPn4, MouseButtons.Left, 2, 400, 5))
+        Assert.Equal("", f.SBPn4.Text)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub ANameTooLongForList1ShowsItsHint()
+        Quit(Main1())
+        ' prm.txt line 14 turns the hints of list 1 on.
+        IO.File.WriteAllLines(IO.Path.Combine(Application.StartupPath, "dat0", "prm.txt"), {"DejaVu Sans", "10", "DejaVu Sans", "10", "0", "0", "False", "0", "0", "False", "False", "False", "False", "True", "False", "False", "False"})
+        Dim f = Restart()
+        AddRecord(f, f.MIt9, "A name far too long for the width of list one")
+        AddRecord(f, f.MIt9, "B")
+        Dim hint As Control = f.Controls("pntt")
+        ' The pointer comes from below the rows, wherever the desktop's pointer has been.
+        Raise(f.LVE1, "MouseMove", New MouseEventArgs(MouseButtons.None, 0, 5, f.LVE1.ClientSize.Height - 2, 0))
+        For Each it As ListViewItem In f.LVE1.Items
+            Raise(f.LVE1, "MouseMove", New MouseEventArgs(MouseButtons.None, 0, it.Bounds.X + 5, it.Bounds.Y + 2, 0))
+            Assert.Equal(it.Index = 0, hint.Visible)
+        Next
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub ReferenceWithoutItsHlpFolderSaysHelpIsNotFound()
+        Dim f = Main1()
+        Assert.False(IO.Directory.Exists(IO.Path.Combine(Application.StartupPath, "Hlp")))
+        Box("OK")
+        f.MIt66.PerformClick()
+        Assert.Equal({"Help is not found"}, said)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub AboutShowsTheProgramAndItsVersion()
+        Dim f = Main1()
+        Dim shown As String = Nothing
+        Dlg(Of Form10)(Sub(d)
+                           shown = d.Label1.Text & " " & d.Label2.Text
+                           d.Button1.PerformClick()
+                       End Sub)
+        f.MIt68.PerformClick()
+        Assert.Equal("JalroNex Version 1.2.1.1", shown)
         Quit(f)
     End Sub
 
