@@ -92,6 +92,15 @@ Public Class DocumentTests
         Assert.Equal("hello world", File.ReadAllText(a))
         Assert.False(f.RTB1.Modified)
         Assert.False(f.bModif)
+        ' After Save document as, the quick save writes the new file.
+        Dim b As String = Path.Combine(Path.GetDirectoryName(a), "b.txt")
+        FileTo(b, 1)
+        f.MIt8.PerformClick()
+        f.RTB1.SelectedText = "!"
+        Raise(f.TBr1, "ButtonClick", New ToolBarButtonClickEventArgs(f.TBB3))
+        Assert.Equal("hello world!", File.ReadAllText(b))
+        Assert.Equal("hello world", File.ReadAllText(a))
+        Assert.Equal("Archive - " & b, f.Text)
         Quit(f)
     End Sub
 
@@ -183,7 +192,8 @@ Public Class DocumentTests
         Dim d As String = DocFolder()
         Dim a As String = PutFile(d, "a.txt", "new")
         Dim f = Main1()
-        f.RTB1.Text = "mine"
+        FocusOn(f.RTB1)
+        f.RTB1.SelectedText = "mine"
         Dim seen As New List(Of String)
         AnswerBox("No", seen, titled:=True)
         f.LdF(a)
@@ -194,6 +204,10 @@ Public Class DocumentTests
         f.LdF(a)
         Assert.Equal("new", f.RTB1.Text)
         Assert.Equal({a}, HistTxt())
+        ' The edits of the document replaced are not undone into the new one.
+        FocusOn(f.RTB1)
+        f.MItr26Undo.PerformClick()
+        Assert.Equal("new", f.RTB1.Text)
         Quit(f)
     End Sub
 

@@ -13,17 +13,13 @@ Public Class EditingTests
         Return f
     End Function
 
-    ''' <summary>
-    ''' Go to line with n typed. Windows gives the focus back to editor 1 when the dialog closes,
-    ''' Mono does not, so the reply does.
-    ''' </summary>
+    ''' <summary>Go to line with n typed.</summary>
     Private Shared Function GoTo1(ByVal f As Form1, ByVal n As String) As String
         Dim shown As String = Nothing
         Answer(Of Form5)(Sub(d)
                              shown = d.Label1.Text & " " & d.TextBox1.Text
                              d.TextBox1.Text = n
                              d.Button1.PerformClick()
-                             f.RTB1.Focus()
                          End Sub)
         f.MItr48ToLine.PerformClick()
         Return shown
@@ -36,15 +32,28 @@ Public Class EditingTests
         Return seen.Single()
     End Function
 
+    ''' <summary>
+    ''' A click with the mouse on a toolbar button, through the toolbar's own mouse messages: Mono's
+    ''' toolbar then takes the focus if it can.
+    ''' </summary>
+    Private Shared Sub Press(ByVal tb As ToolBar, ByVal b As ToolBarButton)
+        Dim wndProc As Reflection.MethodInfo = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        Dim at As New IntPtr((b.Rectangle.Y + 5) << 16 Or (b.Rectangle.X + 5))
+        For Each msg As Integer In {&H201, &H202}
+            wndProc.Invoke(tb, New Object() {Message.Create(tb.Handle, msg, New IntPtr(1), at)})
+        Next
+        Application.DoEvents()
+    End Sub
+
     <Fact>
     Public Sub UndoAndRedoFromTheToolbar()
         Dim f = With1("")
         f.RTB1.SelectedText = "one"
         Assert.True(f.TBB13.Enabled)
-        Click(f.TBr1, f.TBB13)
+        Press(f.TBr1, f.TBB13)
         Assert.Equal("", f.RTB1.Text)
         Assert.False(f.TBB13.Enabled)
-        Click(f.TBr1, f.TBB14)
+        Press(f.TBr1, f.TBB14)
         Assert.Equal("one", f.RTB1.Text)
         Quit(f)
     End Sub
@@ -52,16 +61,17 @@ Public Class EditingTests
     <Fact>
     Public Sub CutCopyAndPasteFromTheToolbar()
         Dim f = With1("hello world")
-        f.RTB1.Select(6, 5)
-        Click(f.TBr1, f.TBB10)
+        ' Mono raises SelectionChanged for a selection made with the mouse or the keys, not for Select.
+        f.RTB1.Select(6, 5) : Raise(f.RTB1, "SelectionChanged", EventArgs.Empty)
+        Press(f.TBr1, f.TBB10)
         Assert.Equal("world", Clipboard.GetText())
         Assert.True(f.TBB11.Enabled)
-        f.RTB1.Select(0, 6)
-        Click(f.TBr1, f.TBB9)
+        f.RTB1.Select(0, 6) : Raise(f.RTB1, "SelectionChanged", EventArgs.Empty)
+        Press(f.TBr1, f.TBB9)
         Assert.Equal("world", f.RTB1.Text)
         Assert.Equal("hello ", Clipboard.GetText())
         f.RTB1.Select(5, 0)
-        Click(f.TBr1, f.TBB11)
+        Press(f.TBr1, f.TBB11)
         ' Mono pastes the RTF that Cut put on the clipboard, with its closing paragraph mark.
         Assert.Equal("worldhello ", f.RTB1.Text.TrimEnd(ChrW(10)))
         Quit(f)

@@ -438,7 +438,9 @@ Partial Public Class Form1
                         ' ShiftHistoryFiles runs before LoadFile, so it runs even when the load
                         ' then fails. Load errors are swallowed silently.
                         ShiftHistoryFiles(strf)
+                        ' Windows' LoadFile empties the undo buffer; Mono's does not.
                         RTB1.LoadFile(strf, System.Windows.Forms.RichTextBoxStreamType.RichText)
+                        RTB1.ClearUndo()
                         ' With an archive open, only the document path is recorded and the
                         ' archive's title and saved state are kept. Without one, the file becomes
                         ' the titled, unmodified document.
@@ -464,6 +466,7 @@ Partial Public Class Form1
                             RTB1.Clear()                                    'RTBox1
                             bq8 = False
                             RTB1.LoadFile(strf, System.Windows.Forms.RichTextBoxStreamType.RichText)
+                            RTB1.ClearUndo()
                             If LVE1.Items.Count > 0 Then
                                 sD1 = strf
                             ElseIf LVE1.Items.Count = 0 Then
@@ -485,6 +488,7 @@ Partial Public Class Form1
                     If RTB2.Text.Trim = "" Then                                'RTBox2
                         ShiftHistoryFiles(strf)
                         RTB2.LoadFile(strf, System.Windows.Forms.RichTextBoxStreamType.RichText)
+                        RTB2.ClearUndo()
                         If LVE1.Items.Count > 0 Then
                             sD2 = strf
                         ElseIf LVE1.Items.Count = 0 Then
@@ -504,6 +508,7 @@ Partial Public Class Form1
                             RTB2.Clear()                                     'RTBox2
                             bq8 = False
                             RTB2.LoadFile(strf, System.Windows.Forms.RichTextBoxStreamType.RichText)
+                            RTB2.ClearUndo()
                             If LVE1.Items.Count > 0 Then
                                 sD2 = strf
                             ElseIf LVE1.Items.Count = 0 Then
@@ -526,6 +531,7 @@ Partial Public Class Form1
                     If RTB1.Text.Trim = "" Then                             'RTBox1
                         ShiftHistoryFiles(strf)
                         RTB1.LoadFile(strf, System.Windows.Forms.RichTextBoxStreamType.PlainText)
+                        RTB1.ClearUndo()
                         If LVE1.Items.Count > 0 Then
                             sD1 = strf
                         ElseIf LVE1.Items.Count = 0 Then
@@ -547,6 +553,7 @@ Partial Public Class Form1
                             RTB1.Clear()                                   'RTBox1
                             bq8 = False
                             RTB1.LoadFile(strf, System.Windows.Forms.RichTextBoxStreamType.PlainText)
+                            RTB1.ClearUndo()
                             If LVE1.Items.Count > 0 Then
                                 sD1 = strf
                             ElseIf LVE1.Items.Count = 0 Then
@@ -569,6 +576,7 @@ Partial Public Class Form1
                     If RTB2.Text.Trim = "" Then                                        'RTBox2
                         ShiftHistoryFiles(strf)
                         RTB2.LoadFile(strf, System.Windows.Forms.RichTextBoxStreamType.PlainText)
+                        RTB2.ClearUndo()
                         If LVE1.Items.Count > 0 Then
                             sD2 = strf
                         ElseIf LVE1.Items.Count = 0 Then
@@ -588,6 +596,7 @@ Partial Public Class Form1
                             RTB2.Clear()                                   'RTBox2
                             bq8 = False
                             RTB2.LoadFile(strf, System.Windows.Forms.RichTextBoxStreamType.PlainText)
+                            RTB2.ClearUndo()
                             If LVE1.Items.Count > 0 Then
                                 sD2 = strf
                             ElseIf LVE1.Items.Count = 0 Then
@@ -622,6 +631,7 @@ Partial Public Class Form1
                 RTB1.Clear()                            'RTBox1
                 Try
                     RTB1.LoadFile(strf, System.Windows.Forms.RichTextBoxStreamType.RichText)
+                    RTB1.ClearUndo()
                     If LVE1.Items.Count > 0 Then
                         sD1 = strf
                         ' Unlike LdF, a document dropped while an archive is open marks the
@@ -645,6 +655,7 @@ Partial Public Class Form1
                 RTB2.Clear()
                 Try
                     RTB2.LoadFile(strf, System.Windows.Forms.RichTextBoxStreamType.RichText)
+                    RTB2.ClearUndo()
                     If LVE1.Items.Count > 0 Then
                         sD2 = strf
                     ElseIf LVE1.Items.Count = 0 Then
@@ -665,6 +676,7 @@ Partial Public Class Form1
                 RTB1.Clear()                                      'RTBox1
                 Try
                     RTB1.LoadFile(strf, System.Windows.Forms.RichTextBoxStreamType.PlainText)
+                    RTB1.ClearUndo()
                     If LVE1.Items.Count > 0 Then
                         sD1 = strf
                         RTB1.Modified = True
@@ -686,6 +698,7 @@ Partial Public Class Form1
                 RTB2.Clear()
                 Try
                     RTB2.LoadFile(strf, System.Windows.Forms.RichTextBoxStreamType.PlainText)
+                    RTB2.ClearUndo()
                     If LVE1.Items.Count > 0 Then
                         sD2 = strf
                     ElseIf LVE1.Items.Count = 0 Then

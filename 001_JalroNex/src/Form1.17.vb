@@ -86,6 +86,8 @@ Partial Public Class Form1
                         Me.Text = "Archive - " & fDlg.FileName
                     End If
                 End If
+                ' A quick save (SaveFile01) then writes the new file.
+                sD1 = fDlg.FileName
                 Return True
             Else
                 Application.DoEvents()

@@ -176,9 +176,12 @@ Partial Public Class Form1
         If RTB1.ContainsFocus Then
             fom5.Label1.Text &= RTB1.Lines.Length.ToString & ")"
             dr = fom5.ShowDialog(Me)
+            ' Windows gives the focus back to the editor as the dialog closes, Mono only later.
+            RTB1.Focus()
         ElseIf RTB2.ContainsFocus Then
             fom5.Label1.Text &= RTB2.Lines.Length.ToString & ")"
             dr = fom5.ShowDialog(Me)
+            RTB2.Focus()
         End If
         Try
             ' A Line of -1 from the dialog means no jump is made. GotoLine checks focus again, so
