@@ -101,16 +101,17 @@ Public Class ArchiveTests
     End Function
 
     ''' <summary>
-    ''' Drops the dragged row on the target row: DragEnter, DragOver and DragDrop with the left
-    ''' button held (KeyState 1), as Windows raises them.
+    ''' Drops the dragged row on the target row: DragEnter, DragOver and DragDrop as Mono raises
+    ''' them, with KeyState 0 whatever the buttons, and the effect DragEnter set.
     ''' </summary>
     Private Shared Sub Drop(ByVal target As ListView, ByVal data As String, ByVal onto As String)
         Dim p As Point = Over(target, onto)
         Dim o As New DataObject(DataFormats.Text, data)
         Dim all As DragDropEffects = DragDropEffects.Move Or DragDropEffects.Copy
-        Raise(target, "DragEnter", New DragEventArgs(o, 1, p.X, p.Y, all, DragDropEffects.None))
-        Raise(target, "DragOver", New DragEventArgs(o, 1, p.X, p.Y, all, DragDropEffects.Move))
-        Raise(target, "DragDrop", New DragEventArgs(o, 1, p.X, p.Y, all, DragDropEffects.Move))
+        Dim e As New DragEventArgs(o, 0, p.X, p.Y, all, DragDropEffects.None)
+        Raise(target, "DragEnter", e)
+        Raise(target, "DragOver", New DragEventArgs(o, 0, p.X, p.Y, all, e.Effect))
+        Raise(target, "DragDrop", New DragEventArgs(o, 0, p.X, p.Y, all, e.Effect))
         Application.DoEvents()
     End Sub
 

@@ -68,9 +68,10 @@ Partial Public Class Form1
                 bEd3 = False
                 Exit Sub
             End If
-            ' KeyState 1 is the left button alone and 9 is the left button with Ctrl. Only these
-            ' give Move. DragDrop acts only on Move, so any other combination drops nothing.
-            If e.KeyState = 1 Or e.KeyState = 9 Then
+            ' KeyState 1 is the left button alone and 9 is the left button with Ctrl; Mono gives 0
+            ' for every drag. Only these give Move. DragDrop acts only on Move, so any other
+            ' combination drops nothing.
+            If e.KeyState = 0 Or e.KeyState = 1 Or e.KeyState = 9 Then
                 e.Effect = DragDropEffects.Move
             Else
                 e.Effect = DragDropEffects.None
@@ -217,7 +218,7 @@ Partial Public Class Form1
                 bEd2 = False
                 Exit Sub
             End If
-            If e.KeyState = 1 Or e.KeyState = 9 Then
+            If e.KeyState = 0 Or e.KeyState = 1 Or e.KeyState = 9 Then
                 e.Effect = DragDropEffects.Move
             Else
                 e.Effect = DragDropEffects.None

@@ -471,8 +471,10 @@ Partial Public Class Form1
                         If pntt IsNot Nothing Then pntt.Hide()
                         ' The text is drawn after Show through a Graphics from CreateGraphics,
                         ' which is not repainted. Anything that repaints the panel erases the text
-                        ' until the pointer reaches another item.
+                        ' until the pointer reaches another item: Mono paints it after Show, so
+                        ' that paint is let through first.
                         pntt.Show()
+                        Application.DoEvents()
                         gftt.DrawString(lvi.Text, lv1.Font, Brushes.Black, 0.0F, 0.0F)
                     Else
                         If pntt IsNot Nothing Then
@@ -527,6 +529,7 @@ Partial Public Class Form1
                         gftt = pntt.CreateGraphics()
                         If pntt IsNot Nothing Then pntt.Hide()
                         pntt.Show()
+                        Application.DoEvents()
                         gftt.DrawString(lvi.Text, lv1.Font, Brushes.Black, 0.0F, 0.0F)
                     Else
                         If pntt IsNot Nothing Then
@@ -586,6 +589,7 @@ Partial Public Class Form1
                             gftt = pntt.CreateGraphics()
                             If pntt IsNot Nothing Then pntt.Hide()
                             pntt.Show()
+                            Application.DoEvents()
                             gftt.DrawString(lvi.Text, lv1.Font, Brushes.Black, 0.0F, 0.0F)
                         Else
                             If pntt IsNot Nothing Then
@@ -651,6 +655,7 @@ Partial Public Class Form1
                             gftt = pntt.CreateGraphics()
                             If pntt IsNot Nothing Then pntt.Hide()
                             pntt.Show()
+                            Application.DoEvents()
                             gftt.DrawString(sLVie, lv1.Font, Brushes.Black, 0.0F, 0.0F)
                         Else
                             If pntt IsNot Nothing Then
