@@ -4,9 +4,11 @@ Imports JalroNex
 
 ''' <summary>
 ''' Printing editor 1 through PrDoc1's handlers, as PrintDocument raises them, on a page drawn into
-''' a bitmap: no printer is installed, so Print and the preview are not called.
+''' a bitmap: no printer is installed, so Print and the preview only report that.
 ''' </summary>
 Public Class PrintTests
+    Inherits TestBase
+
     ''' <summary>
     ''' Prints a job of Letter pages with inch margins: the character each page starts at, then the
     ''' one printing stopped at.
@@ -58,6 +60,27 @@ Public Class PrintTests
         Assert.Equal(2000, p(0))
         Assert.Equal(f.RTB1.SelectionStart + f.RTB1.SelectionLength, p.Last())
         Assert.True(p.Last() < f.RTB1.TextLength)
+        Quit(f)
+    End Sub
+
+    <Fact>
+    Public Sub PrintAndPreviewEachUseTheirOwnController()
+        Dim f = Main1()
+        f.RTB1.Text = "x"
+        Dim used As PrintController = Nothing
+        AddHandler f.PrDoc1.BeginPrint, Sub() used = f.PrDoc1.PrintController
+        ' What Mono's preview leaves in place.
+        f.PrDoc1.PrintController = New PreviewPrintController()
+        Box("OK")
+        Click(f.TBr1, f.TBB5)
+        Assert.IsType(Of PrintControllerWithStatusDialog)(used)
+        Assert.IsType(Of StandardPrintController)(MonoField(used, "underlyingController"))
+        ' The preview then prints through its own controller, not the one Print left.
+        used = Nothing
+        Box("OK")
+        waiting.Add(Answer(Of Form)(Sub(d) d.Close(), "PrintPreviewDialog", Function(d) used IsNot Nothing AndAlso Not Application.OpenForms.OfType(Of Form).Any(Function(m) m.GetType().Name = "MessageBoxForm")))
+        f.MIt17.PerformClick()
+        Assert.IsType(Of PreviewPrintController)(MonoField(used, "underlyingController"))
         Quit(f)
     End Sub
 End Class

@@ -238,13 +238,14 @@ Partial Public Class Form1
             ' A missing iMeasure value comes back as Nothing, which VB compares equal to "", so
             ' the region's IsMetric setting decides. "0" selects metric units.
             If iMeasure <> "" Then
-                If iMeasure = "0" Then
-                    ' On metric settings the margins, kept in hundredths of an inch, go to the
-                    ' dialog in tenths of a millimetre: 100 (one inch) becomes 254.
+                If iMeasure = "0" And Not bMono Then
+                    ' On metric settings the margins, kept in hundredths of an inch, go to Windows'
+                    ' dialog in tenths of a millimetre: 100 (one inch) becomes 254. Mono's dialog
+                    ' converts them itself.
                     mr = PrinterUnitConvert.Convert(mr, PrinterUnit.Display, PrinterUnit.TenthsOfAMillimeter)
                 End If
             Else
-                If bMet = True Then
+                If bMet = True And Not bMono Then
                     mr = PrinterUnitConvert.Convert(mr, PrinterUnit.Display, PrinterUnit.TenthsOfAMillimeter)
                 End If
             End If
@@ -262,7 +263,7 @@ Partial Public Class Form1
 
                 ' w is the printable width from PrDoc1's default page, in hundredths of an inch: a
                 ' page 850 wide with 100 on each side gives 650.
-                Dim w As Integer = PrDoc1.DefaultPageSettings.Bounds.Width - (PrDoc1.DefaultPageSettings.Margins.Left + PrDoc1.DefaultPageSettings.Margins.Right)
+                Dim w As Integer = PrDoc1.DefaultPageSettings.Bounds.Width - If(bMono, 0, PrDoc1.DefaultPageSettings.Margins.Left + PrDoc1.DefaultPageSettings.Margins.Right)
                 Dim x As Integer
 
                 If iMeasure <> "" Then
@@ -365,14 +366,14 @@ Partial Public Class Form1
                 myRI = New System.Globalization.RegionInfo(myCI.LCID)
                 bMet = myRI.IsMetric
                 If iMeasure <> "" Then
-                    If iMeasure = "0" Then
+                    If iMeasure = "0" And Not bMono Then
                         ' On cancel the earlier conversion is undone, so mr is back in hundredths
                         ' of an inch. On OK, mr takes the dialog's margins as they are, with no
                         ' conversion back.
                         mr = PrinterUnitConvert.Convert(mr, PrinterUnit.TenthsOfAMillimeter, PrinterUnit.Display)
                     End If
                 Else
-                    If bMet = True Then
+                    If bMet = True And Not bMono Then
                         mr = PrinterUnitConvert.Convert(mr, PrinterUnit.TenthsOfAMillimeter, PrinterUnit.Display)
                     End If
                 End If
@@ -390,6 +391,9 @@ Partial Public Class Form1
         Application.DoEvents()
         ' The stored margins are copied into the page-setup settings before every preview.
         PgSetDlg1.PageSettings.Margins = mr
+        ' Mono's preview prints through a controller with a status dialog that it finds in place
+        ' (such as Print leaves), and keeps its own there after; Windows puts the old one back.
+        PrDoc1.PrintController = Nothing
         If PrPrvDlg1.ShowDialog() = DialogResult.OK Then
             Application.DoEvents()
             ' The window title becomes the job name shown in the print queue.
@@ -413,6 +417,8 @@ Partial Public Class Form1
             Application.DoEvents()
             PrDoc1.DocumentName = Me.Text
             Try
+                ' Windows' default controller: a preview may have left Mono's own in place.
+                PrDoc1.PrintController = New PrintControllerWithStatusDialog(New StandardPrintController())
                 PrDoc1.Print()
             Catch exc As Exception
                 MessageBox.Show(exc.Message)

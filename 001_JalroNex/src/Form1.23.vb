@@ -422,7 +422,7 @@ Partial Public Class Form1
 
             ' This is the page width minus the left and right margins, in hundredths of an inch.
             ' Example: 850 wide with 100 on each side gives 650.
-            Dim ClientSize1 As Integer = Me.PrDoc1.DefaultPageSettings.Bounds.Width - (Me.PrDoc1.DefaultPageSettings.Margins.Left + Me.PrDoc1.DefaultPageSettings.Margins.Right)
+            Dim ClientSize1 As Integer = Me.PrDoc1.DefaultPageSettings.Bounds.Width - If(bMono, 0, Me.PrDoc1.DefaultPageSettings.Margins.Left + Me.PrDoc1.DefaultPageSettings.Margins.Right)
 
             Dim ClientSize2 As Integer
 
@@ -906,7 +906,8 @@ Partial Public Class Form1
                     System.Windows.Forms.Application.DoEvents()
                     ' Printing starts directly, because PrDlg1 is configured but not shown here.
                     ' Any exception from Print is reported in a message box, and the form stays
-                    ' open.
+                    ' open. The controller is Windows' default, as in MIt18_Click.
+                    Me.PrDoc1.PrintController = New PrintControllerWithStatusDialog(New Drawing.Printing.StandardPrintController())
                     Me.PrDoc1.Print()
                 Catch ex1 As Exception
                     MessageBox.Show(ex1.Message)

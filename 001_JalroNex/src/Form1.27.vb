@@ -35,7 +35,7 @@ Partial Public Class Form1
                     ' The printable width is the page width minus the left and right margins, in
                     ' hundredths of an inch. For example, an 850-wide page with margins of 100 on
                     ' each side gives 650.
-                    pwd1 = PrDoc1.DefaultPageSettings.Bounds.Width - (PrDoc1.DefaultPageSettings.Margins.Left + PrDoc1.DefaultPageSettings.Margins.Right)
+                    pwd1 = PrDoc1.DefaultPageSettings.Bounds.Width - If(bMono, 0, PrDoc1.DefaultPageSettings.Margins.Left + PrDoc1.DefaultPageSettings.Margins.Right)
                     If pwd1 > 0 Then
                         If imes <> "" Then
                             If imes = "0" Then
@@ -318,7 +318,7 @@ Partial Public Class Form1
             myRI = New RegionInfo(myCI.LCID)
             bMet = myRI.IsMetric
             Try
-                pwd1 = PrDoc1.DefaultPageSettings.Bounds.Width - (PrDoc1.DefaultPageSettings.Margins.Left + PrDoc1.DefaultPageSettings.Margins.Right)
+                pwd1 = PrDoc1.DefaultPageSettings.Bounds.Width - If(bMono, 0, PrDoc1.DefaultPageSettings.Margins.Left + PrDoc1.DefaultPageSettings.Margins.Right)
                 If pwd1 > 0 Then
                     If imes <> "" Then
                         If imes = "0" Then
@@ -396,7 +396,7 @@ Partial Public Class Form1
             myRI = New RegionInfo(myCI.LCID)
             bMet = myRI.IsMetric
             Try
-                pwd1 = PrDoc1.DefaultPageSettings.Bounds.Width - (PrDoc1.DefaultPageSettings.Margins.Left + PrDoc1.DefaultPageSettings.Margins.Right)
+                pwd1 = PrDoc1.DefaultPageSettings.Bounds.Width - If(bMono, 0, PrDoc1.DefaultPageSettings.Margins.Left + PrDoc1.DefaultPageSettings.Margins.Right)
                 If pwd1 > 0 Then
                     If imes <> "" Then
                         If imes = "0" Then

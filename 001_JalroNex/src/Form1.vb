@@ -547,6 +547,12 @@ Partial Public Class Form1 : Inherits System.Windows.Forms.Form
     Dim myRI As System.Globalization.RegionInfo
     Private bMet As Boolean
     ''' <summary>
+    ''' Running on Mono, whose page setup dialog takes and gives the margins in hundredths of an
+    ''' inch on metric settings too, and whose page Bounds lie inside the margins (Windows' are
+    ''' the whole page).
+    ''' </summary>
+    Private bMono As Boolean = Not Type.GetType("Mono.Runtime") Is Nothing
+    ''' <summary>
     ''' Array fields such as this one stay Nothing until an array is assigned. Reading Length or an
     ''' element before then throws NullReferenceException. The same applies to ch, ch2 and mas.
     ''' </summary>
