@@ -391,7 +391,7 @@ Public Class EditingTests
     End Sub
 
     <Fact>
-    Public Sub ASelectionMonoCannotMeasureLeavesTheButtonsAsTheyAre()
+    Public Sub ASelectionMonoCannotReadLeavesTheButtonsAndBoxesAsTheyAre()
         ' Mono's SelectionAlignment throws inside a line wrapped in a narrow editor.
         Dim f = Main1()
         f.MIt93.PerformClick()
@@ -400,6 +400,15 @@ Public Class EditingTests
         FocusOn(f.RTB2)
         f.RTB2.Select(6, 0)
         Assert.True(f.TBB26.Pushed)
+        ' Its SelectionFont throws on a line typed after a word replaced at the text's end, as
+        ' Replace leaves it: the key goes on.
+        f.RTB1.Text = "a cat"
+        f.RTB1.Select(2, 3)
+        f.RTB1.SelectedText = "dog"
+        Dim typed As Message = Message.Create(f.RTB1.Handle, &H102, New IntPtr(13), IntPtr.Zero)
+        GetType(RichTextBox).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f.RTB1, New Object() {typed})
+        Raise(f.RTB1, "KeyUp", New KeyEventArgs(Keys.Enter))
+        Assert.Equal("a dog" & vbLf, f.RTB1.Text)
         Quit(f)
     End Sub
 

@@ -102,8 +102,8 @@ Partial Public Class Form1
     'Выделение шрифта,размера шрифта при позиции курсора
     Private Sub RTB1_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles RTB1.KeyUp, RTB2.KeyUp
         Dim rtb As RichTextBox = sender
-        If Not rtb.SelectionFont Is Nothing Then
-            Try
+        Try
+            If Not rtb.SelectionFont Is Nothing Then
                 Dim sFontName As String = rtb.SelectionFont.Name
                 Dim sFontSize As String = CInt(rtb.SelectionFont.Size)
                 If Cmb2.Items.Contains(sFontName) Then ' выделяем в списке 
@@ -112,9 +112,9 @@ Partial Public Class Form1
                 If Cmb3.Items.Contains(sFontSize) Then ' - // - 
                     Cmb3.SelectedItem = sFontSize      ' - // - 
                 End If
-            Catch exc As Exception
-            End Try
-        End If
+            End If
+        Catch exc As Exception
+        End Try
     End Sub
 
     Private Sub Form1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
