@@ -88,12 +88,12 @@ Public Class EditingTests
 
     ''' <summary>
     ''' A key with modifiers as Windows Forms hands it to the focused control, whose ProcessCmdKey
-    ''' passes it up to the form and its menu.
+    ''' passes it up to the form and its menu; whether the key was taken.
     ''' </summary>
-    Private Shared Sub Press(ByVal c As Control, ByVal k As Keys)
+    Private Shared Function Press(ByVal c As Control, ByVal k As Keys) As Boolean
         Dim m As Message = Message.Create(c.Handle, &H100, New IntPtr(k And Keys.KeyCode), IntPtr.Zero)
-        GetType(Control).GetMethod("ProcessCmdKey", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, New Object() {m, k})
-    End Sub
+        Return CBool(GetType(Control).GetMethod("ProcessCmdKey", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, New Object() {m, k}))
+    End Function
 
     <Fact>
     Public Sub EditShortcutsWorkBeforeTheEditMenuWasOpened()
@@ -103,6 +103,8 @@ Public Class EditingTests
         f.RTB1.Undo()
         Press(f.RTB1, Keys.Control Or Keys.Y)
         Assert.Equal("one two", f.RTB1.Text)
+        ' With nothing left to redo the editor still takes the key, which Mono would type as a letter.
+        Assert.True(Press(f.RTB1, Keys.Control Or Keys.Y))
         Press(f.RTB1, Keys.Control Or Keys.F)
         Dim d8 As Form8 = Application.OpenForms.OfType(Of Form8)().Single(Function(x) x.frm8 Is f)
         Assert.True(d8.Visible)

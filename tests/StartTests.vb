@@ -90,25 +90,35 @@ Public Class StartTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Runs act on the main window once Main has shown it (its Load done: Mono's shown_raised) after
+    ''' Try on Form4, with no dialog over it; Api1 takes the test host's first argument for a
+    ''' document: its "not found", which Load shows, is answered.
+    ''' </summary>
+    Private Sub OnMain(ByVal offered As List(Of Boolean), ByVal act As Action(Of Form1))
+        OnForm4(offered, Sub(d) d.Button1.PerformClick())
+        Box("OK")
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                Dim f As Form1 = Application.OpenForms.OfType(Of Form1)().FirstOrDefault(Function(x) CBool(MonoField(x, "shown_raised")))
+                                If f Is Nothing OrElse Application.OpenForms.OfType(Of Form)().Any(Function(x) x.Visible AndAlso x.Modal) Then Exit Sub
+                                tm.Stop()
+                                act(f)
+                            End Sub
+        waiting.Add(tm)
+        tm.Start()
+    End Sub
+
     <Fact>
     Public Sub AFirstStartOffersTryWhichWritesMnsAndOpensTheProgram()
         Dim offered As New List(Of Boolean)
         Dim shown As Boolean
-        OnForm4(offered, Sub(d) d.Button1.PerformClick())
-        ' Api1 takes the test host's first argument for a document: its "not found" is answered.
-        Box("OK")
-        Dim tm As New Timer With {.Interval = 50}
-        AddHandler tm.Tick, Sub()
-                                Dim f As Form1 = Application.OpenForms.OfType(Of Form1)().FirstOrDefault(Function(x) x.Visible AndAlso x.Modal)
-                                If f Is Nothing OrElse Application.OpenForms.OfType(Of Form)().Any(Function(x) x.Visible AndAlso x.Modal AndAlso x IsNot f) Then Exit Sub
-                                tm.Stop()
-                                shown = True
-                                Dim t As Timer = AnswerBox("No")
-                                f.Close()
-                                t.Dispose()
-                            End Sub
-        waiting.Add(tm)
-        tm.Start()
+        OnMain(offered, Sub(f)
+                            shown = True
+                            Dim t As Timer = AnswerBox("No")
+                            f.Close()
+                            t.Dispose()
+                        End Sub)
         Main()
         Assert.Equal({True, True, True}, offered)
         Assert.Equal("", Value(Za, "mns"))
@@ -175,6 +185,21 @@ Public Class StartTests
         Raise(f.MIt1, "Popup", EventArgs.Empty)
         Assert.True(f.IsDisposed)
         Assert.Equal(2, said.Count)
+    End Sub
+
+    <Fact>
+    Public Sub WithNmr2TheEditMenuEndsTheProgram()
+        Using k As RegistryKey = Registry.LocalMachine.CreateSubKey(Za)
+            k.SetValue("Nmr2", "")
+        End Using
+        ' Main runs on a thread of its own, so that a loop the menu leaves running cannot hold the test.
+        Dim t As New Threading.Thread(Sub()
+                                          OnMain(New List(Of Boolean), Sub(f) Raise(f.MIt2, "Popup", EventArgs.Empty))
+                                          Start()
+                                      End Sub) With {.IsBackground = True}
+        t.SetApartmentState(Threading.ApartmentState.STA)
+        t.Start()
+        Assert.True(t.Join(20000))
     End Sub
 
     <Fact>

@@ -439,7 +439,7 @@ Partial Public Class Form1
     Private Sub MIt2_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles MIt2.Popup
 
         If MMnu1.MenuItems.Contains(MIt7) = False Then
-            Me.Close()
+            Me.Close() : Exit Sub
         End If
 
         rgk = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\ZA\1.2.1.1\")
@@ -447,7 +447,7 @@ Partial Public Class Form1
             Dim avnames() As String = rgk.GetValueNames
             Dim ip As Integer = Array.IndexOf(avnames, "Nmr2")
             rgk.Close()
-            If ip >= 0 Then Me.Close()
+            If ip >= 0 Then Me.Close() : Exit Sub
         End If
 
         Application.DoEvents()
@@ -640,14 +640,16 @@ Partial Public Class Form1
     ''' <summary>
     ''' A shortcut of an Edit menu item opens the menu first, so that MIt2_Popup sets the items'
     ''' state, and then runs the item if it is enabled, as Windows does; Mono runs no Popup and only
-    ''' an item already enabled (Ctrl+F, Ctrl+Y and Ctrl+G start disabled).
+    ''' an item already enabled (Ctrl+F, Ctrl+Y and Ctrl+G start disabled). The key of a disabled item
+    ''' is taken too while an editor has the focus: the Popup's DoEvents may have taken the Ctrl key's
+    ''' release, and Mono would type the key's letter.
     ''' </summary>
     Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
         For Each mi As MenuItem In MIt2.MenuItems
             If MIt2.Enabled AndAlso mi.Shortcut <> Shortcut.None AndAlso CInt(mi.Shortcut) = CInt(keyData) Then
                 MIt2_Popup(MIt2, EventArgs.Empty)
                 If mi.Enabled Then mi.PerformClick()
-                Return mi.Enabled
+                Return mi.Enabled OrElse RTB1.Focused OrElse RTB2.Focused
             End If
         Next
         Return MyBase.ProcessCmdKey(msg, keyData)

@@ -29,7 +29,7 @@ Module Module1
                 F2.ShowDialog()
                 If F2.DialogResult <> Windows.Forms.DialogResult.OK Then Exit Sub
             End If
-            f1.ShowDialog()
+            Application.Run(f1)
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
