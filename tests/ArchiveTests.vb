@@ -73,15 +73,6 @@ Public Class ArchiveTests
         Application.DoEvents()
     End Sub
 
-    ''' <summary>Types into an editor as the keyboard does: WM_CHAR through its window procedure.</summary>
-    Private Shared Sub TypeIn(ByVal rtb As RichTextBox, ByVal text As String)
-        Dim wp As MethodInfo = GetType(Control).GetMethod("WndProc", BindingFlags.Instance Or BindingFlags.NonPublic)
-        For Each c As Char In text
-            wp.Invoke(rtb, New Object() {Message.Create(rtb.Handle, &H102, New IntPtr(AscW(c)), IntPtr.Zero)})
-        Next
-        Application.DoEvents()
-    End Sub
-
     ''' <summary>A document of list 3 edited in DlgRn32 (F2): its cells in column order.</summary>
     Private Sub EditRow(ByVal f As Form1, ByVal doc As String, ParamArray cells As String())
         Pick(f.LVE31, doc)

@@ -407,8 +407,7 @@ Public Class EditingTests
         f.RTB1.Text = "a cat"
         f.RTB1.Select(2, 3)
         f.RTB1.SelectedText = "dog"
-        Dim typed As Message = Message.Create(f.RTB1.Handle, &H102, New IntPtr(13), IntPtr.Zero)
-        GetType(RichTextBox).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f.RTB1, New Object() {typed})
+        TypeIn(f.RTB1, vbCr)
         Raise(f.RTB1, "KeyUp", New KeyEventArgs(Keys.Enter))
         Assert.Equal("a dog" & vbLf, f.RTB1.Text)
         Quit(f)

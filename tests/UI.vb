@@ -56,6 +56,15 @@ Friend Module UI
         Raise(cm, "Popup", EventArgs.Empty)
     End Sub
 
+    ''' <summary>Types into an editor as the keyboard does: WM_CHAR through its window procedure.</summary>
+    Friend Sub TypeIn(ByVal rtb As RichTextBox, ByVal text As String)
+        Dim wp As MethodInfo = GetType(Control).GetMethod("WndProc", BindingFlags.Instance Or BindingFlags.NonPublic)
+        For Each c As Char In text
+            wp.Invoke(rtb, New Object() {Message.Create(rtb.Handle, &H102, New IntPtr(AscW(c)), IntPtr.Zero)})
+        Next
+        Application.DoEvents()
+    End Sub
+
     ''' <summary>A field of an object of Mono's own classes, whose dialogs keep their boxes and texts private.</summary>
     Friend Function MonoField(ByVal o As Object, ByVal name As String) As Object
         Dim t As Type = o.GetType()
