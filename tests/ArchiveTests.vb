@@ -20,12 +20,18 @@ Public Class ArchiveTests
 
 #Region " Helpers "
 
-    ''' <summary>Answers Mono's file dialog: the path as the file name, then Save (or the button given).</summary>
+    ''' <summary>
+    ''' Answers Mono's file dialog: the path as the file name, then Save (or the button given); a
+    ''' folder, then names in it, where the path is the two joined by ChrW(0). The folder becomes
+    ''' the dialog's last folder, which must stay.
+    ''' </summary>
     Private Sub SaveAs(ByVal pth As String, Optional ByVal button As String = "Save")
         Dlg(Of Form)(Sub(d)
                          Dim cs = d.Controls.Cast(Of Control)()
-                         cs.OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = pth
-                         cs.OfType(Of Button).First(Function(b) b.Text = button).PerformClick()
+                         For Each p As String In pth.Split(ChrW(0))
+                             cs.OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = p
+                             cs.OfType(Of Button).First(Function(b) b.Text = button).PerformClick()
+                         Next
                      End Sub, "DialogForm")
     End Sub
 
@@ -337,16 +343,19 @@ Public Class ArchiveTests
     End Sub
 
     ''' <summary>
-    ''' Form3 with "S", List names and its contents box ticked, the file chosen in the file dialog
-    ''' and read in code page cp as Form7 sets it (0 the default): one record holding the text.
+    ''' Form3 with "S", List names and its contents box ticked, the file and gone chosen in the
+    ''' file dialog (gone then removed) and read in code page cp as Form7 sets it (0 the default):
+    ''' a record for each holding its text.
     ''' </summary>
-    Private Sub FileList(ByVal item As MenuItem, ByVal file As String, ByVal cp As Integer)
+    Private Sub FileList(ByVal item As MenuItem, ByVal file As String, ByVal cp As Integer, ByVal gone As String)
+        IO.File.WriteAllText(gone, "gone")
         Dlg(Of Form3)(Sub(d)
                           d.CheckBox2.Checked = True
                           d.CheckBox1.Checked = False
                           d.ncod = cp
-                          SaveAs(file, "Open")
+                          SaveAs(Path.GetDirectoryName(file) & ChrW(0) & """" & Path.GetFileName(file) & """ """ & Path.GetFileName(gone) & """", "Open")
                           d.Button3.PerformClick()
+                          IO.File.Delete(gone)
                           d.Button1.PerformClick()
                       End Sub)
         item.PerformClick()
@@ -357,15 +366,20 @@ Public Class ArchiveTests
     Public Sub AddTwoAndThreeFromAFileListStoreEachFilesTextAsItIs()
         Dim f = Main1()
         AddRecord(f, f.MIt9, "Vol")
-        Dim a As String = Path.Combine(tmp, "a.txt"), b As String = Path.Combine(tmp, "b.txt")
+        ' In the temporary folder itself, which stays, as the file dialog's last folder.
+        Dim a As String = Path.Combine(Path.GetTempPath(), "jalronex_a.txt"), b As String = Path.Combine(Path.GetTempPath(), "jalronex_b.txt")
         File.WriteAllText(a, "The quick brown fox jumps ov.")
         File.WriteAllText(b, "Second file")
-        FileList(f.MIt26, a, 0)
-        FileList(f.MIt27, b, 20866)
-        For Each doc In {"a.txt", "b.txt"}
-            Dim k55 As Integer = Find(il3, doc).znach55
-            Assert.Equal(File.ReadAllText(Path.Combine(tmp, doc)), sl.Cast(Of Clsl).Single(Function(c) c.kl55 = k55).tt55)
+        Dim c As String = Path.Combine(Path.GetTempPath(), "jalronex_c.txt"), d As String = Path.Combine(Path.GetTempPath(), "jalronex_d.txt")
+        FileList(f.MIt26, a, 0, c)
+        FileList(f.MIt27, b, 20866, d)
+        ' A file that cannot be read gets no text, not the text of the file before it.
+        For Each doc In {a, b, c, d}
+            Dim k55 As Integer = Find(il3, Path.GetFileName(doc)).znach55
+            Assert.Equal(If(File.Exists(doc), File.ReadAllText(doc), ""), sl.Cast(Of Clsl).Single(Function(x) x.kl55 = k55).tt55)
         Next
+        File.Delete(a)
+        File.Delete(b)
         Quit(f)
     End Sub
 

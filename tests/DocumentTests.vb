@@ -101,6 +101,14 @@ Public Class DocumentTests
         Assert.Equal("hello world!", File.ReadAllText(b))
         Assert.Equal("hello world", File.ReadAllText(a))
         Assert.Equal("Archive - " & b, f.Text)
+        ' A quick save that fails offers Save as; cancelled, the document is still unsaved.
+        File.Delete(b)
+        Directory.CreateDirectory(b)
+        f.RTB1.SelectedText = "?"
+        Answer(Of Form)(Sub(d) DirectCast(MonoField(MonoField(d, "owner"), "cancelButton"), Button).PerformClick(), "DialogForm")
+        Raise(f.TBr1, "ButtonClick", New ToolBarButtonClickEventArgs(f.TBB3))
+        Assert.True(f.RTB1.Modified)
+        Assert.Equal("Archive - " & b, f.Text)
         Quit(f)
     End Sub
 

@@ -133,8 +133,8 @@ Partial Public Class Form1
                         ' Insert at jc and then RemoveAt(jc + 1) replace the record in place, so
                         ' its position and the list count stay the same and the loop bounds remain
                         ' valid. There is no Exit For, so every il3 record whose znach55 equals
-                        ' spr gets the target's znach22 and znach44, keeps its dat1 and takes da1.
-                        il3.Insert(jc, New imin(ss3, d22, d44, spr, ismn.dat1, da1))
+                        ' spr gets the target's znach22 and znach44, keeps its name and dat1 and takes da1.
+                        il3.Insert(jc, New imin(ismn.name22, d22, d44, spr, ismn.dat1, da1))
                         il3.RemoveAt(jc + 1)
                     End If
                 Next

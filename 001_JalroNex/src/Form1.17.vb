@@ -155,7 +155,7 @@ Partial Public Class Form1
 
                     Catch exc As Exception
                         sD1 = ""
-                        SaveFile1()
+                        Return SaveFile1()
                     End Try
                     ' The modified flags and the title are reset only when the archive list is
                     ' empty. Otherwise they still reflect the archive.
@@ -170,7 +170,7 @@ Partial Public Class Form1
 
                     Catch exc As Exception
                         sD1 = ""
-                        SaveFile1()
+                        Return SaveFile1()
                     End Try
                     If LVE1.Items.Count = 0 Then
                         RTB1.Modified = False

@@ -362,7 +362,8 @@ Partial Public Class Form1
                                     pr2()
                                     pr3()
                                     ' A file that fails to open or read is not reported. Its
-                                    ' record has already been built and the loop goes on.
+                                    ' record has already been built, gets no text, and the loop
+                                    ' goes on.
                                     Try
                                         sr = New StreamReader(stCopy, System.Text.Encoding.Default)
                                         Do While sr.Peek >= 0
@@ -373,6 +374,7 @@ Partial Public Class Form1
                                         If sr IsNot Nothing Then sr.Close()
                                         strr = bu.ToString
                                     Catch ex As Exception
+                                        strr = ""
                                         If sr IsNot Nothing Then sr.Close()
                                     End Try
 
@@ -461,6 +463,7 @@ Partial Public Class Form1
                                         strr = fxdef.GetString(bt2)
 
                                     Catch ex As Exception
+                                        strr = ""
                                         If sr IsNot Nothing Then sr.Close()
                                     End Try
 

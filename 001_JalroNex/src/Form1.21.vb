@@ -247,7 +247,7 @@ Partial Public Class Form1
 
                                         ' A file that cannot be opened or read does not stop the
                                         ' batch. Its reader is closed and its record is still
-                                        ' added.
+                                        ' added, with no text.
                                         Try
 
                                             stmr = New System.IO.StreamReader(ss7, System.Text.Encoding.Default)
@@ -266,6 +266,7 @@ Partial Public Class Form1
                                             f_file = sb12.ToString
 
                                         Catch ex As Exception
+                                            f_file = ""
 
                                             If stmr Is Nothing Then
                                             Else
@@ -375,6 +376,7 @@ Partial Public Class Form1
                                             f_file = encoding1.GetString(getutf)
 
                                         Catch ex As Exception
+                                            f_file = ""
 
                                             If stmr Is Nothing Then
                                             Else
@@ -762,6 +764,7 @@ Partial Public Class Form1
                                             f_file = sb12.ToString
 
                                         Catch ex As Exception
+                                            f_file = ""
 
                                             If stmr Is Nothing Then
                                             Else
@@ -868,6 +871,7 @@ Partial Public Class Form1
                                             f_file = encoding1.GetString(getutf)
 
                                         Catch ex As Exception
+                                            f_file = ""
 
                                             If stmr Is Nothing Then
                                             Else
