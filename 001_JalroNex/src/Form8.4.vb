@@ -649,6 +649,7 @@ LO05:
 
             Next
 
+            rtf.Dispose()
             nF = nF + p101
         End If
 
@@ -919,6 +920,7 @@ LO06:
 
             Next
 
+            rtf5.Dispose()
             nF = nF + p124
         End If
 
@@ -1168,6 +1170,7 @@ LO07:
 
             Next
 
+            rtf11.Dispose()
             nF = nF + p127
         End If
 

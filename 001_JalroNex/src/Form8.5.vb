@@ -318,6 +318,7 @@ Partial Public Class Form8
                     End If
                 Next
             Next
+            rtb.Dispose()
             ' xj holds the hits from every note searched in this block.
             nF = nF + xj : xj = 0
         End If
@@ -458,6 +459,7 @@ Partial Public Class Form8
                     Next
                 End If
             Next
+            rtb1.Dispose()
             nF = nF + kf : kf = 0
         End If
 
@@ -589,6 +591,7 @@ Partial Public Class Form8
                     Next
                 End If
             Next
+            rtb.Dispose()
             nF = nF + lk : lk = 0
         End If
 

@@ -537,6 +537,7 @@ Partial Public Class Form8
                     End If
                 Next
             Next
+            rtb.Dispose()
             ' subamsg counts only this block's hits and is added once all loops finish.
             nF = nF + subamsg
         End If
@@ -754,6 +755,7 @@ Partial Public Class Form8
                     Next
                 End If
             Next
+            rtb2.Dispose()
             nF = nF + cpsub
         End If
 
@@ -964,6 +966,7 @@ Partial Public Class Form8
                     Next
                 End If
             Next
+            rtb3.Dispose()
             nF = nF + cpsub
         End If
 

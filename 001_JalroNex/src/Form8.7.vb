@@ -462,6 +462,7 @@ Partial Public Class Form8
 
             ' This is only reached when the loops finish, not when the window is hidden during the
             ' search.
+            rt1.Dispose()
             nF += nrr111
 
         End If
@@ -651,6 +652,7 @@ Partial Public Class Form8
 
             Next
 
+            rt2.Dispose()
             nF += nrr1111
 
         End If
@@ -832,6 +834,7 @@ Partial Public Class Form8
 
             Next
 
+            rt2.Dispose()
             nF += nrr11111
 
         End If
