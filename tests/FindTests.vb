@@ -378,21 +378,27 @@ Public Class FindTests
         Quit(f)
     End Sub
 
+    ' With Whole word the overlapping hits are "a a" at 0 and 2 in "a a a".
+    Private Shared ReadOnly Overlap()() As String = {New String() {"aaa", "aa", "|||1|aa", "ba"}, New String() {"a a a", "a a", "|||2|a a", "b a"}}
+
     <Fact>
     Public Sub OverlappingHitsAreAllFoundButReplacedOnceFromTheLeft()
         Dim f = Main1()
         Dim d = Open(f, f.RTB1, "aaa", "aa", "b")
-        For v As Integer = 0 To 1
+        For v As Integer = 0 To 3
+            Dim o() As String = Overlap(v \ 2)
             Opt(d, v)
-            f.RTB1.Text = "aaa"
+            d.ComboBox1.Text = o(1)
+            f.RTB1.Text = o(0)
             d.Button3.PerformClick()
-            Assert.Equal({"|||0|aaa", "|||1|aa"}, Rows(d))
+            Assert.Equal({"|||0|" & o(0), o(2)}, Rows(d))
             For Each rtf As Boolean In {True, False}
                 RtfMode(f, rtf)
-                f.RTB1.Text = "aaa"
+                f.RTB1.Text = o(0)
                 f.RTB1.Select(0, 0)
                 d.Button1.PerformClick()
-                Assert.Equal("ba", f.RTB1.Text)
+                Assert.Equal(o(3), f.RTB1.Text)
+                Assert.StartsWith(" It Replaced - 1 ", d.StatusBarPanel1.Text)
             Next
         Next
         Done(f, d)
