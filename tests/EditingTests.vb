@@ -229,6 +229,22 @@ Public Class EditingTests
         f.Cmb5.Text = "200"
         Key(f.Cmb5, ChrW(13))
         Assert.Equal(2.0F, f.RTB1.ZoomFactor)
+        ' Wrapped at the page width (a right margin, as Parameters sets it), on the metric setting
+        ' of the tests: the margin is the page's width at 96 pixels to the inch, times the zoom,
+        ' typed, picked from the list, or fitted to the window.
+        Dim page As Double = f.PrDoc1.DefaultPageSettings.Bounds.Width * 96.19 / 100
+        f.RTB1.RightMargin = 500
+        Key(f.Cmb5, ChrW(13))
+        Assert.InRange(f.RTB1.RightMargin, page * 2 - 4, page * 2 + 4)
+        Raise(f.Cmb5, "Enter", EventArgs.Empty)
+        f.Cmb5.DroppedDown = True
+        f.Cmb5.SelectedIndex = 3
+        Raise(f.Cmb5, "SelectionChangeCommitted", EventArgs.Empty)
+        f.Cmb5.DroppedDown = False
+        Assert.InRange(f.RTB1.RightMargin, page * 1.5 - 3, page * 1.5 + 3)
+        f.Cmb5.SelectedIndex = 11
+        Key(f.Cmb5, ChrW(13))
+        Assert.InRange(f.RTB1.ZoomFactor, f.RTB1.ClientSize.Width / page * 0.98, f.RTB1.ClientSize.Width / page * 1.02)
         Quit(f)
     End Sub
 

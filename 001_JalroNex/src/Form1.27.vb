@@ -40,10 +40,10 @@ Partial Public Class Form1
                         If imes <> "" Then
                             If imes = "0" Then
                                 Dim st2 As Integer
-                                ' Display units are hundredths of an inch, so 650 becomes 16510
-                                ' hundredths of a millimetre. Dividing by 100 then gives 165.1 mm
-                                ' before the scale factor is applied.
-                                st2 = PrinterUnitConvert.Convert(pwd1, PrinterUnit.Display, PrinterUnit.HundredthsOfAMillimeter)
+                                ' Display units are hundredths of an inch, so 650 becomes 1651
+                                ' tenths of a millimetre. Dividing by 100 then gives 16.51 cm
+                                ' before the pixels-per-centimetre factor is applied.
+                                st2 = PrinterUnitConvert.Convert(pwd1, PrinterUnit.Display, PrinterUnit.TenthsOfAMillimeter)
                                 st = st2 / 100 * 37.87
                             Else
                                 ' For example, 650 * 96.19 / 100 = 625.235, which is stored in the
@@ -53,7 +53,7 @@ Partial Public Class Form1
                         Else
                             If bMet Then
                                 Dim st2 As Integer
-                                st2 = PrinterUnitConvert.Convert(pwd1, PrinterUnit.Display, PrinterUnit.HundredthsOfAMillimeter)
+                                st2 = PrinterUnitConvert.Convert(pwd1, PrinterUnit.Display, PrinterUnit.TenthsOfAMillimeter)
                                 st = st2 / 100 * 37.87
                             Else
                                 st = pwd1 * 96.19 / 100
@@ -323,7 +323,7 @@ Partial Public Class Form1
                     If imes <> "" Then
                         If imes = "0" Then
                             Dim pwd2 As Integer
-                            pwd2 = PrinterUnitConvert.Convert(pwd1, PrinterUnit.Display, PrinterUnit.HundredthsOfAMillimeter)
+                            pwd2 = PrinterUnitConvert.Convert(pwd1, PrinterUnit.Display, PrinterUnit.TenthsOfAMillimeter)
                             pwd = pwd2 / 100 * 37.87
                         Else
                             pwd = pwd1 * 96.19 / 100
@@ -331,7 +331,7 @@ Partial Public Class Form1
                     Else
                         If bMet Then
                             Dim pwd2 As Integer
-                            pwd2 = PrinterUnitConvert.Convert(pwd1, PrinterUnit.Display, PrinterUnit.HundredthsOfAMillimeter)
+                            pwd2 = PrinterUnitConvert.Convert(pwd1, PrinterUnit.Display, PrinterUnit.TenthsOfAMillimeter)
                             pwd = pwd2 / 100 * 37.87
                         Else
                             pwd = pwd1 * 96.19 / 100
@@ -401,7 +401,7 @@ Partial Public Class Form1
                     If imes <> "" Then
                         If imes = "0" Then
                             Dim pwd2 As Integer
-                            pwd2 = PrinterUnitConvert.Convert(pwd1, PrinterUnit.Display, PrinterUnit.HundredthsOfAMillimeter)
+                            pwd2 = PrinterUnitConvert.Convert(pwd1, PrinterUnit.Display, PrinterUnit.TenthsOfAMillimeter)
                             pwd = pwd2 / 100 * 37.87
                         Else
                             pwd = pwd1 * 96.19 / 100
@@ -409,7 +409,7 @@ Partial Public Class Form1
                     Else
                         If bMet Then
                             Dim pwd2 As Integer
-                            pwd2 = PrinterUnitConvert.Convert(pwd1, PrinterUnit.Display, PrinterUnit.HundredthsOfAMillimeter)
+                            pwd2 = PrinterUnitConvert.Convert(pwd1, PrinterUnit.Display, PrinterUnit.TenthsOfAMillimeter)
                             pwd = pwd2 / 100 * 37.87
                         Else
                             pwd = pwd1 * 96.19 / 100
