@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports JalroNex
 
 ''' <summary>
@@ -253,6 +254,83 @@ Public Class ViewTests
         Assert.False(f.Pn41.Visible)
         Assert.Equal(h, f.Pn2.Height)
         Assert.Equal(top, f.Pn47.Top)
+        Quit(f)
+        ' Six toolbars one to a row, the strip grown a row by a drag let go outside the window,
+        ' and a seventh shown after them: the strip counts eight rows when one is hidden.
+        f = OneToARow(1)
+        Drag(f, f.Pn48, 0, 130, overStrip:=False, drop:=False)
+        f.MIt112.PerformClick()
+        f.MIt115.PerformClick()
+        Assert.False(f.Pn35.Visible)
+        Assert.False(f.MIt115.Checked)
+        Quit(f)
+    End Sub
+
+    ''' <summary>
+    ''' The next start with the toolbar panels Pn35, Pn37 ... Pn47 one to a row at Left 0, as
+    ''' frm.txt keeps them; those hidden (their numbers 0 to 6 in that order) take no row.
+    ''' </summary>
+    Private Shared Function OneToARow(ByVal ParamArray hidden() As Integer) As Form1
+        Quit(Main1())
+        Dim frm As String = IO.Path.Combine(Application.StartupPath, "dat0", "frm.txt")
+        Dim l As String() = IO.File.ReadAllLines(frm)
+        Dim row As Integer = 0
+        For k As Integer = 0 To 6
+            l(5 + 2 * k) = "0"
+            l(6 + 2 * k) = (row * 26).ToString()
+            l(19 + k) = If(hidden.Contains(k), "0", "1")
+            If Not hidden.Contains(k) Then row += 1
+        Next
+        l(4) = (row * 26 - 2).ToString()
+        IO.File.WriteAllLines(frm, l)
+        Return Restart()
+    End Function
+
+    ''' <summary>
+    ''' A toolbar panel dragged by its grip so that its corner comes to (x, y) of the strip Pn2:
+    ''' over the strip, or brought in over the window from outside; then dropped there, or let go
+    ''' outside the window.
+    ''' </summary>
+    Private Shared Sub Drag(ByVal f As Form1, ByVal grip As Panel, ByVal x As Integer, ByVal y As Integer, Optional ByVal overStrip As Boolean = True, Optional ByVal drop As Boolean = True)
+        GetType(Form1).GetField("panS", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, grip)
+        Dim at As Point = f.Pn2.PointToScreen(New Point(x, y))
+        Dim e As New DragEventArgs(New DataObject(grip), 1, at.X, at.Y, DragDropEffects.Move, DragDropEffects.None)
+        Dim target As Control = If(overStrip, CType(f.Pn2, Control), f)
+        Raise(target, If(overStrip, "DragOver", "DragEnter"), e)
+        If drop Then Raise(target, "DragDrop", e)
+    End Sub
+
+    ''' <summary>The shown toolbar panels lie on rows 26 apart, none empty, and the strip ends with the last.</summary>
+    Private Shared Sub RowsClosed(ByVal f As Form1)
+        Dim tops As List(Of Integer) = f.Pn2.Controls.OfType(Of Panel)().Where(Function(p) p.Visible).Select(Function(p) p.Top).Distinct().OrderBy(Function(t) t).ToList()
+        Assert.Equal(Enumerable.Range(0, tops.Count).Select(Function(r) r * 26), tops)
+        Assert.Equal(tops.Last() + 24, f.Pn2.Height)
+    End Sub
+
+    <Fact>
+    Public Sub ADroppedToolbarLeavesNoEmptyRowInTheStrip()
+        ' Toolbar 2, alone on row 1, brought in over the window from below and dropped there: it
+        ' goes to the bottom row, and both its old row and those it was dropped below are closed.
+        Dim f = Main1()
+        Drag(f, f.Pn38, 0, 200, overStrip:=False)
+        RowsClosed(f)
+        Assert.Equal(78, f.Pn37.Top)
+        Quit(f)
+        ' One toolbar to a row, seven rows: toolbar 2 dropped beside the last wraps to an eighth.
+        f = OneToARow()
+        Drag(f, f.Pn38, 100, 156)
+        RowsClosed(f)
+        Assert.Equal(156, f.Pn37.Top)
+        Quit(f)
+        ' After a drag let go outside the window, toolbar 2 hidden and shown again sits a little
+        ' above row 3; toolbar 1 dropped on row 3 goes before it.
+        f = Main1()
+        Drag(f, f.Pn38, 0, 200, overStrip:=False, drop:=False)
+        f.MIt112.PerformClick()
+        f.MIt112.PerformClick()
+        Drag(f, f.Pn36, 100, 78)
+        RowsClosed(f)
+        Assert.True(f.Pn37.Top > f.Pn35.Top)
         Quit(f)
     End Sub
 End Class

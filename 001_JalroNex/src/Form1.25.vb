@@ -372,9 +372,10 @@ Partial Public Class Form1
                     ' loop.
                     Pn2.Height = tmp_.Top + 24
                 End If
-            ElseIf tmp_.Top > panS.Parent.Top Then
-                ' The first follower sits on a lower row. It is pulled up beside the moved panel,
-                ' and the rest flow after it from the moved panel's row.
+            Else
+                ' The first follower sits on a lower row, or off the grid just above the moved
+                ' panel's Top. It is pulled up beside the moved panel, and the rest flow after it
+                ' from the moved panel's row.
                 Dim pop3 As Integer = panS.Parent.Top
                 If tmp_w - (panS.Parent.Left + panS.Parent.Width) >= tmp_.Width Then
                     tmp_.Left = panS.Parent.Left + panS.Parent.Width
@@ -522,9 +523,10 @@ Partial Public Class Form1
         sour = Pn2.Height \ 24
         If sour <= 0 Then Exit Sub
         Dim i As Integer
-        ' The upper bound is evaluated once, so shrinking Pn2 inside the loop does not shorten it.
+        ' The upper bound is evaluated once, so each pass also checks that row i is still within
+        ' Pn2 as it shrinks; rows closed up below the last panel are not tested again.
         For i = 0 To sour - 1
-            If visota24(i) = False Then
+            If i < Pn2.Height \ 24 AndAlso visota24(i) = False Then
                 For Each p As Panel In Pn2.Controls
                     ' Only panels strictly below the empty row's Top move, so the rows above keep
                     ' their places.
@@ -535,8 +537,9 @@ Partial Public Class Form1
                 Next p
                 panel1 = Pn2
                 panel1.Height -= 26
-                ' The flags are re-marked after the shift. In this method flags are only ever set,
-                ' never cleared.
+                ' The flags are cleared and re-marked after the shift, so a row emptied by it reads
+                ' as empty.
+                Array.Clear(visota24, 0, visota24.Length)
                 For Each p As Panel In Pn2.Controls
                     If p.Visible = True Then
                         If p.Top = 0 Then
@@ -558,7 +561,7 @@ Partial Public Class Form1
                 Next p
 
                 ' If row i is still empty after the shift, stepping i back makes Next test the
-                ' same row again.
+                ' same row again, until Pn2 ends above it.
                 If visota24(i) = False Then i -= 1
             End If
         Next i

@@ -296,18 +296,25 @@ Partial Public Class Form1
                 End If
             End If
         End If
-        ' In row 6, only the space before the first panel and the space after the last panel are
-        ' tested.
         If lo6.Items.Count > 0 Then
             b1 = lo6.Items.Count
             If CInt(lo6.Items(0)) >= n2 Then
                 Pal.Left = 0
                 Pal.Top = 130
                 GoTo sl
-            ElseIf (fsw - (CInt(lo6.Items(b1 - 1)) + CType(lp6.Items(b1 - 1), Control).Width)) >= n2 Then
-                Pal.Left = CInt(lo6.Items(b1 - 1)) + CType(lp6.Items(b1 - 1), Control).Width
-                Pal.Top = 130
-                GoTo sl
+            Else
+                For b = 1 To b1 - 1
+                    If CInt(lo6.Items(b)) - (CInt(lo6.Items(b - 1)) + CType(lp6.Items(b - 1), Control).Width) >= n2 Then
+                        Pal.Left = CInt(lo6.Items(b - 1)) + CType(lp6.Items(b - 1), Control).Width
+                        Pal.Top = 130
+                        GoTo sl
+                    End If
+                Next
+                If (fsw - (CInt(lo6.Items(b1 - 1)) + CType(lp6.Items(b1 - 1), Control).Width)) >= n2 Then
+                    Pal.Left = CInt(lo6.Items(b1 - 1)) + CType(lp6.Items(b1 - 1), Control).Width
+                    Pal.Top = 130
+                    GoTo sl
+                End If
             End If
         End If
         ' No gap was wide enough, so a new row is added below the strip. At a height of 24, the
@@ -351,8 +358,9 @@ sl:
     Private Sub pannovis(ByVal sender As Object)
         Dim Pn As Panel = CType(sender, Panel)
         ' Only Top values that exactly match a row position mark that row as used. A panel whose
-        ' Top is off the 26-pixel grid is not counted.
-        Dim brlin(6) As Boolean
+        ' Top is off the 26-pixel grid is not counted. There is a flag for each row the height
+        ' counts below, also past the seventh row (Top 156), where no Top is marked.
+        Dim brlin(Pn2.Height \ 24) As Boolean
         Dim p As Panel
         Dim b As Integer
         Dim m As Integer
