@@ -100,7 +100,9 @@ Partial Public Class Form1
                 End If
             End If
         ElseIf Pn16.Width - Pn17.Width - 3 - 103 <= 0 Then
-            MIt88.Checked = False : TBB39.Enabled = False
+            MIt84.Enabled = False : MIt88.Checked = False : MIt89.Enabled = False
+            MIt90.Enabled = False
+            TBB39.Enabled = False
             TBB43.ImageIndex = 11 : TBB43.Pushed = False : TBB44.Enabled = False : TBB45.Enabled = False
             btbb78 = TBB78.Enabled : TBB78.Enabled = False : TBB81.Enabled = False
             'Caminos : lvecms2Q y luego lvecms1 (porque sólo cambian cuando LVE2 tiene focus) y luego lvecms4Q 
