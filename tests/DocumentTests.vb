@@ -168,6 +168,12 @@ Public Class DocumentTests
         Assert.Equal("dropped", f.RTB1.Text)
         Assert.Equal("Archive - " & a, f.Text)
         Assert.Equal({a}, HistTxt())
+        ' A dropped file that cannot be read is told.
+        Dim seen As New List(Of String)
+        Dim t As Timer = AnswerBox("OK", seen)
+        Raise(f.RTB1, "DragDrop", Dragged(Directory.CreateDirectory(a & ".rtf").FullName))
+        t.Dispose()
+        Assert.Single(seen)
         Quit(f)
     End Sub
 

@@ -273,6 +273,17 @@ Public Class EditingTests
         f.fm6.TextBox1.Text = "C?T"
         f.fm6.Button1.PerformClick()
         Assert.Equal("cat" & vbCrLf & "cut" & vbCrLf, Clipboard.GetText())
+        ' A pattern that Like cannot read is told once, not for each piece of the text.
+        Dim boxes As New List(Of Form)
+        Dim ts = Enumerable.Range(0, 3).Select(Function(k) Answer(Of Form)(Sub(m)
+                                                                            boxes.Add(m)
+                                                                            m.Controls.OfType(Of Button)().First().PerformClick()
+                                                                        End Sub, "MessageBoxForm", Function(m) Not boxes.Contains(m))).ToList()
+        f.RTB1.Select(0, 2)
+        f.fm6.TextBox1.Text = "["
+        f.fm6.Button1.PerformClick()
+        ts.ForEach(Sub(t) t.Dispose())
+        Assert.Single(boxes)
         f.fm6.Button2.PerformClick()
         Assert.Null(f.fm6)
         Quit(f)

@@ -42,6 +42,19 @@ Public Class ListEditTests
     End Sub
 
     <Fact>
+    Public Sub DoubleClickEditsTheCellUnderThePointerAlsoWhereTheRowHasNone()
+        Dim lv = Fill(New LVEd1.LVEd1(), 2, {"a"})
+        Dim y As Integer = lv.Items(0).Bounds.Y + 3
+        Raise(lv, "MouseDown", New MouseEventArgs(MouseButtons.Left, 1, 150, y, 0))
+        Raise(lv, "DoubleClick", EventArgs.Empty)
+        Assert.True(lv.txted.Visible)
+        Assert.InRange(lv.txted.Left, 120, 125)
+        lv.txted.Text = "b"
+        Key(lv.txted, ChrW(13))
+        Assert.Equal({"a", "b"}, lv.Items(0).SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(c) c.Text).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub EscapeLeavingAndUnchangedTextWriteNothing()
         For Each lv As ListView In New ListView() {Fill(New LVEd1.LVEd1(), 1, {"Vol 01"}), Fill(New LVEd3.LVEd3(), 1, {"Vol 01"})}
             Dim n As Integer

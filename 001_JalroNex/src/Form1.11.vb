@@ -22,6 +22,7 @@ Partial Public Class Form1
             e.ItemHeight = Windows.Forms.SystemInformation.MenuHeight + 2
             ' The width is the measured text, laid out within at most 600 pixels, plus 28 pixels.
             e.ItemWidth = CInt(e.Graphics.MeasureString(GetRealText(mn, stt), m_Font, 600, sf).Width) + 28
+            sf.Dispose()
         End If
     End Sub
     ''' <summary>
@@ -666,6 +667,7 @@ Partial Public Class Form1
             Else
                 e.Graphics.DrawString(GetRealText(mn, stt), m_Font, SystemBrushes.FromSystemColor(SystemColors.MenuText), X + miW + 5, Y + txtheight, sf1)
             End If
+            sf1.Dispose()
             If Not img1 Is Nothing Then
                 ' Not binds to e.State before And, so this is a bitwise test that is true whenever
                 ' the Selected bit is clear. In that case the icon is drawn in place.

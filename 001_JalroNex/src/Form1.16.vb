@@ -305,6 +305,7 @@ Partial Public Class Form1
         Dim frmmov32 As New LMove32
         frmmov32.frmL32 = Me
         frmmov32.ShowDialog()
+        frmmov32.Dispose()
         ' DoEvents lets pending repaints run after the modal dialog closes.
         Application.DoEvents()
 
@@ -314,6 +315,7 @@ Partial Public Class Form1
         Dim frmmov21 As New LMove21
         frmmov21.frmL21 = Me
         frmmov21.ShowDialog()
+        frmmov21.Dispose()
         Application.DoEvents()
 
     End Sub
@@ -463,7 +465,7 @@ Partial Public Class Form1
                         If r = vbYes Then
                             ShiftHistoryFiles(strf)
                             bq8 = True
-                            ' After Clear, a LoadFile that throws leaves the editor empty.
+                            ' After Clear, a LoadFile that throws leaves the editor empty and tells why.
                             RTB1.Clear()                                    'RTBox1
                             bq8 = False
                             RTB1.LoadFile(strf, System.Windows.Forms.RichTextBoxStreamType.RichText)
@@ -483,6 +485,7 @@ Partial Public Class Form1
                         End If
                     End If
                 Catch xcp As Exception
+                    MessageBox.Show(xcp.Message)
                 End Try
             Else                                            'RTBox2
                 Try
@@ -523,6 +526,7 @@ Partial Public Class Form1
                         End If
                     End If
                 Catch xcp As Exception
+                    MessageBox.Show(xcp.Message)
 
                 End Try
             End If
@@ -570,6 +574,7 @@ Partial Public Class Form1
                         End If
                     End If
                 Catch xcp As Exception
+                    MessageBox.Show(xcp.Message)
 
                 End Try
             Else                                                    'RTBox2
@@ -612,6 +617,7 @@ Partial Public Class Form1
                     End If
 
                 Catch xcp As Exception
+                    MessageBox.Show(xcp.Message)
 
                 End Try
             End If
@@ -624,7 +630,7 @@ Partial Public Class Form1
     ''' </summary>
     Friend Sub LdFdrp(ByVal strf As String)
         ' bq8 stays True for the whole load, including Clear, and is reset at the end even when
-        ' LoadFile throws, since those errors are caught.
+        ' LoadFile throws, since those errors are caught and told.
         bq8 = True
         If strf.ToUpper.EndsWith("RTF") Then
             ShiftHistoryFiles(strf)
@@ -651,6 +657,7 @@ Partial Public Class Form1
                     TBB13.Enabled = False
                     TBB14.Enabled = False
                 Catch xcp As Exception
+                    MessageBox.Show(xcp.Message)
                 End Try
             Else
                 RTB2.Clear()
@@ -669,6 +676,7 @@ Partial Public Class Form1
                     ' RTB1.
                     send1 = False
                 Catch xcp As Exception
+                    MessageBox.Show(xcp.Message)
                 End Try
             End If
         Else
@@ -694,6 +702,7 @@ Partial Public Class Form1
                     TBB13.Enabled = False
                     TBB14.Enabled = False
                 Catch xcp As Exception
+                    MessageBox.Show(xcp.Message)
                 End Try
             Else
                 RTB2.Clear()
@@ -710,6 +719,7 @@ Partial Public Class Form1
                     TBB14.Enabled = False
                     send1 = False
                 Catch xcp As Exception
+                    MessageBox.Show(xcp.Message)
                 End Try
             End If
         End If

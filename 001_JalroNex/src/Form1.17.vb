@@ -332,6 +332,8 @@ Partial Public Class Form1
                                 Next
 
                             Catch exc As Exception
+                                ' A file that cannot be read to the end is left as it is.
+                                Exit Sub
                             Finally
                                 If sreader IsNot Nothing Then sreader.Close()
                             End Try

@@ -216,7 +216,7 @@ Partial Public Class Form1
             For i = 1 To ln - 1
                 ' Only Lf characters are counted as line breaks. The loop stops early if the text
                 ' has fewer breaks than requested.
-                j = s.IndexOf(ControlChars.Lf, pos + 1)
+                j = s.IndexOf(ControlChars.Lf, If(i = 1, pos, pos + 1))
                 If (j = -1) Then
                     Exit For
                 End If
@@ -237,7 +237,7 @@ Partial Public Class Form1
                 ln = RTB2.Lines.Length
             End If
             For i = 1 To ln - 1
-                j = s.IndexOf(ControlChars.Lf, pos + 1)
+                j = s.IndexOf(ControlChars.Lf, If(i = 1, pos, pos + 1))
                 If (j = -1) Then
                     Exit For
                 End If

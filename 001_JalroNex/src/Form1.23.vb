@@ -450,6 +450,7 @@ Partial Public Class Form1
         End If
 
         Frm9.ShowDialog()
+        Frm9.Dispose()
 
     End Sub
 
@@ -856,6 +857,7 @@ Partial Public Class Form1
 
         Dim Frm10 As New Form10
         Frm10.ShowDialog()
+        Frm10.Dispose()
 
     End Sub
 

@@ -668,6 +668,7 @@ Partial Public Class Form1
                 Cmb4.DropDownWidth = 300
             End If
         End If
+        g.Dispose()
     End Sub
 
 #End Region

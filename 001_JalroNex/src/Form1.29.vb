@@ -56,6 +56,7 @@ restart_pof1:
                 RTB1.Select(nssf, 0)
                 bsf = False
                 bnssf = False
+                bq8 = False
                 Exit Sub    'выход если конец выделенного
             End If
 
@@ -124,6 +125,7 @@ restart_pofw21:
                 RTB2.Select(nssf, 0)
                 bsf = False
                 bnssf = False
+                bq8 = False
                 Exit Sub    'выход если конец выделенного
             End If
             '

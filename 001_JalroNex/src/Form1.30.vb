@@ -454,6 +454,7 @@ Partial Public Class Form1
                 ' on every move within one.
                 If i2tt <> i2t Then
                     i2tt = i2t
+                    If gtt IsNot Nothing Then gtt.Dispose()
                     gtt = lv1.CreateGraphics()
                     Dim r1 As Rectangle = lvi.GetBounds(ItemBoundsPortion.Label)
                     Dim sLVi As String = lvi.Text
@@ -467,6 +468,7 @@ Partial Public Class Form1
                         ' then to this form's client coordinates.
                         pntt.Location = Me.PointToClient(lv1.PointToScreen(New Point(lvi.Bounds.Location.X + 2, lvi.Bounds.Location.Y - 1)))
                         pntt.Size = New Size(szLVi.Width + 6, szLVi.Height + 3)
+                        If gftt IsNot Nothing Then gftt.Dispose()
                         gftt = pntt.CreateGraphics()
                         If pntt IsNot Nothing Then pntt.Hide()
                         ' The text is drawn after Show through a Graphics from CreateGraphics,
@@ -517,6 +519,7 @@ Partial Public Class Form1
                 Dim i2t As Int32 = lvi.Index
                 If i2tt <> i2t Then
                     i2tt = i2t
+                    If gtt IsNot Nothing Then gtt.Dispose()
                     gtt = lv1.CreateGraphics()
                     Dim r1 As Rectangle = lvi.GetBounds(ItemBoundsPortion.Label)
                     Dim sLVi As String = lvi.Text
@@ -526,6 +529,7 @@ Partial Public Class Form1
                         bbtt = True : bbtt2 = True
                         pntt.Location = Me.PointToClient(lv1.PointToScreen(New Point(lvi.Bounds.Location.X + 2, lvi.Bounds.Location.Y - 1)))
                         pntt.Size = New Size(szLVi.Width + 6, szLVi.Height + 3)
+                        If gftt IsNot Nothing Then gftt.Dispose()
                         gftt = pntt.CreateGraphics()
                         If pntt IsNot Nothing Then pntt.Hide()
                         pntt.Show()
@@ -575,6 +579,7 @@ Partial Public Class Form1
                 Dim i2t As Int32 = lvi.Index
                 If i2tt <> i2t Then
                     i2tt = i2t
+                    If gtt IsNot Nothing Then gtt.Dispose()
                     gtt = lv1.CreateGraphics()
                     Dim ns As Int32 = lv1.Columns.Count
                     If ns = 1 Then
@@ -586,6 +591,7 @@ Partial Public Class Form1
                             bbtt = True : bbtt3 = True
                             pntt.Location = Me.PointToClient(lv1.PointToScreen(New Point(lvi.Bounds.Location.X + 2, lvi.Bounds.Location.Y - 1)))
                             pntt.Size = New Size(szLVi.Width + 6, szLVi.Height + 3)
+                            If gftt IsNot Nothing Then gftt.Dispose()
                             gftt = pntt.CreateGraphics()
                             If pntt IsNot Nothing Then pntt.Hide()
                             pntt.Show()
@@ -624,6 +630,9 @@ Partial Public Class Form1
                             Next
                         Catch ex As Exception
                         End Try
+                        ' Right of the last column no column is hovered: no hint, and the item is
+                        ' measured again when a column is reached.
+                        If nstb = -1 Then i2tt = -1 : Exit Sub
                         ' Whether the text is cut off is judged against the column width, not the
                         ' label bounds.
                         sPs3 = lie : k2tt = lv1.Columns.Item(nstb).Width
@@ -652,6 +661,7 @@ Partial Public Class Form1
                                 pntt.Location = Me.PointToClient(lv1.PointToScreen(New Point(lhe + 1, lvi.Bounds.Location.Y - 1)))
                             End If
                             pntt.Size = New Size(szLVie.Width + 6, szLVie.Height + 3)
+                            If gftt IsNot Nothing Then gftt.Dispose()
                             gftt = pntt.CreateGraphics()
                             If pntt IsNot Nothing Then pntt.Hide()
                             pntt.Show()

@@ -227,6 +227,11 @@ Public Class LMove32
         tmr1.Interval = 1000
     End Sub
 
+    ' A close with Esc from the right list runs no Leave, so the timer is let go here.
+    Private Sub LMove32_Closed(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Closed
+        tmr1.Dispose()
+    End Sub
+
     Private Sub ListView2_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles ListView2.Leave
         tmr1.Enabled = False
     End Sub

@@ -20,6 +20,7 @@ Module Module2
                             blst = (srch2 Like sa)
                         Catch ex As Exception
                             MessageBox.Show(ex.Message)
+                            Exit Sub
                         End Try
                         If blst Then srch3 = srch3 & srch2 & vbCrLf
                     Next i3

@@ -61,6 +61,12 @@ Public Class LVEd1
                 If i < mx - 1 Then subB += Me.Columns(i + 1).Width
             Next
             r = Me.Items(nsi).GetBounds(ItemBoundsPortion.Label)
+            ' Another column's cell starts at the row's left edge plus the widths before it.
+            If selsubIn1 > 0 Then
+                r.X = Me.Items(nsi).Bounds.X
+                For i = 0 To selsubIn1 - 1 : r.X += Me.Columns(i).Width : Next
+                r.Width = Me.Columns(selsubIn1).Width
+            End If
 
             txted.Location = New Point(r.X + 1, r.Y)
             txted.Size = New System.Drawing.Size(r.Width - 1, r.Height - 1)
@@ -70,6 +76,10 @@ Public Class LVEd1
 
             ' st must be set before txted.Text, so the TextChanged handler compares against
             ' the new original and resets the colour.
+            ' A row with fewer cells than columns gets empty ones up to the column edited.
+            Do While li.SubItems.Count <= selsubIn1
+                li.SubItems.Add("")
+            Loop
             st = li.SubItems(selsubIn1).Text.Trim
             txted.Text = li.SubItems(selsubIn1).Text.Trim
 

@@ -146,6 +146,7 @@ Public Class LVEd3
             If (c > 1) Then
                 t = Items(0).Bounds.Left
             End If
+            selsubIn = -1
             For b = 0 To c - 1
                 If (x >= t And x < a) Then
                     selsubIn = b
@@ -166,10 +167,12 @@ Public Class LVEd3
                     dlg = New DlgRn31()
                     dlg.lve = Me
                     dlg.ShowDialog()
+                    dlg.Dispose()
                 Else
                     dlg2 = New DlgRn32()
                     dlg2.lve2 = Me
                     dlg2.ShowDialog()
+                    dlg2.Dispose()
                 End If
             Else
                 boundsof = Items(nsi).GetBounds(ItemBoundsPortion.Label)
@@ -254,6 +257,7 @@ Public Class LVEd3
                     dlg = New DlgRn32()
                     dlg.lve2 = Me
                     dlg.ShowDialog()
+                    dlg.Dispose()
                 Else
                     boundsof = Items(nsi).GetBounds(ItemBoundsPortion.Label)
                     txted.Location = New System.Drawing.Point(boundsof.X + 1, boundsof.Y)

@@ -133,7 +133,8 @@ Module Module1
                 ShowWindow(CType((System.Diagnostics.Process.GetProcessById(ipid0)).MainWindowHandle, IntPtr), 10)
                 Return 1
             End If
-        ElseIf n1 > 0 Then
+        ElseIf n1 > 0 And ipid0 <> o1.Id Then
+            ' Only another bare start is activated; this one opens its own window.
             AppActivate(ipid0)
             ShowWindow(CType((System.Diagnostics.Process.GetProcessById(ipid0)).MainWindowHandle, IntPtr), 10)
             Return 1
