@@ -187,7 +187,7 @@ Partial Public Class Form1
 #Region " Lists: focus, header buttons, hint panel"
 
     ''' <summary>
-    ''' Cut, Copy, Undo and Redo act only on an editor (Form1.18.vb), so their buttons are off
+    ''' Cut, Copy, Undo and Redo act only on an editor (Form1.EditMenu.vb), so their buttons are off
     ''' while a list has focus. Enter also covers focus going straight to LVE31's edit box.
     ''' </summary>
     Private Sub LVE1_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles LVE1.GotFocus, LVE2.GotFocus, LVE31.GotFocus, LVE31.Enter

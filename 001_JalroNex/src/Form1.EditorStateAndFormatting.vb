@@ -30,7 +30,7 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Cut, Copy, Undo and Redo act only on the editor that has focus (Form1.18.vb).
+    ''' Cut, Copy, Undo and Redo act only on the editor that has focus (Form1.EditMenu.vb).
     ''' </summary>
     Private Sub RTB1_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles RTB1.LostFocus, RTB2.LostFocus
         TBB9.Enabled = False : TBB10.Enabled = False

@@ -27,7 +27,7 @@ Partial Public Class Form1
         If Not Directory.Exists(pyt) Then Directory.CreateDirectory(pyt)
         CheckForHistoryFiles()
         ' A click on a toolbar leaves the focus where it is on Windows; Mono's ToolBar takes it
-        ' unless it is unselectable, and the edit commands (Form1.18.vb) then find no editor focused.
+        ' unless it is unselectable, and the edit commands (Form1.EditMenu.vb) then find no editor focused.
         For Each tb As ToolBar In New ToolBar() {TBr1, TBr2, TBr3, TBr4, TBr5, TBr6, TBr7, TBr8}
             GetType(Control).GetMethod("SetStyle", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(tb, New Object() {ControlStyles.Selectable, False})
         Next
