@@ -2,7 +2,6 @@
 Imports System.IO.IsolatedStorage
 Imports System.IO.Path
 Imports System.Media
-Imports System.util
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Imaging
 Imports System.Drawing.Text
@@ -10,8 +9,10 @@ Imports System.ComponentModel
 Imports LVEd1
 Imports LVEd3
 Imports System.Runtime.InteropServices.Marshal
-Imports flagsns
 Imports RTBExVB
+Imports JalroNex.Form1
+Imports System.Text.Encoding
+Imports System.Text.RegularExpressions.Regex
 
 #End Region
 
