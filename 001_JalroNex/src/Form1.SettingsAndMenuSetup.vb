@@ -4,8 +4,8 @@ Imports System.IO.IsolatedStorage
 Imports System.Text
 Imports System.Security.Cryptography
 Imports System.Data.SqlClient
-Imports JalroNex.LVEd3
-Imports JalroNex.LVEd1
+Imports LVEd3
+Imports LVEd1
 Imports Microsoft.Win32
 
 

@@ -1,5 +1,5 @@
 Imports System.IO, System.Text, System.Text.RegularExpressions, Microsoft.Win32, System.Xml
-Imports JalroNex.Form1, JalroNex.LVEX1
+Imports JalroNex.Form1, LVEd1
 
 
 Partial Public Class Form1

@@ -1,5 +1,5 @@
-Imports LVEd1.LVEd, LVEd3.LVEd3
-Imports RTBExVB.RTBEx
+Imports LVEd1.LVEd1, LVEd3.LVEd3
+Imports RTBExVB.RichTextBoxEx
 Imports System
 Imports System.Drawing
 Imports System.Windows.Forms
