@@ -201,7 +201,7 @@ Partial Public Class Form1
     ' выборка по квартал
     Private Sub qo1()
         Dim i1 As imin, i2 As imin, i3 As imin
-        Dim i, c, l As Integer
+        Dim i, c As Integer
         Dim lb As New System.Windows.Forms.ListBox
         Dim ii As Integer
         If il1.Count >= 0 Then
@@ -359,8 +359,7 @@ Partial Public Class Form1
 
     'выбор из списка
     Private Sub qo3()
-        Dim i, c, l As Integer
-        Dim st As String
+        Dim i, c As Integer
         Dim lb As New System.Windows.Forms.ListBox
         Dim ii As Integer
         Dim i1 As imin, i2 As imin, i3 As imin
@@ -453,7 +452,7 @@ Partial Public Class Form1
         il22.Clear()
         LVE31.Items.Clear()
 
-        Dim i1 As imin, i2 As imin, i3 As imin
+        Dim i1 As imin, i2 As imin
         Dim i, cl2, cl3, ip1, kl3 As Integer
         cl2 = il2.Count - 1
         cl3 = il3.Count - 1
@@ -521,7 +520,7 @@ Partial Public Class Form1
         Dim ip2 As Integer
         ip2 = LVE2.SelectedIndices(0)
         Dim i2 As imin, i3 As imin
-        Dim i, cl3, cst, cpod As Integer
+        Dim i, cl3, cpod As Integer
         i2 = il22.Item(LVE2.SelectedIndices(0))
 
         ' lc is the column count left by col or butt_lv; it is read again from LVE31 inside this
@@ -764,7 +763,6 @@ Partial Public Class Form1
 
     Private Sub proc11()
         Dim il As imin = Nothing
-        Dim i2 As imin
         Dim i, ii As Integer
         If il1.Count > 0 Then
             LVE1.BeginUpdate()

@@ -50,7 +50,6 @@ Partial Public Class Form1
         Dim b4 As Integer
         Dim b5 As Integer
         Dim b6 As Integer
-        Dim b7 As Integer
         ' A panel belongs to row k when Top + 24 falls in [26k, 26k + 26). For example, Top 26
         ' gives 50, which is row 1. Row 0 takes Top values from -24 to 1, so a slightly misplaced
         ' panel still lands in a row.

@@ -484,7 +484,7 @@ Partial Public Class Form8
             Dim ino1 As Integer
             Dim ino3 As Integer
             Dim ino6 As Integer
-            Dim str5, str6, str7, str10, str11 As String
+            Dim str5, str7, str11 As String
             For i1 = 0 To il3co
                 Application.DoEvents()
                 If Not Me.Visible Then Me.Hide() : Exit Sub

@@ -121,7 +121,7 @@ Public Class LMove21
     End Sub
 
     Private Sub Move_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button2.Click
-        Dim ni, il, il1, il2, ii, ii1, ii2, iSA, ii44 As Integer
+        Dim ni, il, ii, ii1, iSA, ii44 As Integer
         Dim sLast As String
         Dim ilt22, ilt2, ilt3 As imin
 
