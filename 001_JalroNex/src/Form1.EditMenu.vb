@@ -86,14 +86,14 @@ Partial Public Class Form1
     Private Sub MItr29Cut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MItr29Cut.Click
         Application.DoEvents()
         If RTB2.ContainsFocus Then
-            If CStr(RTB2.SelectedText) = "" Then
+            If RTB2.SelectedText = "" Then
             Else
                 RTB2.Cut()
                 bpst = True
                 TBB11.Enabled = True
             End If
         ElseIf RTB1.ContainsFocus Then
-            If CStr(RTB1.SelectedText) = "" Then
+            If RTB1.SelectedText = "" Then
             Else
                 RTB1.Cut()
                 bpst = True
@@ -104,13 +104,13 @@ Partial Public Class Form1
     Private Sub MItr30Copy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MItr30Copy.Click
         Application.DoEvents()
         If RTB2.ContainsFocus Then
-            If CInt(RTB2.SelectionLength) > 0 Then
+            If RTB2.SelectionLength > 0 Then
                 RTB2.Copy()
                 bpst = True
                 TBB11.Enabled = True
             End If
         ElseIf RTB1.ContainsFocus Then
-            If CInt(RTB1.SelectionLength) > 0 Then
+            If RTB1.SelectionLength > 0 Then
                 RTB1.Copy()
                 bpst = True
                 TBB11.Enabled = True
@@ -139,7 +139,7 @@ Partial Public Class Form1
                 Else
                     ' With neither editor focused, the paste always goes to RTB1: directly when it
                     ' is empty, otherwise after asking the user.
-                    If CStr(RTB1.Text) = "" Then
+                    If RTB1.Text = "" Then
                         RTB1.Paste()
                         bpst = False
                     Else
@@ -168,12 +168,12 @@ Partial Public Class Form1
     Private Sub MItr124Del_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MItr124Del.Click
         Application.DoEvents()
         If RTB2.ContainsFocus Then
-            If CStr(RTB2.SelectedText) = "" Then
+            If RTB2.SelectedText = "" Then
             Else
                 RTB2.SelectedText = ""
             End If
         ElseIf RTB1.ContainsFocus Then
-            If CStr(RTB1.SelectedText) = "" Then
+            If RTB1.SelectedText = "" Then
             Else
                 RTB1.SelectedText = ""
             End If
@@ -185,12 +185,12 @@ Partial Public Class Form1
     Private Sub MItr125SelAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MItr125SelAll.Click
         Application.DoEvents()
         If RTB2.ContainsFocus Then
-            If CStr(RTB2.Text) = "" Then
+            If RTB2.Text = "" Then
             Else
                 RTB2.SelectAll()
             End If
         ElseIf RTB1.ContainsFocus Then
-            If CStr(RTB1.Text) = "" Then
+            If RTB1.Text = "" Then
             Else
                 RTB1.SelectAll()
             End If
@@ -205,7 +205,7 @@ Partial Public Class Form1
     Private Sub MItr41Find_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MItr41Find.Click
         Application.DoEvents()
         ' rich textbox2 Focused
-        If RTB2.ContainsFocus AndAlso CStr(RTB2.Text.Trim) <> "" Then
+        If RTB2.ContainsFocus AndAlso RTB2.Text.Trim <> "" Then
             If fm8 Is Nothing Then
                 fm8 = New Form8
                 ' Back reference from Form8 to this form.
@@ -213,25 +213,25 @@ Partial Public Class Form1
                 fm8.ListView1.Font = LVE1.Font
                 If fm8.ComboBox1.CanFocus = True Then fm8.ComboBox1.Focus()
                 ' need for put selected text of rtb2 in combobox1 textbox of form8 like a string
-                If CInt(RTB2.SelectionLength) > 0 Then
+                If RTB2.SelectionLength > 0 Then
                     ' A selection longer than one character is used only when it holds no line
                     ' feed; otherwise ComboBox1 keeps its previous text. A single selected
                     ' character is always taken.
-                    If CInt(RTB2.SelectionLength) > 1 Then
-                        If CStr(RTB2.SelectedText).IndexOf(vbLf) < 0 Then ' single line from many lines in rtb2
+                    If RTB2.SelectionLength > 1 Then
+                        If RTB2.SelectedText.IndexOf(vbLf) < 0 Then ' single line from many lines in rtb2
                             ' bnsf is True only while ComboBox1.Text is assigned from here. It is
                             ' Friend, so other classes in the assembly can read it during that
                             ' assignment.
                             bnsf = True
-                            fm8.ComboBox1.Text = CStr(RTB2.SelectedText)
+                            fm8.ComboBox1.Text = RTB2.SelectedText
                             bnsf = False
                         End If
                     Else
                         bnsf = True
-                        fm8.ComboBox1.Text = CStr(RTB2.SelectedText)
+                        fm8.ComboBox1.Text = RTB2.SelectedText
                         bnsf = False
                     End If
-                ElseIf CStr(RTB2.Text.Trim) = "" Then
+                ElseIf RTB2.Text.Trim = "" Then
                     bnsf = True
                     fm8.ComboBox1.Text = Cmb4.Text
                     bnsf = False
@@ -239,13 +239,13 @@ Partial Public Class Form1
                     ' An empty result means the caret is not on a word; the text of Cmb4 is used
                     ' instead.
                     Dim wordText As String = pst2() ' need for put the word in cursor in rtb2 text like a string
-                    If CStr(wordText) = "" Then
+                    If wordText = "" Then
                         bnsf = True 'cursor not under word
                         fm8.ComboBox1.Text = Cmb4.Text
                         bnsf = False
                     Else
                         bnsf = True
-                        fm8.ComboBox1.Text = CStr(wordText)
+                        fm8.ComboBox1.Text = wordText
                         bnsf = False
                     End If
                 End If
@@ -257,31 +257,31 @@ Partial Public Class Form1
                     fm8.ListView1.Font = LVE1.Font
                     If fm8.ComboBox1.CanFocus = True Then fm8.ComboBox1.Focus()
                     ' need for put selected text of rtb2 in combobox1 textbox of form8 like a string
-                    If CInt(RTB2.SelectionLength) > 0 Then
-                        If CInt(RTB2.SelectionLength) > 1 Then
-                            If CStr(RTB2.SelectedText).IndexOf(vbLf) < 0 Then ' single line from many lines in rtb2
+                    If RTB2.SelectionLength > 0 Then
+                        If RTB2.SelectionLength > 1 Then
+                            If RTB2.SelectedText.IndexOf(vbLf) < 0 Then ' single line from many lines in rtb2
                                 bnsf = True
-                                fm8.ComboBox1.Text = CStr(RTB2.SelectedText)
+                                fm8.ComboBox1.Text = RTB2.SelectedText
                                 bnsf = False
                             End If
                         Else
                             bnsf = True
-                            fm8.ComboBox1.Text = CStr(RTB2.SelectedText)
+                            fm8.ComboBox1.Text = RTB2.SelectedText
                             bnsf = False
                         End If
-                    ElseIf CStr(RTB2.Text.Trim) = "" Then
+                    ElseIf RTB2.Text.Trim = "" Then
                         bnsf = True
                         fm8.ComboBox1.Text = Cmb4.Text
                         bnsf = False
                     Else
                         Dim wordText As String = pst2() ' need for put the word in cursor in rtb2 text like a string
-                        If CStr(wordText) = "" Then
+                        If wordText = "" Then
                             bnsf = True 'cursor not under word
                             fm8.ComboBox1.Text = Cmb4.Text
                             bnsf = False
                         Else
                             bnsf = True
-                            fm8.ComboBox1.Text = CStr(wordText)
+                            fm8.ComboBox1.Text = wordText
                             bnsf = False
                         End If
                     End If
@@ -291,31 +291,31 @@ Partial Public Class Form1
                     fm8.ListView1.Font = LVE1.Font
                     If fm8.ComboBox1.CanFocus = True Then fm8.ComboBox1.Focus()
                     ' need for put selected text of rtb2 in combobox1 textbox of form8 like a string
-                    If CInt(RTB2.SelectionLength) > 0 Then
-                        If CInt(RTB2.SelectionLength) > 1 Then
-                            If CStr(RTB2.SelectedText).IndexOf(vbLf) < 0 Then ' single line from many lines in rtb2
+                    If RTB2.SelectionLength > 0 Then
+                        If RTB2.SelectionLength > 1 Then
+                            If RTB2.SelectedText.IndexOf(vbLf) < 0 Then ' single line from many lines in rtb2
                                 bnsf = True
-                                fm8.ComboBox1.Text = CStr(RTB2.SelectedText)
+                                fm8.ComboBox1.Text = RTB2.SelectedText
                                 bnsf = False
                             End If
                         Else
                             bnsf = True
-                            fm8.ComboBox1.Text = CStr(RTB2.SelectedText)
+                            fm8.ComboBox1.Text = RTB2.SelectedText
                             bnsf = False
                         End If
-                    ElseIf CStr(RTB2.Text.Trim) = "" Then
+                    ElseIf RTB2.Text.Trim = "" Then
                         bnsf = True
                         fm8.ComboBox1.Text = Cmb4.Text
                         bnsf = False
                     Else
                         Dim wordText As String = pst2() ' need for put the word in cursor in rtb2 text like a string
-                        If CStr(wordText) = "" Then
+                        If wordText = "" Then
                             bnsf = True 'cursor not under word
                             fm8.ComboBox1.Text = Cmb4.Text
                             bnsf = False
                         Else
                             bnsf = True
-                            fm8.ComboBox1.Text = CStr(wordText)
+                            fm8.ComboBox1.Text = wordText
                             bnsf = False
                         End If
                     End If
@@ -324,7 +324,7 @@ Partial Public Class Form1
             End If
             ' sttc only ever moves from 0 to 1 here; any other value is left as it is.
             If sttc = 0 Then sttc = 1
-        ElseIf CStr(RTB1.Text.Trim) <> "" OrElse CInt(il3.Count) > 0 Then
+        ElseIf RTB1.Text.Trim <> "" OrElse il3.Count > 0 Then
             ' Reached when RTB2 lacks focus or is blank, provided RTB1 has text or il3 has items.
             Application.DoEvents()
             If fm8 Is Nothing Then
@@ -359,27 +359,27 @@ Partial Public Class Form1
                     End If
                     'end in listview1
                     ' need for put selected text of rtb1 in combobox1 textbox of form8 like a string
-                ElseIf CInt(RTB1.SelectionLength) > 0 Then
-                    If CInt(RTB1.SelectionLength) > 1 Then
-                        If CStr(RTB1.SelectedText).IndexOf(vbLf) < 0 Then ' single line from many lines in rtb1
+                ElseIf RTB1.SelectionLength > 0 Then
+                    If RTB1.SelectionLength > 1 Then
+                        If RTB1.SelectedText.IndexOf(vbLf) < 0 Then ' single line from many lines in rtb1
                             bnsf = True
-                            fm8.ComboBox1.Text = CStr(RTB1.SelectedText)
+                            fm8.ComboBox1.Text = RTB1.SelectedText
                             bnsf = False
                         End If
                     Else
                         bnsf = True
-                        fm8.ComboBox1.Text = CStr(RTB1.SelectedText)
+                        fm8.ComboBox1.Text = RTB1.SelectedText
                         bnsf = False
                     End If
-                ElseIf CStr(RTB1.Text.Trim) <> "" Then
+                ElseIf RTB1.Text.Trim <> "" Then
                     Dim wordText As String = pst1() ' need for put the word in cursor in rtb1 text like a string
-                    If CStr(wordText) = "" Then
+                    If wordText = "" Then
                         bnsf = True
                         fm8.ComboBox1.Text = Cmb4.Text
                         bnsf = False
                     Else
                         bnsf = True
-                        fm8.ComboBox1.Text = CStr(wordText)
+                        fm8.ComboBox1.Text = wordText
                         bnsf = False
                     End If
                 Else
@@ -420,27 +420,27 @@ Partial Public Class Form1
                         End If
                         'end in listview1
                         ' need for put selected text of rtb1 in combobox1 textbox of form8 like a string
-                    ElseIf CInt(RTB1.SelectionLength) > 0 Then
-                        If CInt(RTB1.SelectionLength) > 1 Then
-                            If CStr(RTB1.SelectedText).IndexOf(vbLf) < 0 Then ' single line from many lines in rtb1
+                    ElseIf RTB1.SelectionLength > 0 Then
+                        If RTB1.SelectionLength > 1 Then
+                            If RTB1.SelectedText.IndexOf(vbLf) < 0 Then ' single line from many lines in rtb1
                                 bnsf = True
-                                fm8.ComboBox1.Text = CStr(RTB1.SelectedText)
+                                fm8.ComboBox1.Text = RTB1.SelectedText
                                 bnsf = False
                             End If
                         Else
                             bnsf = True
-                            fm8.ComboBox1.Text = CStr(RTB1.SelectedText)
+                            fm8.ComboBox1.Text = RTB1.SelectedText
                             bnsf = False
                         End If
-                    ElseIf CStr(RTB1.Text.Trim) <> "" Then
+                    ElseIf RTB1.Text.Trim <> "" Then
                         Dim wordText As String = pst1() ' need for put the word in cursor in rtb1 text like a string
-                        If CStr(wordText) = "" Then
+                        If wordText = "" Then
                             bnsf = True
                             fm8.ComboBox1.Text = Cmb4.Text
                             bnsf = False
                         Else
                             bnsf = True
-                            fm8.ComboBox1.Text = CStr(wordText)
+                            fm8.ComboBox1.Text = wordText
                             bnsf = False
                         End If
                     Else
@@ -479,27 +479,27 @@ Partial Public Class Form1
                         End If
                         'end in listview1
                         ' need for put selected text of rtb1 in combobox1 textbox of form8 like a string
-                    ElseIf CInt(RTB1.SelectionLength) > 0 Then
-                        If CInt(RTB1.SelectionLength) > 1 Then
-                            If CStr(RTB1.SelectedText).IndexOf(vbLf) < 0 Then ' single line from many lines in rtb1
+                    ElseIf RTB1.SelectionLength > 0 Then
+                        If RTB1.SelectionLength > 1 Then
+                            If RTB1.SelectedText.IndexOf(vbLf) < 0 Then ' single line from many lines in rtb1
                                 bnsf = True
-                                fm8.ComboBox1.Text = CStr(RTB1.SelectedText)
+                                fm8.ComboBox1.Text = RTB1.SelectedText
                                 bnsf = False
                             End If
                         Else
                             bnsf = True
-                            fm8.ComboBox1.Text = CStr(RTB1.SelectedText)
+                            fm8.ComboBox1.Text = RTB1.SelectedText
                             bnsf = False
                         End If
-                    ElseIf CStr(RTB1.Text.Trim) <> "" Then
+                    ElseIf RTB1.Text.Trim <> "" Then
                         Dim wordText As String = pst1() ' need for put the word in cursor in rtb1 text like a string
-                        If CStr(wordText) = "" Then
+                        If wordText = "" Then
                             bnsf = True
                             fm8.ComboBox1.Text = Cmb4.Text
                             bnsf = False
                         Else
                             bnsf = True
-                            fm8.ComboBox1.Text = CStr(wordText)
+                            fm8.ComboBox1.Text = wordText
                             bnsf = False
                         End If
                     Else

@@ -68,7 +68,7 @@ Partial Public Class Form1
                 Application.DoEvents()
                 ' FilterIndex is 1-based: 1 is the RTF entry, 2 the TXT entry.
                 If fDlg.FilterIndex = 1 Then
-                    RTB1.SaveFile(CStr(fDlg.FileName), RichTextBoxStreamType.RichText)
+                    RTB1.SaveFile(fDlg.FileName, RichTextBoxStreamType.RichText)
                     ' The saved document's file name goes into the title only while no archive is
                     ' loaded.
                     If LVE1.Items.Count = 0 Then
@@ -78,7 +78,7 @@ Partial Public Class Form1
                         Me.Text = "Archive - " & fDlg.FileName
                     End If
                 ElseIf fDlg.FilterIndex = 2 Then
-                    RTB1.SaveFile(CStr(fDlg.FileName), RichTextBoxStreamType.PlainText)
+                    RTB1.SaveFile(fDlg.FileName, RichTextBoxStreamType.PlainText)
                     If LVE1.Items.Count = 0 Then
                         RTB1.Modified = False
                         bModif = False
@@ -126,9 +126,9 @@ Partial Public Class Form1
                 Application.DoEvents()
                 ' Saving RTB2 leaves the modified flags and the title as they are.
                 If fDlg.FilterIndex = 1 Then
-                    RTB2.SaveFile(CStr(fDlg.FileName), RichTextBoxStreamType.RichText)
+                    RTB2.SaveFile(fDlg.FileName, RichTextBoxStreamType.RichText)
                 ElseIf fDlg.FilterIndex = 2 Then
-                    RTB2.SaveFile(CStr(fDlg.FileName), RichTextBoxStreamType.PlainText)
+                    RTB2.SaveFile(fDlg.FileName, RichTextBoxStreamType.PlainText)
                 End If
                 Return True
             Else
@@ -151,7 +151,7 @@ Partial Public Class Form1
 
                 If ex1 <> "" And ex1.ToUpper.EndsWith("RTF") Then
                     Try
-                        RTB1.SaveFile(CStr(sD1), RichTextBoxStreamType.RichText)
+                        RTB1.SaveFile(sD1, RichTextBoxStreamType.RichText)
 
                     Catch exc As Exception
                         sD1 = ""
@@ -166,7 +166,7 @@ Partial Public Class Form1
                     End If
                 Else
                     Try
-                        RTB1.SaveFile(CStr(sD1), RichTextBoxStreamType.PlainText)
+                        RTB1.SaveFile(sD1, RichTextBoxStreamType.PlainText)
 
                     Catch exc As Exception
                         sD1 = ""
@@ -197,14 +197,14 @@ Partial Public Class Form1
                 If fDlg.ShowDialog() = DialogResult.OK And fDlg.FileName.Length > 0 Then
                     Application.DoEvents()
                     If fDlg.FilterIndex = 1 Then
-                        RTB1.SaveFile(CStr(fDlg.FileName), RichTextBoxStreamType.RichText)
+                        RTB1.SaveFile(fDlg.FileName, RichTextBoxStreamType.RichText)
                         If LVE1.Items.Count = 0 Then
                             RTB1.Modified = False
                             bModif = False
                             Me.Text = "Archive - " & fDlg.FileName
                         End If
                     ElseIf fDlg.FilterIndex = 2 Then
-                        RTB1.SaveFile(CStr(fDlg.FileName), RichTextBoxStreamType.PlainText)
+                        RTB1.SaveFile(fDlg.FileName, RichTextBoxStreamType.PlainText)
                         If LVE1.Items.Count = 0 Then
                             RTB1.Modified = False
                             bModif = False

@@ -447,7 +447,7 @@ Partial Public Class Form1
                 ' AndAlso matters here: SelectedItems(0) is read only while the editor is visible,
                 ' and with no selected item it would throw. No hint is drawn over the item being
                 ' edited.
-                If LVE1.txted.Visible = True AndAlso lvi Is CType(LVE1, ListView).SelectedItems(0) Then Exit Sub
+                If LVE1.txted.Visible = True AndAlso lvi Is LVE1.SelectedItems(0) Then Exit Sub
                 bLVIt1 = False
                 Dim i2t As Int32 = lvi.Index
                 ' Measuring and drawing happen only when the pointer reaches a different item, not
@@ -514,7 +514,7 @@ Partial Public Class Form1
                 bLVIt2 = True
                 Exit Sub
             Else
-                If LVE2.txted.Visible = True AndAlso lvi Is CType(LVE2, ListView).SelectedItems(0) Then Exit Sub
+                If LVE2.txted.Visible = True AndAlso lvi Is LVE2.SelectedItems(0) Then Exit Sub
                 bLVIt2 = False
                 Dim i2t As Int32 = lvi.Index
                 If i2tt <> i2t Then
@@ -574,7 +574,7 @@ Partial Public Class Form1
                 bLVIt3 = True
                 Exit Sub
             Else
-                If LVE31.txted.Visible = True AndAlso lvi Is CType(LVE31, ListView).SelectedItems(0) Then Exit Sub
+                If LVE31.txted.Visible = True AndAlso lvi Is LVE31.SelectedItems(0) Then Exit Sub
                 bLVIt3 = False
                 Dim i2t As Int32 = lvi.Index
                 If i2tt <> i2t Then
@@ -653,7 +653,7 @@ Partial Public Class Form1
                             ' negative.
                             If lx < 0 Then
                                 If lhe < 0 Then
-                                    pntt.Location = Me.PointToClient(lv1.PointToScreen(New Point(CType(lv1, ListView).Bounds.Location.X + 1, lvi.Bounds.Location.Y - 1)))
+                                    pntt.Location = Me.PointToClient(lv1.PointToScreen(New Point(lv1.Bounds.Location.X + 1, lvi.Bounds.Location.Y - 1)))
                                 Else
                                     pntt.Location = Me.PointToClient(lv1.PointToScreen(New Point(lhe + lx + 1, lvi.Bounds.Location.Y - 1)))
                                 End If

@@ -560,16 +560,16 @@ Partial Public Class Form1
                         TBB57.Pushed = True
                         ' TBB57 is set and tipdoc2 runs before the content is assigned.
                         tipdoc2()
-                        RTB1.Rtf = CStr(tte)
+                        RTB1.Rtf = tte
                     Else
                         TBB57.Pushed = False
                         tipdoc2()
-                        RTB1.Text = CStr(tte)
+                        RTB1.Text = tte
                     End If
                 Else
                     TBB57.Pushed = False
                     tipdoc2()
-                    RTB1.Text = CStr(tte)
+                    RTB1.Text = tte
                 End If
             Else
                 TBB57.Pushed = False

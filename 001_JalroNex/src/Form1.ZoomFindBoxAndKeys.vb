@@ -507,7 +507,7 @@ Partial Public Class Form1
             ' F1:
             If sender Is RTB1 Then
                 If RTB1.SelectionLength = 0 Then
-                    Dim p1 As Integer = CInt(RTB1.SelectionStart)
+                    Dim p1 As Integer = RTB1.SelectionStart
                     ' The line number is zero-based. For empty text the code stays 0.
                     Dim p2 As Integer = RTB1.GetLineFromCharIndex(p1)
                     Dim p3 As Point
@@ -530,7 +530,7 @@ Partial Public Class Form1
                 End If
             ElseIf sender Is RTB2 Then
                 If RTB2.SelectionLength = 0 Then
-                    Dim p1 As Integer = CInt(RTB2.SelectionStart)
+                    Dim p1 As Integer = RTB2.SelectionStart
                     Dim p2 As Integer = RTB2.GetLineFromCharIndex(p1)
                     Dim p3 As Point
                     Dim p4 As Integer
