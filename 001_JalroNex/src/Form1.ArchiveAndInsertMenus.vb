@@ -460,7 +460,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub MIt700_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MIt70.Click
+    Private Sub MIt70_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MIt70.Click
         Application.DoEvents()
         ' Only one Form6 exists at a time. While fm6 is set, this click does nothing.
         If Not fm6 Is Nothing Then Exit Sub

@@ -530,13 +530,13 @@ Public Class Form3 : Inherits System.Windows.Forms.Form
     ''' <summary>
     ''' The flat style is the only focus cue, since CheckBox4 has no text.
     ''' </summary>
-    Private Sub ChB4_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox4.GotFocus
+    Private Sub CheckBox4_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox4.GotFocus
 
         Me.CheckBox4.FlatStyle = FlatStyle.Flat
 
     End Sub
 
-    Private Sub ChB4_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox4.LostFocus
+    Private Sub CheckBox4_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox4.LostFocus
 
         Me.CheckBox4.FlatStyle = FlatStyle.Standard
 

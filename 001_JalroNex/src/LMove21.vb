@@ -16,7 +16,7 @@ Public Class LMove21
 
     End Sub
 
-    Private Sub ListItemMove21_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub LMove21_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' With the designer sizes, (170 + 4) / 376 gives about 0.46.
         kf = (ListView1.Width + 4) / Me.ClientSize.Width

@@ -18,7 +18,7 @@ Public Class LMove32
     Dim tmr1 As Timer
     Dim ss As String
 
-    Private Sub ListItemMove32_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub LMove32_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim ln As Integer
         tmr1 = New System.Windows.Forms.Timer
         kf = ListView1.Width / Me.ClientSize.Width
