@@ -74,7 +74,7 @@ Partial Public Class Form1
         For Each it As ListViewItem In lv.Items
             For Each si As ListViewItem.ListViewSubItem In it.SubItems
                 If lv Is LVE31 Then
-                    If si.Text <> "" Then tex.Append(si.Text).Append(Chr(9))
+                    If si.Text <> "" Then tex.Append(si.Text).Append(vbTab)
                 Else
                     tex.Append(si.Text)
                 End If

@@ -73,9 +73,9 @@ Partial Public Class Form1
             If bb = False Then RTB2.Select(k, 0)
             ' With no match, both counts in the message show 0.
             If nF = 0 Then
-                MessageBox.Show(" It Found - " & nF & "  It Replaced - " & nF & Chr(10) & Chr(10) & (Date.Now - tms).ToString)
+                MessageBox.Show(" It Found - " & nF & "  It Replaced - " & nF & vbLf & vbLf & (Date.Now - tms).ToString)
             Else
-                MessageBox.Show(" It Replaced - " & nF & Chr(10) & Chr(10) & (Date.Now - tms).ToString)
+                MessageBox.Show(" It Replaced - " & nF & vbLf & vbLf & (Date.Now - tms).ToString)
             End If
         ElseIf fm8.b81 Then
             If RTB1.SelectionLength > le Then
@@ -111,9 +111,9 @@ Partial Public Class Form1
             End While
             If bb = False Then RTB1.Select(k, 0)
             If nF = 0 Then
-                MessageBox.Show(" It Found - " & nF & "  It Replaced - " & nF & Chr(10) & Chr(10) & (Date.Now - tms).ToString)
+                MessageBox.Show(" It Found - " & nF & "  It Replaced - " & nF & vbLf & vbLf & (Date.Now - tms).ToString)
             Else
-                MessageBox.Show(" It Replaced - " & nF & Chr(10) & Chr(10) & (Date.Now - tms).ToString)
+                MessageBox.Show(" It Replaced - " & nF & vbLf & vbLf & (Date.Now - tms).ToString)
             End If
         End If
     End Sub

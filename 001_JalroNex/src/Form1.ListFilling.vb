@@ -24,7 +24,7 @@ Partial Public Class Form1
             ' only serves as a lookup set of those keys.
             If Not m.Items.Contains(e.znach22) Then
                 Dim resulp As Integer
-                resulp = MessageBox.Show("This not restore operation" & Chr(13) & Chr(10) & "Continue ?", " Removing from - 1", MessageBoxButtons.OKCancel, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
+                resulp = MessageBox.Show("This not restore operation" & vbCrLf & "Continue ?", " Removing from - 1", MessageBoxButtons.OKCancel, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
 
                 ' 1 is DialogResult.OK. Cancel leaves everything untouched.
                 If resulp = 1 Then
@@ -142,7 +142,7 @@ Partial Public Class Form1
             ' A subsection is deleted only when no document in il3 carries its znach44.
             If Not m.Items.Contains(e2.znach44) Then
                 Dim resulp As Integer
-                resulp = MessageBox.Show("This not restore operation" & Chr(13) & Chr(10) & "Continue ?", " Removing from - 2", MessageBoxButtons.OKCancel, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
+                resulp = MessageBox.Show("This not restore operation" & vbCrLf & "Continue ?", " Removing from - 2", MessageBoxButtons.OKCancel, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                 If resulp = 1 Then
                     Dim s As Integer = il2.Count - 1
                     Dim e22 As imin
@@ -336,7 +336,7 @@ Partial Public Class Form1
 
     Private Sub proc3()
         Dim resulp As Integer
-        resulp = MessageBox.Show("This not restore operation" & Chr(13) & Chr(10) & "Continue ?", " Removing from - 3", MessageBoxButtons.OKCancel, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
+        resulp = MessageBox.Show("This not restore operation" & vbCrLf & "Continue ?", " Removing from - 3", MessageBoxButtons.OKCancel, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
         If resulp = 1 Then
             Dim n As Integer = LVE31.SelectedIndices.Item(0)
             Dim e33 As imin = DirectCast(il33.Item(n), imin)
@@ -506,7 +506,7 @@ Partial Public Class Form1
     End Sub
     Private Sub LV_G()
         Dim result As Integer
-        result = MessageBox.Show("Документ изменялся." & Chr(13) & Chr(10) & "Обновить Архив?", "Архив", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
+        result = MessageBox.Show("Документ изменялся." & vbCrLf & "Обновить Архив?", "Архив", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
         ' 6 is DialogResult.Yes (f_sl) and 7 is No (proc55 reloads the stored text). Cancel leaves
         ' the edit pending.
         If result = 6 Then

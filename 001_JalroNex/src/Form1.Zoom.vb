@@ -419,7 +419,7 @@ Partial Public Class Form1
             Catch ex As Exception
             End Try
         End If
-        If e.KeyChar = ChrW(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             Try
                 ' This line serves only as a parse test: text that is not a number throws and is
                 ' handled in the Catch, and the If body is empty.

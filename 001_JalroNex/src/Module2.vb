@@ -7,7 +7,7 @@ Module Module2
     ''' </summary>
     Friend Sub F6p6(ByVal sa As String, ByVal sm As String)
         Dim srch1, srch2, srch3 As String, blst As Boolean, i, i1, i2, i3 As Integer, s_s() As String
-        Dim vd2() As Char = {Chr(10), Chr(13)}, vd3() As Char = {Chr(13)}
+        Dim vd2() As Char = {ControlChars.Lf, ControlChars.Cr}, vd3() As Char = {ControlChars.Cr}
         s_s = sm.Split(vd2) : For i = 0 To s_s.GetUpperBound(0) : srch2 = s_s(i) : srch3 = srch2.Trim(vd3) : s_s(i) = srch3 : Next i
         srch2 = sa : srch3 = ""
         For i = 0 To s_s.GetUpperBound(0)
