@@ -27,7 +27,7 @@ Public Class LVEd1
         AddHandler Me.MouseDown, AddressOf Me_MouseDown
         AddHandler txted.KeyPress, AddressOf txted_KeyPress
         AddHandler txted.LostFocus, AddressOf txted_LostFocus
-        AddHandler txted.TextChanged, AddressOf txtedTextChanged
+        AddHandler txted.TextChanged, AddressOf txted_TextChanged
     End Sub
     Private Sub Me_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         If e.Button <> MouseButtons.Left Then Exit Sub
@@ -121,7 +121,7 @@ Public Class LVEd1
         txted.Hide()
     End Sub
 
-    Private Sub ListViewEdit_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
+    Private Sub Me_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         If e.KeyCode = Keys.F2 Then
             If Me.SelectedItems.Count > 0 Then
                 ' F2 always edits the first column.
@@ -145,7 +145,7 @@ Public Class LVEd1
         End If
     End Sub
 
-    Private Sub ListViewEdit_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub Me_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Dim i As Integer
         Dim te As String = ""
         If e.Control = True And e.KeyCode = Keys.C Then
@@ -163,7 +163,7 @@ Public Class LVEd1
 
     End Sub
 
-    Public Sub txtedTextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Public Sub txted_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Me.Invalidate()
         Try
             If txted.Text.Equals(st) = False Then

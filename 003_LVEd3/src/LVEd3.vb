@@ -54,7 +54,7 @@ Public Class LVEd3
         AddHandler MouseDown, AddressOf Me_MouseDown
         AddHandler txted.KeyPress, AddressOf txted_KeyPress
         AddHandler txted.LostFocus, AddressOf txted_LostFocus
-        AddHandler txted.TextChanged, AddressOf txtedTextChanged
+        AddHandler txted.TextChanged, AddressOf txted_TextChanged
     End Sub
 
     Private Sub Me_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
@@ -225,7 +225,7 @@ Public Class LVEd3
         txted.Hide()
     End Sub
 
-    Private Sub ListViewEdit_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub Me_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         Dim tex As String = ""
         Dim j As Integer
         Dim ci As ListViewItem
@@ -277,7 +277,7 @@ Public Class LVEd3
         End If
     End Sub
 
-    Sub txtedTextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Sub txted_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
             ' The Highlight colour marks text that differs from the original in st.
             If Not txted.Text.Equals(st) Then
