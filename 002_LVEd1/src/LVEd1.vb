@@ -10,7 +10,7 @@ Public Class LVEd1
     Dim li As ListViewItem
     Dim nsi As Integer
     Dim st As String = ""
-    Dim bb As Boolean 'mousedown
+    Dim pressedOnItem As Boolean 'mousedown
     Public Sub New()
         Me.FullRowSelect = True
         Me.View = View.Details
@@ -36,14 +36,14 @@ Public Class LVEd1
         If Me.GetItemAt(e.X, e.Y) Is Nothing Then Exit Sub
         ' A double-click counts only after a left-button press on an item, because it needs
         ' the item and the press position stored here.
-        bb = True
+        pressedOnItem = True
         li = Me.GetItemAt(e.X, e.Y)
         xx = e.X
         yy = e.Y
     End Sub
 
     Private Sub Me_DoubleClick(ByVal sender As System.Object, ByVal e As EventArgs) Handles Me.DoubleClick
-        If bb = False Then Exit Sub
+        If pressedOnItem = False Then Exit Sub
         If Me.SelectedItems.Count > 0 Then
             nsi = Me.SelectedIndices(0)
             Dim r As Rectangle

@@ -9,7 +9,7 @@ Public Class LVEd3
     Inherits ListView
 
     'Declare class variables needed in event handlers
-    Dim bb As Boolean       'Kiedy mozna używać dodatkowe okno edycyjne
+    Dim pressedOnItem As Boolean       'Kiedy mozna używać dodatkowe okno edycyjne
     Public Event SavEd()
     Public selsubIn As Integer
     Public bool As Boolean
@@ -68,7 +68,7 @@ Public Class LVEd3
             If GetItemAt(e.X, e.Y) Is Nothing Then Exit Sub
             ' Marks that the last press was a left click on an item, which is what lets a
             ' double-click open an editor.
-            bb = True
+            pressedOnItem = True
             li = GetItemAt(e.X, e.Y)
             If (ncol > 1) Then
                 xx = e.X - Items(0).Bounds.Left
@@ -79,7 +79,7 @@ Public Class LVEd3
         End If
 
         If (e.Button = MouseButtons.Right) Then
-            bb = False
+            pressedOnItem = False
             If ncol = 0 Then Exit Sub
             selsubIn = -1
             Try
@@ -134,7 +134,7 @@ Public Class LVEd3
 
         Dim boundsof As Rectangle
         ' Only a double-click whose preceding press was a left click on an item opens an editor.
-        If bb = False Then Exit Sub
+        If pressedOnItem = False Then Exit Sub
         If (SelectedItems.Count > 0) Then
             nsi = SelectedIndices(0)
             ' Uses the position recorded at mouse down, since DoubleClick carries no coordinates.
