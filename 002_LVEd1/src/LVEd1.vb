@@ -6,7 +6,7 @@ Public Class LVEd1
     ''' </summary>
     Event SavEd()
     Public txted As TextBox ' wil worden ingekleurd in sub new
-    Dim xx, yy, selsubIn1 As Integer
+    Dim pressX, pressY, selsubIn1 As Integer
     Dim li As ListViewItem
     Dim nsi As Integer
     Dim st As String = ""
@@ -38,8 +38,8 @@ Public Class LVEd1
         ' the item and the press position stored here.
         pressedOnItem = True
         li = Me.GetItemAt(e.X, e.Y)
-        xx = e.X
-        yy = e.Y
+        pressX = e.X
+        pressY = e.Y
     End Sub
 
     Private Sub Me_DoubleClick(ByVal sender As System.Object, ByVal e As EventArgs) Handles Me.DoubleClick
@@ -47,7 +47,7 @@ Public Class LVEd1
         If Me.SelectedItems.Count > 0 Then
             nsi = Me.SelectedIndices(0)
             Dim r As Rectangle
-            Dim x1 As Integer = xx
+            Dim x1 As Integer = pressX
             Dim subA As Integer = 0
             Dim subB As Integer = Me.Columns(0).Width
             Dim i As Integer

@@ -13,8 +13,8 @@ Public Class LVEd3
     Public Event SavEd()
     Public selsubIn As Integer
     Public bool As Boolean
-    Friend xx As Integer
-    Dim yy As Integer
+    Friend pressX As Integer
+    Dim pressY As Integer
     Public txted As System.Windows.Forms.TextBox
     Friend li As ListViewItem
     Friend st As String = ""
@@ -71,11 +71,11 @@ Public Class LVEd3
             pressedOnItem = True
             li = GetItemAt(e.X, e.Y)
             If (ncol > 1) Then
-                xx = e.X - Items(0).Bounds.Left
+                pressX = e.X - Items(0).Bounds.Left
             Else
-                xx = e.X
+                pressX = e.X
             End If
-            yy = e.Y
+            pressY = e.Y
         End If
 
         If (e.Button = MouseButtons.Right) Then
@@ -91,12 +91,12 @@ Public Class LVEd3
                 End If
 
                 If (ncol > 1) Then
-                    xx = e.X - Items(0).Bounds.Left
+                    pressX = e.X - Items(0).Bounds.Left
                 Else
-                    xx = e.X
+                    pressX = e.X
                 End If
 
-                r = xx
+                r = pressX
                 a = Columns(0).Width
                 If (ncol > 1) Then
                     t = Items(0).Bounds.Left
@@ -138,7 +138,7 @@ Public Class LVEd3
         If (SelectedItems.Count > 0) Then
             nsi = SelectedIndices(0)
             ' Uses the position recorded at mouse down, since DoubleClick carries no coordinates.
-            x = xx
+            x = pressX
 
             Dim t As Integer = 0
             a = Columns(0).Width
