@@ -7,7 +7,7 @@ Public Class LVEd1
     Event SavEd()
     Public txted As TextBox ' wil worden ingekleurd in sub new
     Dim pressX, pressY, selsubIn1 As Integer
-    Dim li As ListViewItem
+    Dim pressedItem As ListViewItem
     Dim nsi As Integer
     Dim st As String = ""
     Dim pressedOnItem As Boolean 'mousedown
@@ -37,7 +37,7 @@ Public Class LVEd1
         ' A double-click counts only after a left-button press on an item, because it needs
         ' the item and the press position stored here.
         pressedOnItem = True
-        li = Me.GetItemAt(e.X, e.Y)
+        pressedItem = Me.GetItemAt(e.X, e.Y)
         pressX = e.X
         pressY = e.Y
     End Sub
@@ -77,11 +77,11 @@ Public Class LVEd1
             ' st must be set before txted.Text, so the TextChanged handler compares against
             ' the new original and resets the colour.
             ' A row with fewer cells than columns gets empty ones up to the column edited.
-            Do While li.SubItems.Count <= selsubIn1
-                li.SubItems.Add("")
+            Do While pressedItem.SubItems.Count <= selsubIn1
+                pressedItem.SubItems.Add("")
             Loop
-            st = li.SubItems(selsubIn1).Text.Trim
-            txted.Text = li.SubItems(selsubIn1).Text.Trim
+            st = pressedItem.SubItems(selsubIn1).Text.Trim
+            txted.Text = pressedItem.SubItems(selsubIn1).Text.Trim
 
             txted.Focus()
         End If

@@ -16,7 +16,7 @@ Public Class LVEd3
     Friend pressX As Integer
     Dim pressY As Integer
     Public txted As System.Windows.Forms.TextBox
-    Friend li As ListViewItem
+    Friend pressedItem As ListViewItem
     Friend st As String = ""
     ''' <summary>
     ''' Index of the row being edited. It is set before any editor opens, and the dialogs write back
@@ -69,7 +69,7 @@ Public Class LVEd3
             ' Marks that the last press was a left click on an item, which is what lets a
             ' double-click open an editor.
             pressedOnItem = True
-            li = GetItemAt(e.X, e.Y)
+            pressedItem = GetItemAt(e.X, e.Y)
             If (ncol > 1) Then
                 pressX = e.X - Items(0).Bounds.Left
             Else
