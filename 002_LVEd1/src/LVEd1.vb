@@ -9,7 +9,7 @@ Public Class LVEd1
     Dim pressX, pressY, selsubIn1 As Integer
     Dim pressedItem As ListViewItem
     Dim nsi As Integer
-    Dim st As String = ""
+    Dim originalText As String = ""
     Dim pressedOnItem As Boolean 'mousedown
     Public Sub New()
         Me.FullRowSelect = True
@@ -74,13 +74,13 @@ Public Class LVEd1
             txted.TextAlign = Me.Columns(selsubIn1).TextAlign
             txted.Show()
 
-            ' st must be set before txted.Text, so the TextChanged handler compares against
-            ' the new original and resets the colour.
+            ' originalText must be set before txted.Text, so the TextChanged handler compares
+            ' against the new original and resets the colour.
             ' A row with fewer cells than columns gets empty ones up to the column edited.
             Do While pressedItem.SubItems.Count <= selsubIn1
                 pressedItem.SubItems.Add("")
             Loop
-            st = pressedItem.SubItems(selsubIn1).Text.Trim
+            originalText = pressedItem.SubItems(selsubIn1).Text.Trim
             txted.Text = pressedItem.SubItems(selsubIn1).Text.Trim
 
             txted.Focus()
@@ -93,7 +93,7 @@ Public Class LVEd1
         If e.KeyChar = ChrW(13) Then
             ' Unchanged text only closes the editor, so SavEd is raised only when the text
             ' differs.
-            If st.Equals(txted.Text) = True Then
+            If originalText.Equals(txted.Text) = True Then
                 ' exit if match
                 txted.Hide()
                 Me.Focus()
@@ -135,7 +135,7 @@ Public Class LVEd1
                 txted.TextAlign = Me.Columns(0).TextAlign
                 txted.Show()
                 Try
-                    st = Me.Items(nsi).SubItems(0).Text.Trim
+                    originalText = Me.Items(nsi).SubItems(0).Text.Trim
                     txted.Text = Me.Items(nsi).SubItems(0).Text.Trim
                 Catch ex As Exception
                 End Try
@@ -166,7 +166,7 @@ Public Class LVEd1
     Public Sub txted_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Me.Invalidate()
         Try
-            If txted.Text.Equals(st) = False Then
+            If txted.Text.Equals(originalText) = False Then
                 txted.ForeColor = SystemColors.Highlight
             Else
                 txted.ForeColor = SystemColors.WindowText

@@ -3,7 +3,7 @@ Imports System.ComponentModel
 Partial Public Class DlgRn31
 
     Friend lve As LVEd3
-    Private st1 As String
+    Private originalText As String
     Event SavEd31()
     Sub New()
 
@@ -16,7 +16,7 @@ Partial Public Class DlgRn31
 
     Public Sub TextBox1TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
-            If Not TextBox1.Text.Equals(st1) Then
+            If Not TextBox1.Text.Equals(originalText) Then
                 TextBox1.ForeColor = SystemColors.Highlight
             Else
                 TextBox1.ForeColor = SystemColors.WindowText
@@ -29,7 +29,7 @@ Partial Public Class DlgRn31
         If e.KeyChar = Microsoft.VisualBasic.ChrW(13) Then 'ВВОД1
             ' The untrimmed text is compared, so an edit of spaces alone still counts as a change
             ' and is saved trimmed.
-            If st1.Equals(TextBox1.Text) Then
+            If originalText.Equals(TextBox1.Text) Then
                 Me.Close()
             Else
                 Try
@@ -50,9 +50,9 @@ Partial Public Class DlgRn31
     ''' </summary>
     Private Sub DlgRn_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim x, i As Integer
-        st1 = lve.Items(lve.nsi).SubItems(lve.selsubIn).Text
-        TextBox2.Text = st1
-        TextBox1.Text = st1
+        originalText = lve.Items(lve.nsi).SubItems(lve.selsubIn).Text
+        TextBox2.Text = originalText
+        TextBox1.Text = originalText
         AddHandler TextBox1.TextChanged, AddressOf TextBox1TextChanged
         Me.KeyPreview = True
         AddHandler Me.KeyPress, AddressOf DlgRn_KeyPress

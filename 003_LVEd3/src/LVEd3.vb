@@ -17,7 +17,7 @@ Public Class LVEd3
     Dim pressY As Integer
     Public txted As System.Windows.Forms.TextBox
     Friend pressedItem As ListViewItem
-    Friend st As String = ""
+    Friend originalText As String = ""
     ''' <summary>
     ''' Index of the row being edited. It is set before any editor opens, and the dialogs write back
     ''' to this row.
@@ -182,9 +182,9 @@ Public Class LVEd3
                 txted.TextAlign = Columns(selsubIn).TextAlign
 
                 txted.Show()
-                ' st keeps the trimmed original so that Enter and the text colour can tell whether
-                ' anything changed.
-                st = Items(nsi).SubItems(selsubIn).Text.Trim()
+                ' originalText keeps the trimmed original so that Enter and the text colour can tell
+                ' whether anything changed.
+                originalText = Items(nsi).SubItems(selsubIn).Text.Trim()
                 txted.Text = Items(nsi).SubItems(selsubIn).Text.Trim()
                 txted.Focus()
             End If
@@ -195,7 +195,7 @@ Public Class LVEd3
         If (e.KeyChar = Chr(13)) Then
             ' Enter with unchanged text closes the box without writing or raising SavEd. Text
             ' differing only by surrounding spaces still counts as a change and is stored trimmed.
-            If (st.Equals(txted.Text)) Then
+            If (originalText.Equals(txted.Text)) Then
                 txted.Hide()
                 Me.Focus()
                 Exit Sub
@@ -267,7 +267,7 @@ Public Class LVEd3
 
                     txted.Show()
                     Try
-                        st = Items(nsi).SubItems(0).Text.Trim()
+                        originalText = Items(nsi).SubItems(0).Text.Trim()
                         txted.Text = Items(nsi).SubItems(0).Text.Trim()
                     Catch ex As Exception
                     End Try
@@ -279,8 +279,8 @@ Public Class LVEd3
 
     Sub txted_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            ' The Highlight colour marks text that differs from the original in st.
-            If Not txted.Text.Equals(st) Then
+            ' The Highlight colour marks text that differs from originalText.
+            If Not txted.Text.Equals(originalText) Then
                 txted.ForeColor = System.Drawing.SystemColors.Highlight
             Else
                 txted.ForeColor = System.Drawing.SystemColors.WindowText
