@@ -8,7 +8,7 @@ Public Class LVEd1
     Public txted As TextBox ' wil worden ingekleurd in sub new
     Dim pressX, pressY, selsubIn1 As Integer
     Dim pressedItem As ListViewItem
-    Dim nsi As Integer
+    Dim editedRow As Integer
     Dim originalText As String = ""
     Dim pressedOnItem As Boolean 'mousedown
     Public Sub New()
@@ -45,7 +45,7 @@ Public Class LVEd1
     Private Sub Me_DoubleClick(ByVal sender As System.Object, ByVal e As EventArgs) Handles Me.DoubleClick
         If pressedOnItem = False Then Exit Sub
         If Me.SelectedItems.Count > 0 Then
-            nsi = Me.SelectedIndices(0)
+            editedRow = Me.SelectedIndices(0)
             Dim r As Rectangle
             Dim x1 As Integer = pressX
             Dim subA As Integer = 0
@@ -60,10 +60,10 @@ Public Class LVEd1
                 subA = subB
                 If i < mx - 1 Then subB += Me.Columns(i + 1).Width
             Next
-            r = Me.Items(nsi).GetBounds(ItemBoundsPortion.Label)
+            r = Me.Items(editedRow).GetBounds(ItemBoundsPortion.Label)
             ' Another column's cell starts at the row's left edge plus the widths before it.
             If selsubIn1 > 0 Then
-                r.X = Me.Items(nsi).Bounds.X
+                r.X = Me.Items(editedRow).Bounds.X
                 For i = 0 To selsubIn1 - 1 : r.X += Me.Columns(i).Width : Next
                 r.Width = Me.Columns(selsubIn1).Width
             End If
@@ -100,7 +100,7 @@ Public Class LVEd1
                 Exit Sub
             End If
             Try
-                Me.Items(nsi).SubItems(selsubIn1).Text = txted.Text.Trim
+                Me.Items(editedRow).SubItems(selsubIn1).Text = txted.Text.Trim
             Catch ex As Exception
             End Try
             txted.Hide()
@@ -126,8 +126,8 @@ Public Class LVEd1
             If Me.SelectedItems.Count > 0 Then
                 ' F2 always edits the first column.
                 selsubIn1 = 0
-                nsi = Me.SelectedIndices(0)
-                Dim r As Rectangle = Me.Items(nsi).GetBounds(ItemBoundsPortion.Label)
+                editedRow = Me.SelectedIndices(0)
+                Dim r As Rectangle = Me.Items(editedRow).GetBounds(ItemBoundsPortion.Label)
 
                 txted.Location = New Point(r.X + 1, r.Y)
                 txted.Size = New System.Drawing.Size(r.Width - 1, r.Height - 1)
@@ -135,8 +135,8 @@ Public Class LVEd1
                 txted.TextAlign = Me.Columns(0).TextAlign
                 txted.Show()
                 Try
-                    originalText = Me.Items(nsi).SubItems(0).Text.Trim
-                    txted.Text = Me.Items(nsi).SubItems(0).Text.Trim
+                    originalText = Me.Items(editedRow).SubItems(0).Text.Trim
+                    txted.Text = Me.Items(editedRow).SubItems(0).Text.Trim
                 Catch ex As Exception
                 End Try
                 txted.SelectAll()

@@ -34,7 +34,7 @@ Partial Public Class DlgRn31
             Else
                 Try
                     ' Failures here are swallowed, so the dialog still closes and raises SavEd31.
-                    lve.Items.Item(lve.nsi).SubItems(lve.selsubIn).Text = TextBox1.Text.Trim
+                    lve.Items.Item(lve.editedRow).SubItems(lve.selsubIn).Text = TextBox1.Text.Trim
                 Catch ex As Exception
                 End Try
                 Me.Close()
@@ -50,7 +50,7 @@ Partial Public Class DlgRn31
     ''' </summary>
     Private Sub DlgRn_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim x, i As Integer
-        originalText = lve.Items(lve.nsi).SubItems(lve.selsubIn).Text
+        originalText = lve.Items(lve.editedRow).SubItems(lve.selsubIn).Text
         TextBox2.Text = originalText
         TextBox1.Text = originalText
         AddHandler TextBox1.TextChanged, AddressOf TextBox1TextChanged
@@ -60,7 +60,7 @@ Partial Public Class DlgRn31
         For i = 0 To lve.selsubIn - 1
             x += lve.Columns(i).Width
         Next
-        Dim r As Rectangle = lve.Items(lve.nsi).Bounds
+        Dim r As Rectangle = lve.Items(lve.editedRow).Bounds
         Me.Location = lve.PointToScreen(New Point(r.Left + x, r.Top))
         Me.Width = Math.Max(Me.Width, lve.Columns(lve.selsubIn).Width)
         TextBox1.SelectAll()

@@ -55,7 +55,7 @@ Partial Public Class DlgRn32
         lcc = lve2.Columns.Count
         ReDim ttm1(lcc - 1), ttm2(lcc - 1), ss(lcc - 1)
         For i = 0 To lcc - 1
-            ss(i) = lve2.Items(lve2.nsi).SubItems(i).Text
+            ss(i) = lve2.Items(lve2.editedRow).SubItems(i).Text
             ttm1(i) = New System.Windows.Forms.TextBox()
             ttm1(i).ReadOnly = True
             ttm1(i).TabStop = False
@@ -75,7 +75,7 @@ Partial Public Class DlgRn32
         ClientSize = New System.Drawing.Size(ClientSize.Width, lcc * 44 + 30)
         TrackBar1.Value = lve2.trb
         Opacity = lve2.trb / 100.0R
-        Location = lve2.PointToScreen(New System.Drawing.Point(0, lve2.Items(lve2.nsi).Bounds.Top))
+        Location = lve2.PointToScreen(New System.Drawing.Point(0, lve2.Items(lve2.editedRow).Bounds.Top))
         iii = Math.Max(0, Math.Min(lve2.selsubIn, lcc - 1))
         If lcc > 0 Then ActiveControl = ttm2(iii)
     End Sub
@@ -96,9 +96,9 @@ Partial Public Class DlgRn32
         If Not Integer.Equals(k, lcc) Then
             Try
                 For i = 0 To lcc - 1
-                    ' All lcc fields are written back trimmed to row nsi of the list. An exception
-                    ' stops the loop, leaving earlier cells already updated.
-                    lve2.Items(lve2.nsi).SubItems(i).Text = ttm2(i).Text.Trim()
+                    ' All lcc fields are written back trimmed to row editedRow of the list. An
+                    ' exception stops the loop, leaving earlier cells already updated.
+                    lve2.Items(lve2.editedRow).SubItems(i).Text = ttm2(i).Text.Trim()
                 Next
             Catch ex As Exception
             End Try

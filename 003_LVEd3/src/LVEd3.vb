@@ -22,7 +22,7 @@ Public Class LVEd3
     ''' Index of the row being edited. It is set before any editor opens, and the dialogs write back
     ''' to this row.
     ''' </summary>
-    Friend nsi As Integer
+    Friend editedRow As Integer
     ''' <summary>
     ''' Opacity percent chosen on DlgRn32's track bar, 50 to 100. 100 matches the track bar's
     ''' starting value.
@@ -136,7 +136,7 @@ Public Class LVEd3
         ' Only a double-click whose preceding press was a left click on an item opens an editor.
         If pressedOnItem = False Then Exit Sub
         If (SelectedItems.Count > 0) Then
-            nsi = SelectedIndices(0)
+            editedRow = SelectedIndices(0)
             ' Uses the position recorded at mouse down, since DoubleClick carries no coordinates.
             x = pressX
 
@@ -175,7 +175,7 @@ Public Class LVEd3
                     dlg2.Dispose()
                 End If
             Else
-                boundsof = Items(nsi).GetBounds(ItemBoundsPortion.Label)
+                boundsof = Items(editedRow).GetBounds(ItemBoundsPortion.Label)
                 txted.Location = New System.Drawing.Point(boundsof.X + 1, boundsof.Y)
                 txted.Size = New System.Drawing.Size(boundsof.Width - 1, boundsof.Height - 1)
                 txted.Font = Me.Font
@@ -184,8 +184,8 @@ Public Class LVEd3
                 txted.Show()
                 ' originalText keeps the trimmed original so that Enter and the text colour can tell
                 ' whether anything changed.
-                originalText = Items(nsi).SubItems(selsubIn).Text.Trim()
-                txted.Text = Items(nsi).SubItems(selsubIn).Text.Trim()
+                originalText = Items(editedRow).SubItems(selsubIn).Text.Trim()
+                txted.Text = Items(editedRow).SubItems(selsubIn).Text.Trim()
                 txted.Focus()
             End If
         End If
@@ -201,7 +201,7 @@ Public Class LVEd3
                 Exit Sub
             Else
                 Try
-                    Items(nsi).SubItems(selsubIn).Text = txted.Text.Trim()
+                    Items(editedRow).SubItems(selsubIn).Text = txted.Text.Trim()
                 Catch ex As Exception
                 End Try
                 txted.Hide()
@@ -252,14 +252,14 @@ Public Class LVEd3
         If e.KeyCode = Keys.F2 Then
             If SelectedItems.Count > 0 Then
                 selsubIn = 0
-                nsi = SelectedIndices(0)
+                editedRow = SelectedIndices(0)
                 If Columns.Count > 1 Then
                     dlg = New DlgRn32()
                     dlg.lve2 = Me
                     dlg.ShowDialog()
                     dlg.Dispose()
                 Else
-                    boundsof = Items(nsi).GetBounds(ItemBoundsPortion.Label)
+                    boundsof = Items(editedRow).GetBounds(ItemBoundsPortion.Label)
                     txted.Location = New System.Drawing.Point(boundsof.X + 1, boundsof.Y)
                     txted.Size = New System.Drawing.Size(boundsof.Width - 1, boundsof.Height - 1)
                     txted.Font = Me.Font
@@ -267,8 +267,8 @@ Public Class LVEd3
 
                     txted.Show()
                     Try
-                        originalText = Items(nsi).SubItems(0).Text.Trim()
-                        txted.Text = Items(nsi).SubItems(0).Text.Trim()
+                        originalText = Items(editedRow).SubItems(0).Text.Trim()
+                        txted.Text = Items(editedRow).SubItems(0).Text.Trim()
                     Catch ex As Exception
                     End Try
                     txted.Focus()
