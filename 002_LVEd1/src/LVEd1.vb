@@ -6,7 +6,7 @@ Public Class LVEd1
     ''' </summary>
     Event SavEd()
     Public txted As TextBox ' wil worden ingekleurd in sub new
-    Dim pressX, pressY, selsubIn1 As Integer
+    Dim pressX, pressY, selsubIn As Integer
     Dim pressedItem As ListViewItem
     Dim editedRow As Integer
     Dim originalText As String = ""
@@ -55,33 +55,33 @@ Public Class LVEd1
             For i = 0 To mx - 1
                 ' Columns are hit-tested by their running left and right edges, e.g. widths
                 ' 100 and 80 with a click at x=130 give column 1 (100 <= 130 < 180). A click
-                ' right of the last column leaves selsubIn1 at its previous value.
-                If x1 >= subA And x1 < subB Then selsubIn1 = i : Exit For
+                ' right of the last column leaves selsubIn at its previous value.
+                If x1 >= subA And x1 < subB Then selsubIn = i : Exit For
                 subA = subB
                 If i < mx - 1 Then subB += Me.Columns(i + 1).Width
             Next
             r = Me.Items(editedRow).GetBounds(ItemBoundsPortion.Label)
             ' Another column's cell starts at the row's left edge plus the widths before it.
-            If selsubIn1 > 0 Then
+            If selsubIn > 0 Then
                 r.X = Me.Items(editedRow).Bounds.X
-                For i = 0 To selsubIn1 - 1 : r.X += Me.Columns(i).Width : Next
-                r.Width = Me.Columns(selsubIn1).Width
+                For i = 0 To selsubIn - 1 : r.X += Me.Columns(i).Width : Next
+                r.Width = Me.Columns(selsubIn).Width
             End If
 
             txted.Location = New Point(r.X + 1, r.Y)
             txted.Size = New System.Drawing.Size(r.Width - 1, r.Height - 1)
             txted.Font = Me.Font
-            txted.TextAlign = Me.Columns(selsubIn1).TextAlign
+            txted.TextAlign = Me.Columns(selsubIn).TextAlign
             txted.Show()
 
             ' originalText must be set before txted.Text, so the TextChanged handler compares
             ' against the new original and resets the colour.
             ' A row with fewer cells than columns gets empty ones up to the column edited.
-            Do While pressedItem.SubItems.Count <= selsubIn1
+            Do While pressedItem.SubItems.Count <= selsubIn
                 pressedItem.SubItems.Add("")
             Loop
-            originalText = pressedItem.SubItems(selsubIn1).Text.Trim
-            txted.Text = pressedItem.SubItems(selsubIn1).Text.Trim
+            originalText = pressedItem.SubItems(selsubIn).Text.Trim
+            txted.Text = pressedItem.SubItems(selsubIn).Text.Trim
 
             txted.Focus()
         End If
@@ -100,7 +100,7 @@ Public Class LVEd1
                 Exit Sub
             End If
             Try
-                Me.Items(editedRow).SubItems(selsubIn1).Text = txted.Text.Trim
+                Me.Items(editedRow).SubItems(selsubIn).Text = txted.Text.Trim
             Catch ex As Exception
             End Try
             txted.Hide()
@@ -125,7 +125,7 @@ Public Class LVEd1
         If e.KeyCode = Keys.F2 Then
             If Me.SelectedItems.Count > 0 Then
                 ' F2 always edits the first column.
-                selsubIn1 = 0
+                selsubIn = 0
                 editedRow = Me.SelectedIndices(0)
                 Dim r As Rectangle = Me.Items(editedRow).GetBounds(ItemBoundsPortion.Label)
 
