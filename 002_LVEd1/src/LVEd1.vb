@@ -47,7 +47,6 @@ Public Class LVEd1
         If Me.SelectedItems.Count > 0 Then
             editedRow = Me.SelectedIndices(0)
             Dim r As Rectangle
-            Dim x1 As Integer = pressX
             Dim subA As Integer = 0
             Dim subB As Integer = Me.Columns(0).Width
             Dim i As Integer
@@ -56,7 +55,7 @@ Public Class LVEd1
                 ' Columns are hit-tested by their running left and right edges, e.g. widths
                 ' 100 and 80 with a click at x=130 give column 1 (100 <= 130 < 180). A click
                 ' right of the last column leaves selsubIn at its previous value.
-                If x1 >= subA And x1 < subB Then selsubIn = i : Exit For
+                If pressX >= subA And pressX < subB Then selsubIn = i : Exit For
                 subA = subB
                 If i < mx - 1 Then subB += Me.Columns(i + 1).Width
             Next

@@ -58,7 +58,7 @@ Public Class LVEd3
     End Sub
 
     Private Sub Me_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        Dim a, t, d, ncol, r As Integer
+        Dim a, t, d, ncol As Integer
         Dim b As Boolean
 
         ncol = Me.Columns.Count
@@ -96,7 +96,6 @@ Public Class LVEd3
                     pressX = e.X
                 End If
 
-                r = pressX
                 a = Columns(0).Width
                 If (ncol > 1) Then
                     t = Items(0).Bounds.Left
@@ -108,7 +107,7 @@ Public Class LVEd3
                 ' Column d covers x from t up to a, a being the running sum of widths. For widths
                 ' 100, 80, 60 with t starting at 0, x = 150 falls in column 1 (100 to 180).
                 For d = 0 To ncol - 1
-                    If (r >= t And r < a) Then
+                    If (pressX >= t And pressX < a) Then
                         selsubIn = d
                         Exit For
                     End If
@@ -128,7 +127,6 @@ Public Class LVEd3
 
     Private Sub Me_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DoubleClick
         Dim a, b, c As Integer
-        Dim x As Integer
         Dim dlg As DlgRn31
         Dim dlg2 As DlgRn32
 
@@ -138,7 +136,6 @@ Public Class LVEd3
         If (SelectedItems.Count > 0) Then
             editedRow = SelectedIndices(0)
             ' Uses the position recorded at mouse down, since DoubleClick carries no coordinates.
-            x = pressX
 
             Dim t As Integer = 0
             a = Columns(0).Width
@@ -148,7 +145,7 @@ Public Class LVEd3
             End If
             selsubIn = -1
             For b = 0 To c - 1
-                If (x >= t And x < a) Then
+                If (pressX >= t And pressX < a) Then
                     selsubIn = b
                     Exit For
                 End If
