@@ -22,7 +22,7 @@ Partial Public Class Form1
 
         ' prm.txt holds 17 lines in fixed order: editor font name, editor size, list font name,
         ' list size, margin flag, margin value, selection-margin flag, bullet flag, bullet indent,
-        ' HideSelection, AutoWordSelection, DetectUrls, then LVE31.bool, bLV1, bLV2, bLV3 and
+        ' HideSelection, AutoWordSelection, DetectUrls, then LVE31.editWholeRow, bLV1, bLV2, bLV3 and
         ' bS12.
         If File.Exists(pyt & "prm.txt") Then
 
@@ -157,7 +157,7 @@ Partial Public Class Form1
 
                 RTB1.DetectUrls = CBool(FF.ReadLine)
 
-                LVE31.bool = CBool(FF.ReadLine)
+                LVE31.editWholeRow = CBool(FF.ReadLine)
 
                 bLV1 = CBool(FF.ReadLine)
 

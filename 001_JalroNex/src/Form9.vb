@@ -39,7 +39,7 @@ Public Class Form9
         CheckBox4.Checked = frm9.RTB1.HideSelection
         CheckBox5.Checked = frm9.RTB1.AutoWordSelection
         CheckBox6.Checked = frm9.RTB1.DetectUrls
-        CheckBox7.Checked = frm9.LVE31.bool
+        CheckBox7.Checked = frm9.LVE31.editWholeRow
         CheckBox8.Checked = frm9.bLV1
         CheckBox9.Checked = frm9.bLV2
         CheckBox10.Checked = frm9.bLV3

@@ -12,7 +12,7 @@ Public Class LVEd3
     Dim pressedOnItem As Boolean       'Kiedy mozna używać dodatkowe okno edycyjne
     Public Event SavEd()
     Public selsubIn As Integer
-    Public bool As Boolean
+    Public editWholeRow As Boolean
     Friend pressX As Integer
     Dim pressY As Integer
     Public txted As System.Windows.Forms.TextBox
@@ -159,8 +159,8 @@ Public Class LVEd3
             End If
 
             If (c > 1) Then
-                ' bool chooses DlgRn32 instead of DlgRn31 for multi-column rows.
-                If Not bool Then
+                ' editWholeRow chooses DlgRn32 instead of DlgRn31 for multi-column rows.
+                If Not editWholeRow Then
                     dlg = New DlgRn31()
                     dlg.lve = Me
                     dlg.ShowDialog()
@@ -244,8 +244,8 @@ Public Class LVEd3
             Clipboard.SetDataObject(tex)
         End If
 
-        ' F2 always edits column 0. For several columns it always opens DlgRn32, whatever bool
-        ' holds.
+        ' F2 always edits column 0. For several columns it always opens DlgRn32, whatever
+        ' editWholeRow holds.
         If e.KeyCode = Keys.F2 Then
             If SelectedItems.Count > 0 Then
                 selsubIn = 0
