@@ -56,7 +56,7 @@ Partial Public Class DlgRn31
         AddHandler TextBox1.TextChanged, AddressOf TextBox1TextChanged
         Me.KeyPreview = True
         AddHandler Me.KeyPress, AddressOf DlgRn_KeyPress
-        AddHandler SavEd31, AddressOf lve.sdlg
+        AddHandler SavEd31, AddressOf lve.RaiseSavEd
         For i = 0 To lve.selsubIn - 1
             x += lve.Columns(i).Width
         Next

@@ -71,7 +71,7 @@ Partial Public Class DlgRn32
             Controls.Add(ttm1(i))
             Controls.Add(ttm2(i))
         Next
-        AddHandler SavEd32, AddressOf lve2.sdlg
+        AddHandler SavEd32, AddressOf lve2.RaiseSavEd
         ClientSize = New System.Drawing.Size(ClientSize.Width, lcc * 44 + 30)
         TrackBar1.Value = lve2.trb
         Opacity = lve2.trb / 100.0R

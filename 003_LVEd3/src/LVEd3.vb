@@ -32,7 +32,7 @@ Public Class LVEd3
     ''' <summary>
     ''' Lets other classes raise SavEd, since an event can only be raised from inside its own class.
     ''' </summary>
-    Public Sub sdlg()
+    Public Sub RaiseSavEd()
         RaiseEvent SavEd()
     End Sub
 
