@@ -48,7 +48,8 @@ Partial Public Class DlgRn32
 
     ''' <summary>
     ''' Builds one pair of boxes per column of the row: ttm1(i) shows the cell read-only, ttm2(i)
-    ''' takes its edit. The dialog lies over the row and starts at the opacity kept in lve2.trb.
+    ''' takes its edit. The dialog lies over the row and starts at the opacity kept in
+    ''' lve2.opacityPercent.
     ''' </summary>
     Private Sub DlgRn_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim i As Integer
@@ -73,8 +74,8 @@ Partial Public Class DlgRn32
         Next
         AddHandler SavEd32, AddressOf lve2.RaiseSavEd
         ClientSize = New System.Drawing.Size(ClientSize.Width, lcc * 44 + 30)
-        TrackBar1.Value = lve2.trb
-        Opacity = lve2.trb / 100.0R
+        TrackBar1.Value = lve2.opacityPercent
+        Opacity = lve2.opacityPercent / 100.0R
         Location = lve2.PointToScreen(New System.Drawing.Point(0, lve2.Items(lve2.editedRow).Bounds.Top))
         iii = Math.Max(0, Math.Min(lve2.selsubIn, lcc - 1))
         If lcc > 0 Then ActiveControl = ttm2(iii)
@@ -116,9 +117,9 @@ Partial Public Class DlgRn32
 
     Private Sub TrackBar1_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TrackBar1.Scroll
         ' The track bar runs from 50 to 100, giving opacity 0.5 to 1.0. The value is also kept on
-        ' the list in trb.
+        ' the list in opacityPercent.
         Opacity = TrackBar1.Value / 100.0R
-        lve2.trb = TrackBar1.Value
+        lve2.opacityPercent = TrackBar1.Value
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click

@@ -27,7 +27,7 @@ Public Class LVEd3
     ''' Opacity percent chosen on DlgRn32's track bar, 50 to 100. 100 matches the track bar's
     ''' starting value.
     ''' </summary>
-    Friend trb As Integer = 100
+    Friend opacityPercent As Integer = 100
 
     ''' <summary>
     ''' Lets other classes raise SavEd, since an event can only be raised from inside its own class.
