@@ -18,7 +18,7 @@ Partial Public Class DlgRn32
     ''' pairs.
     ''' </summary>
     Private ttm() As System.Windows.Forms.TextBox = New System.Windows.Forms.TextBox() {}
-    Friend lve2 As LVEd3
+    Friend lve As LVEd3
     Private ttm1() As System.Windows.Forms.TextBox = New System.Windows.Forms.TextBox() {}
     Private ttm2() As System.Windows.Forms.TextBox = New System.Windows.Forms.TextBox() {}
     Private lcc As Integer
@@ -49,14 +49,14 @@ Partial Public Class DlgRn32
     ''' <summary>
     ''' Builds one pair of boxes per column of the row: ttm1(i) shows the cell read-only, ttm2(i)
     ''' takes its edit. The dialog lies over the row and starts at the opacity kept in
-    ''' lve2.opacityPercent.
+    ''' lve.opacityPercent.
     ''' </summary>
     Private Sub DlgRn_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim i As Integer
-        lcc = lve2.Columns.Count
+        lcc = lve.Columns.Count
         ReDim ttm1(lcc - 1), ttm2(lcc - 1), ss(lcc - 1)
         For i = 0 To lcc - 1
-            ss(i) = lve2.Items(lve2.editedRow).SubItems(i).Text
+            ss(i) = lve.Items(lve.editedRow).SubItems(i).Text
             ttm1(i) = New System.Windows.Forms.TextBox()
             ttm1(i).ReadOnly = True
             ttm1(i).TabStop = False
@@ -72,12 +72,12 @@ Partial Public Class DlgRn32
             Controls.Add(ttm1(i))
             Controls.Add(ttm2(i))
         Next
-        AddHandler SavEd32, AddressOf lve2.RaiseSavEd
+        AddHandler SavEd32, AddressOf lve.RaiseSavEd
         ClientSize = New System.Drawing.Size(ClientSize.Width, lcc * 44 + 30)
-        TrackBar1.Value = lve2.opacityPercent
-        Opacity = lve2.opacityPercent / 100.0R
-        Location = lve2.PointToScreen(New System.Drawing.Point(0, lve2.Items(lve2.editedRow).Bounds.Top))
-        iii = Math.Max(0, Math.Min(lve2.selsubIn, lcc - 1))
+        TrackBar1.Value = lve.opacityPercent
+        Opacity = lve.opacityPercent / 100.0R
+        Location = lve.PointToScreen(New System.Drawing.Point(0, lve.Items(lve.editedRow).Bounds.Top))
+        iii = Math.Max(0, Math.Min(lve.selsubIn, lcc - 1))
         If lcc > 0 Then ActiveControl = ttm2(iii)
     End Sub
 
@@ -99,7 +99,7 @@ Partial Public Class DlgRn32
                 For i = 0 To lcc - 1
                     ' All lcc fields are written back trimmed to row editedRow of the list. An
                     ' exception stops the loop, leaving earlier cells already updated.
-                    lve2.Items(lve2.editedRow).SubItems(i).Text = ttm2(i).Text.Trim()
+                    lve.Items(lve.editedRow).SubItems(i).Text = ttm2(i).Text.Trim()
                 Next
             Catch ex As Exception
             End Try
@@ -119,7 +119,7 @@ Partial Public Class DlgRn32
         ' The track bar runs from 50 to 100, giving opacity 0.5 to 1.0. The value is also kept on
         ' the list in opacityPercent.
         Opacity = TrackBar1.Value / 100.0R
-        lve2.opacityPercent = TrackBar1.Value
+        lve.opacityPercent = TrackBar1.Value
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click

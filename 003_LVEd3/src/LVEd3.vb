@@ -167,7 +167,7 @@ Public Class LVEd3
                     dlg.Dispose()
                 Else
                     dlg2 = New DlgRn32()
-                    dlg2.lve2 = Me
+                    dlg2.lve = Me
                     dlg2.ShowDialog()
                     dlg2.Dispose()
                 End If
@@ -252,7 +252,7 @@ Public Class LVEd3
                 editedRow = SelectedIndices(0)
                 If Columns.Count > 1 Then
                     dlg = New DlgRn32()
-                    dlg.lve2 = Me
+                    dlg.lve = Me
                     dlg.ShowDialog()
                     dlg.Dispose()
                 Else
