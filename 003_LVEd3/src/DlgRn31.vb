@@ -11,10 +11,10 @@ Partial Public Class DlgRn31
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call
-        AddHandler MyBase.Load, AddressOf DlgRn_Load
+        AddHandler MyBase.Load, AddressOf DlgRn31_Load
     End Sub
 
-    Public Sub TextBox1TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Public Sub TextBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
             If Not TextBox1.Text.Equals(originalText) Then
                 TextBox1.ForeColor = SystemColors.Highlight
@@ -25,7 +25,7 @@ Partial Public Class DlgRn31
             TextBox1.ForeColor = SystemColors.WindowText
         End Try
     End Sub
-    Private Sub DlgRn_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub DlgRn31_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
         If e.KeyChar = Microsoft.VisualBasic.ChrW(13) Then 'ВВОД1
             ' The untrimmed text is compared, so an edit of spaces alone still counts as a change
             ' and is saved trimmed.
@@ -48,14 +48,14 @@ Partial Public Class DlgRn31
     ''' Opens on the edited cell: TextBox2 keeps the original text for comparison and TextBox1
     ''' takes the edit. The dialog lies over the row, from the left edge of the edited column.
     ''' </summary>
-    Private Sub DlgRn_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DlgRn31_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim x, i As Integer
         originalText = lve.Items(lve.editedRow).SubItems(lve.selsubIn).Text
         TextBox2.Text = originalText
         TextBox1.Text = originalText
-        AddHandler TextBox1.TextChanged, AddressOf TextBox1TextChanged
+        AddHandler TextBox1.TextChanged, AddressOf TextBox1_TextChanged
         Me.KeyPreview = True
-        AddHandler Me.KeyPress, AddressOf DlgRn_KeyPress
+        AddHandler Me.KeyPress, AddressOf DlgRn31_KeyPress
         AddHandler SavEd31, AddressOf lve.RaiseSavEd
         For i = 0 To lve.selsubIn - 1
             x += lve.Columns(i).Width
@@ -66,7 +66,7 @@ Partial Public Class DlgRn31
         TextBox1.SelectAll()
         Me.ActiveControl = TextBox1
     End Sub
-    Private Sub DlgRn_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+    Private Sub DlgRn31_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         TextBox2.Width = Me.ClientSize.Width + 2
         ' Each box gets half the client height, e.g. a client height of 46 gives 23 each.
         TextBox2.Height = Me.ClientSize.Height \ 2

@@ -10,7 +10,7 @@ Partial Public Class DlgRn32
         InitializeComponent()
 
         'Add any initialization after the InitializeComponent() call
-        AddHandler Load, AddressOf DlgRn_Load
+        AddHandler Load, AddressOf DlgRn32_Load
     End Sub
 
     ''' <summary>
@@ -26,7 +26,7 @@ Partial Public Class DlgRn32
     Private iii As Integer
     Public Event SavEd32()
 
-    Public Sub ttm2TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Sub ttm2_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim i As Integer
         Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
         Dim st As String = CType(sender, System.Windows.Forms.TextBox).Name.ToString()
@@ -51,7 +51,7 @@ Partial Public Class DlgRn32
     ''' takes its edit. The dialog lies over the row and starts at the opacity kept in
     ''' lve.opacityPercent.
     ''' </summary>
-    Private Sub DlgRn_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DlgRn32_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim i As Integer
         lcc = lve.Columns.Count
         ReDim ttm1(lcc - 1), ttm2(lcc - 1), ss(lcc - 1)
@@ -68,7 +68,7 @@ Partial Public Class DlgRn32
             ttm2(i).SetBounds(0, i * 44 + 20, ClientSize.Width, 20)
             ttm1(i).Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
             ttm2(i).Anchor = ttm1(i).Anchor
-            AddHandler ttm2(i).TextChanged, AddressOf ttm2TextChanged
+            AddHandler ttm2(i).TextChanged, AddressOf ttm2_TextChanged
             Controls.Add(ttm1(i))
             Controls.Add(ttm2(i))
         Next
@@ -150,7 +150,7 @@ Partial Public Class DlgRn32
         End If
     End Sub
 
-    Private Sub DlgRn2_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+    Private Sub DlgRn32_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         ' Below a width of 176 the four buttons each take a quarter of the width side by side,
         ' centred. At a width of 160 they are 40 wide at 0, 40, 80 and 120.
         If Me.Width < 176 Then
