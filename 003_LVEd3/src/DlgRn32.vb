@@ -23,7 +23,7 @@ Partial Public Class DlgRn32
     Private ttm2() As System.Windows.Forms.TextBox = New System.Windows.Forms.TextBox() {}
     Private lcc As Integer
     Private ss() As String = New String() {}
-    Private iii As Integer
+    Private focusedField As Integer
     Public Event SavEd32()
 
     Public Sub ttm2_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -77,8 +77,8 @@ Partial Public Class DlgRn32
         TrackBar1.Value = lve.opacityPercent
         Opacity = lve.opacityPercent / 100.0R
         Location = lve.PointToScreen(New System.Drawing.Point(0, lve.Items(lve.editedRow).Bounds.Top))
-        iii = Math.Max(0, Math.Min(lve.selsubIn, lcc - 1))
-        If lcc > 0 Then ActiveControl = ttm2(iii)
+        focusedField = Math.Max(0, Math.Min(lve.selsubIn, lcc - 1))
+        If lcc > 0 Then ActiveControl = ttm2(focusedField)
     End Sub
 
     Private Sub OK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
@@ -124,14 +124,14 @@ Partial Public Class DlgRn32
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         If (lcc > 0) Then
-            ' Moves to the previous field, wrapping from the first to the last. iii tracks the
-            ' focused field.
-            If (iii <> 0) Then
-                iii = iii - 1
-                ttm2(iii).Focus()
+            ' Moves to the previous field, wrapping from the first to the last. focusedField
+            ' tracks the focused field.
+            If (focusedField <> 0) Then
+                focusedField = focusedField - 1
+                ttm2(focusedField).Focus()
             Else
                 ttm2(lcc - 1).Focus()
-                iii = lcc - 1
+                focusedField = lcc - 1
             End If
 
         End If
@@ -140,12 +140,12 @@ Partial Public Class DlgRn32
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         If (lcc > 0) Then
             ' Moves to the next field, wrapping from the last back to the first.
-            If (iii <> lcc - 1) Then
-                iii = iii + 1
-                ttm2(iii).Focus()
+            If (focusedField <> lcc - 1) Then
+                focusedField = focusedField + 1
+                ttm2(focusedField).Focus()
             Else
                 ttm2(0).Focus()
-                iii = 0
+                focusedField = 0
             End If
         End If
     End Sub
