@@ -29,13 +29,12 @@ Partial Public Class DlgRn32
     Public Sub ttm2_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim i As Integer
         Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        Dim st As String = CType(sender, System.Windows.Forms.TextBox).Name.ToString()
 
         Try
             ' The field index is read from the box's Name after its first four characters. A name
             ' that doesn't parse, or an index outside ss, ends in the catch and leaves the normal
             ' colour.
-            i = CInt(st.Substring(4))
+            i = CInt(tb.Name.Substring(4))
             If Not tb.Text.Equals(ss(i)) Then
                 tb.ForeColor = System.Drawing.SystemColors.Highlight
             Else
