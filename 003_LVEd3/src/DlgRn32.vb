@@ -93,7 +93,7 @@ Partial Public Class DlgRn32
             End If
         Next
 
-        If Not Integer.Equals(k, lcc) Then
+        If k <> lcc Then
             Try
                 For i = 0 To lcc - 1
                     ' All lcc fields are written back trimmed to row editedRow of the list. An
