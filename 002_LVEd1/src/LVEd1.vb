@@ -43,7 +43,7 @@ Public Class LVEd1
     End Sub
 
     Private Sub Me_DoubleClick(ByVal sender As System.Object, ByVal e As EventArgs) Handles Me.DoubleClick
-        If pressedOnItem = False Then Exit Sub
+        If Not pressedOnItem Then Exit Sub
         If Me.SelectedItems.Count > 0 Then
             editedRow = Me.SelectedIndices(0)
             Dim r As Rectangle
@@ -92,7 +92,7 @@ Public Class LVEd1
         If e.KeyChar = ChrW(13) Then
             ' Unchanged text only closes the editor, so SavEd is raised only when the text
             ' differs.
-            If originalText.Equals(txted.Text) = True Then
+            If originalText.Equals(txted.Text) Then
                 ' exit if match
                 txted.Hide()
                 Me.Focus()
@@ -147,7 +147,7 @@ Public Class LVEd1
     Private Sub Me_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Dim i As Integer
         Dim te As String = ""
-        If e.Control = True And e.KeyCode = Keys.C Then
+        If e.Control And e.KeyCode = Keys.C Then
             Dim l As ListViewItem
             For Each l In Me.SelectedItems
                 For i = 0 To l.SubItems.Count - 1
@@ -165,7 +165,7 @@ Public Class LVEd1
     Public Sub txted_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Me.Invalidate()
         Try
-            If txted.Text.Equals(originalText) = False Then
+            If Not txted.Text.Equals(originalText) Then
                 txted.ForeColor = SystemColors.Highlight
             Else
                 txted.ForeColor = SystemColors.WindowText

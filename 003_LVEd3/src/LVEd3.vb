@@ -100,7 +100,7 @@ Public Class LVEd3
                 If (ncol > 1) Then
                     t = Items(0).Bounds.Left
                 End If
-                If (b = True) Then
+                If b Then
                     Items.RemoveAt(Items.Count - 1)
                 End If
 
@@ -132,7 +132,7 @@ Public Class LVEd3
 
         Dim boundsof As Rectangle
         ' Only a double-click whose preceding press was a left click on an item opens an editor.
-        If pressedOnItem = False Then Exit Sub
+        If Not pressedOnItem Then Exit Sub
         If (SelectedItems.Count > 0) Then
             editedRow = SelectedIndices(0)
             ' Uses the position recorded at mouse down, since DoubleClick carries no coordinates.
@@ -232,7 +232,7 @@ Public Class LVEd3
         ' Ctrl+C puts each selected row on one line, with every non-empty cell followed by a tab.
         ' Empty cells are left out, so later cells shift left: row "a", "", "c" gives "a", tab,
         ' "c", tab, then CRLF.
-        If (e.Control = True And e.KeyCode = Keys.C) Then
+        If (e.Control And e.KeyCode = Keys.C) Then
             For Each ci In Me.SelectedItems
                 For j = 0 To ci.SubItems.Count - 1
                     If Not ci.SubItems(j).Text = "" Then
