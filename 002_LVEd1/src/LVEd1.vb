@@ -89,7 +89,7 @@ Public Class LVEd1
 
     Private Sub txted_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
         'Return
-        If e.KeyChar = ChrW(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             ' Unchanged text only closes the editor, so SavEd is raised only when the text
             ' differs.
             If originalText.Equals(txted.Text) Then

@@ -26,7 +26,7 @@ Partial Public Class DlgRn31
         End Try
     End Sub
     Private Sub DlgRn31_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If e.KeyChar = Microsoft.VisualBasic.ChrW(13) Then 'ВВОД1
+        If e.KeyChar = ControlChars.Cr Then 'ВВОД1
             ' The untrimmed text is compared, so an edit of spaces alone still counts as a change
             ' and is saved trimmed.
             If originalText.Equals(TextBox1.Text) Then

@@ -189,7 +189,7 @@ Public Class LVEd3
     End Sub
 
     Private Sub txted_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If (e.KeyChar = Chr(13)) Then
+        If (e.KeyChar = ControlChars.Cr) Then
             ' Enter with unchanged text closes the box without writing or raising SavEd. Text
             ' differing only by surrounding spaces still counts as a change and is stored trimmed.
             If (originalText.Equals(txted.Text)) Then
@@ -236,10 +236,10 @@ Public Class LVEd3
             For Each ci In Me.SelectedItems
                 For j = 0 To ci.SubItems.Count - 1
                     If Not ci.SubItems(j).Text = "" Then
-                        tex = tex + ci.SubItems(j).Text + Chr(9)
+                        tex = tex + ci.SubItems(j).Text + ControlChars.Tab
                     End If
                 Next
-                tex = tex + Chr(13) + Chr(10)
+                tex = tex + ControlChars.CrLf
             Next
             Clipboard.SetDataObject(tex)
         End If
