@@ -22,7 +22,7 @@ Partial Public Class DlgRn32
     Private ttm1() As System.Windows.Forms.TextBox = New System.Windows.Forms.TextBox() {}
     Private ttm2() As System.Windows.Forms.TextBox = New System.Windows.Forms.TextBox() {}
     Private lcc As Integer
-    Private ss() As String = New String() {}
+    Private originalTexts() As String = New String() {}
     Private focusedField As Integer
     Public Event SavEd32()
 
@@ -32,10 +32,10 @@ Partial Public Class DlgRn32
 
         Try
             ' The field index is read from the box's Name after its first four characters. A name
-            ' that doesn't parse, or an index outside ss, ends in the catch and leaves the normal
-            ' colour.
+            ' that doesn't parse, or an index outside originalTexts, ends in the catch and leaves
+            ' the normal colour.
             i = CInt(tb.Name.Substring(4))
-            If Not tb.Text.Equals(ss(i)) Then
+            If Not tb.Text.Equals(originalTexts(i)) Then
                 tb.ForeColor = System.Drawing.SystemColors.Highlight
             Else
                 tb.ForeColor = System.Drawing.SystemColors.WindowText
@@ -53,17 +53,17 @@ Partial Public Class DlgRn32
     Private Sub DlgRn32_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim i As Integer
         lcc = lve.Columns.Count
-        ReDim ttm1(lcc - 1), ttm2(lcc - 1), ss(lcc - 1)
+        ReDim ttm1(lcc - 1), ttm2(lcc - 1), originalTexts(lcc - 1)
         For i = 0 To lcc - 1
-            ss(i) = lve.Items(lve.editedRow).SubItems(i).Text
+            originalTexts(i) = lve.Items(lve.editedRow).SubItems(i).Text
             ttm1(i) = New System.Windows.Forms.TextBox()
             ttm1(i).ReadOnly = True
             ttm1(i).TabStop = False
-            ttm1(i).Text = ss(i)
+            ttm1(i).Text = originalTexts(i)
             ttm1(i).SetBounds(0, i * 44, ClientSize.Width, 20)
             ttm2(i) = New System.Windows.Forms.TextBox()
             ttm2(i).Name = "ttm2" & i.ToString()
-            ttm2(i).Text = ss(i)
+            ttm2(i).Text = originalTexts(i)
             ttm2(i).SetBounds(0, i * 44 + 20, ClientSize.Width, 20)
             ttm1(i).Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
             ttm2(i).Anchor = ttm1(i).Anchor
