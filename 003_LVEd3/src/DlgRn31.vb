@@ -34,7 +34,7 @@ Partial Public Class DlgRn31
             Else
                 Try
                     ' Failures here are swallowed, so the dialog still closes and raises SavEd31.
-                    lve.Items.Item(lve.editedRow).SubItems(lve.selsubIn).Text = TextBox1.Text.Trim
+                    lve.Items(lve.editedRow).SubItems(lve.selsubIn).Text = TextBox1.Text.Trim
                 Catch ex As Exception
                 End Try
                 Me.Close()
